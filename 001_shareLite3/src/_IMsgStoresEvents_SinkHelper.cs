@@ -1,0 +1,23 @@
+using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
+using OLECOMSERVICES = System.Runtime.InteropServices;
+
+namespace shareLite3{
+/// <summary>
+/// Event sink for message store events; like the session sink it implements no callbacks and holds
+/// only the advise cookie.
+/// </summary>
+[OLECOMSERVICES.ClassInterface(OLECOMSERVICES.ClassInterfaceType.None)]
+[OLECOMSERVICES.TypeLibType(OLECOMSERVICES.TypeLibTypeFlags.FHidden)]
+public sealed class _IMsgStoresEvents_SinkHelper : _IMsgStoresEvents
+{
+   /// <summary>
+   /// Connection-point cookie used to unadvise this sink; zero means not connected.
+   /// </summary>
+   public int m_dwCookie;
+
+   internal _IMsgStoresEvents_SinkHelper()
+   {
+      m_dwCookie = 0;
+   }
+}
+}
