@@ -13,6 +13,30 @@ namespace shareLite3{
 [OLECOMSERVICES.ComImport]
 public class FolderClass : IFolder, Folder, _IFolderEvents_Event
 {
+   [OLECOMSERVICES.DispId(1)]
+   public virtual extern string ID
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
+   [OLECOMSERVICES.DispId(2)]
+   public virtual extern string EntryID
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
+   [OLECOMSERVICES.DispId(3)]
+   public virtual extern string StoreID
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
    /// <summary>
    /// Parameter order here is JobID then resendAll, unlike ResendEx, which takes resendAll before
    /// JobID; keep call sites matched.
@@ -21,9 +45,30 @@ public class FolderClass : IFolder, Folder, _IFolderEvents_Event
    [OLECOMSERVICES.DispId(4)]
    public virtual extern void Resend([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string Recipients, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object JobID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object resendAll, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object ProgressBar);
 
+   [OLECOMSERVICES.DispId(5)]
+   public virtual extern string CustomInfo
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+      [param: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      set;
+   }
+
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
    [OLECOMSERVICES.DispId(6)]
    public virtual extern void Send([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object Recipients);
+
+   [OLECOMSERVICES.DispId(7)]
+   public virtual extern bool IgnoreEvents
+   {
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+      [param: OLECOMSERVICES.In()]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      set;
+   }
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
    [OLECOMSERVICES.DispId(8)]
@@ -49,5 +94,7 @@ public class FolderClass : IFolder, Folder, _IFolderEvents_Event
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
    [OLECOMSERVICES.DispId(13)]
    public virtual extern void ResendEx([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string Recipients, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface),OLECOMSERVICES.In()] IShareLiteRestrict Restriction, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object resendAll, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object JobID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object ProgressBar);
+
+   public virtual extern event _IFolderEvents_ResendCompleteEventHandler ResendComplete;
 }
 }

@@ -22,6 +22,14 @@ public class FoldersClass : IFolders, Folders, IEnumerable
    [OLECOMSERVICES.DispId(-4)]
    public virtual extern IEnumerator GetEnumerator();
 
+   [OLECOMSERVICES.DispId(0)]
+   public virtual extern Folder this[[OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In()] object Index]
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
    /// <summary>
    /// EntryID and StoreID are required strings; ID and ProgressBar are optional and pass as missing
    /// when omitted.

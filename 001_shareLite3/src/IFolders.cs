@@ -23,6 +23,17 @@ public interface IFolders : IEnumerable
    [OLECOMSERVICES.DispId(-4)]
    new IEnumerator GetEnumerator();
 
+   /// <summary>
+   /// Default member, so Folders(key) and Folders.Item(key) both reach it.
+   /// </summary>
+   [OLECOMSERVICES.DispId(0)]
+   Folder this[[OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In()] object Index]
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
    [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface)]
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
    [OLECOMSERVICES.DispId(2)]

@@ -14,6 +14,17 @@ namespace shareLite3{
 public interface IItem
 {
    /// <summary>
+   /// Universal item ID.
+   /// </summary>
+   [OLECOMSERVICES.DispId(1)]
+   string ID
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
+   /// <summary>
    /// Getter half of the ExcludedProperties property; shares dispatch id 2 with the setter.
    /// </summary>
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
@@ -27,9 +38,51 @@ public interface IItem
    [OLECOMSERVICES.DispId(2)]
    void set_ExcludedProperties([OLECOMSERVICES.In(), OLECOMSERVICES.Out()] ref object[] pVal);
 
+   [OLECOMSERVICES.DispId(3)]
+   string EntryID
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
+   [OLECOMSERVICES.DispId(4)]
+   string StoreID
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
+   [OLECOMSERVICES.DispId(5)]
+   Folder Folder
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
+
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
    [OLECOMSERVICES.DispId(6)]
    void Send([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)] string Recipients);
+
+   [OLECOMSERVICES.DispId(7)]
+   string CustomInfo
+   {
+      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+      [param: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()]
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      set;
+   }
+
+   [OLECOMSERVICES.DispId(8)]
+   sl_Action Action
+   {
+      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
+      get;
+   }
 
    /// <summary>
    /// The tag and the result are both variants, so the component defines which tag forms it

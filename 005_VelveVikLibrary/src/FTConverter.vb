@@ -69,7 +69,7 @@ Public Class FTConverter
 L0:
 	End Function
 
-	Public Shared Function FolderPathDecode(ByVal tStr As String, ByVal folderID) As String
+	Public Shared Function FolderPathDecode(ByVal tStr As String, ByVal folderID As Object) As String
 		On Error GoTo L0
 		Dim FolderPathPos As Short
 		If tStr = "" Then Return ""

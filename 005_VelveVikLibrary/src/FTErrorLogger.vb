@@ -9,7 +9,7 @@ Public Class FTErrorLogger
     Private Const SUPPORT_ADR As String = "support@helpdesk.example"
 #Region "Logging"
 
-    Public Shared Sub Log(error_Renamed As ErrObject, tDescription As String, ErrProcedure As String, Optional ByVal Comments As String = "")
+    Public Shared Sub Log(Optional error_Renamed As ErrObject = Nothing, Optional tDescription As String = "", Optional ErrProcedure As String = "", Optional ByVal Comments As String = "")
 
         Try
             If VelveVik.Library.FTApplication.Disposing Then

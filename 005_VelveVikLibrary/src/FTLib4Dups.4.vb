@@ -1,4 +1,4 @@
-Imports Interop.shareLite3
+Imports shareLite3
 Imports JaldaRel.Licensing.Wrapper
 Imports VelveVik.SecurityEdition
 Imports Redemption

@@ -30,6 +30,26 @@ Public Class FTSendReceiveFB
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         End Try
     End Sub
+    ''' <summary>
+    ''' Mails the user's own free/busy file to each colleague in FreeBusyTime when sharing free/busy
+    ''' is on, and only if the file changed since the last send unless bForce is set.
+    ''' </summary>
+    Public Sub Send(ByVal bForce As Boolean)
+        Try
+            If Not IsSharedFB() Then Exit Sub
+            Dim MyFB As New FTFreeBusy()
+            If Not MyFB.IsModifiedFile() And Not bForce Then Exit Sub
+            Dim vfbPath As String = MyFB.GetVFBFilePath()
+            If vfbPath = "" Then Exit Sub
+            Dim users(,) As String = MyFB.GetAllUsers(MyFB.CountUsers())
+            If users Is Nothing Then Exit Sub
+            For i As Integer = 1 To UBound(users, 1)
+                CreateDraft(users(i, 2), vfbPath)
+            Next
+        Catch ex As Exception
+            FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
+        End Try
+    End Sub
     Private Function IsSharedFB() As Boolean
         Try
             ' A missing value reads as "0", which converts to False. If the read throws, the error

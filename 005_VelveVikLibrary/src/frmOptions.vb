@@ -365,12 +365,9 @@ EH:
         ' list.
         If Not FTApplication.UpdatesNotificationIcon Then
             oCmd = New SQLiteCommand(FTApplication.Database.Connection)
-            Try
                 oCmd.CommandText = "DELETE FROM NewUpdates"
                 oCmd.ExecuteNonQuery()
-            Finally
                 If oCmd IsNot Nothing Then oCmd.Dispose()
-            End Try
 
             FTApplication.CurrentApplication.UpdatedFoldersListSysIcon.Close()
         Else

@@ -463,7 +463,7 @@ Partial Public Class frmWizard
             If Database.GetFlag(sEntryId, 1) Then
                 Try
                     ' A lookup failure leaves folder Nothing and skips the subfolders.
-                    folder = RDOSession.GetFolderFromID(sEntryId)
+                    folder = FTApplication.RDOSession.GetFolderFromID(sEntryId)
                 Catch
                 End Try
                 If Not folder Is Nothing Then

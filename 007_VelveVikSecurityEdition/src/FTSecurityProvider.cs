@@ -11,7 +11,8 @@ namespace VelveVik.SecurityEdition
     {
         Activated = 1,
         Trial = 2,
-        Expired = -100
+        Expired = -100,
+        eActivationState_Valid = Activated, acSuperImposed = Activated
     }
 
     public enum eEncryptionLevel
@@ -20,7 +21,8 @@ namespace VelveVik.SecurityEdition
         sLevel_128 = 1,
         sLevel_192 = 2,
         sLevel_256 = 3,
-        sLevel_Unknown = 0xff
+        sLevel_Unknown = 0xff,
+        NONE = sLevel_Default
     }
 
     public enum eErrors
@@ -38,7 +40,8 @@ namespace VelveVik.SecurityEdition
         errCantEncryptFile = -9,
         errCantDecryptFile = -10,
         errWrongPassword = -11,
-        errError = -255
+        errError = -255,
+        NO_ERROR = AllOK, err_OK = AllOK, err_DecryptFailed = errWrongPassword
     };
 
     public class FTSecurityProvider
@@ -120,7 +123,7 @@ namespace VelveVik.SecurityEdition
                         FTSecurityProvider.bLogged = true;
                     }
 
-                    if (Title.CompareTo("ShareO") != 0 && Title.CompareTo("ShareCalendar") != 0 && Title.CompareTo("ShareContact") != 0)
+                    if (Title.CompareTo("ShareO") != 0 && Title.CompareTo("ShareCalendar") != 0 && Title.CompareTo("ShareContacts") != 0)
                     {
                         return eErrors.errWrongProductTilte;
                     }
