@@ -11,7 +11,7 @@ namespace VelveVik
 			try
 			{
 				string fileName = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) +
-					@"\4Team\" + MainForm.Title + @"\" + MainForm.Title + "App.err";
+					@"\braveBex\" + MainForm.Title + @"\" + MainForm.Title + "App.err";
 				// FileMode.Append creates the file if absent but not its folder; if the
 				// braveBex\<Title> directory does not exist, this throws and the catch below shows
 				// a message box instead.
@@ -32,7 +32,7 @@ namespace VelveVik
 			try
 			{
 				string fileName = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) +
-					@"\4Team\" + MainForm.Title + @"\" + MainForm.Title + "App.err";
+					@"\braveBex\" + MainForm.Title + @"\" + MainForm.Title + "App.err";
 				using (FileStream fs = new FileStream(fileName, FileMode.Append, FileAccess.Write))
 				using (StreamWriter sw = new StreamWriter(fs))
 					sw.WriteLine(DateTime.Now.ToString() + " CRASH: " + ex.Message + " " + ex.StackTrace);

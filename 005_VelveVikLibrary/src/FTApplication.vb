@@ -1560,6 +1560,58 @@ ErrorHandler:
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Starts the add-in core in the order its parts need each other. Returns False when it could
+    ''' not start or when the trial is over (state 2), which is shown first; the host then closes.
+    ''' </summary>
+    Public Function Start() As Boolean
+        Try
+            Registry.RegInit()
+            ' Without an installer, the program's own folder holds Languages\ and the templates.
+            If Registry.GetValue(RegistryPath, "InstDir", "") = "" Then Registry.SetValue(RegistryPath, "InstDir", AppDomain.CurrentDomain.BaseDirectory)
+            _Language = Registry.GetValue(RegistryPath, "Lang", "EN")
+            InitializeRedemption()
+            If PersonalDir Is Nothing Then Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\braveBex\" & Title)
+
+            If Not Activation.Init() OrElse Activation.ActivationState = 2 Then
+                If Activation.LorlaRel IsNot Nothing Then Activation.LorlaRel.ShowTrialOver()
+                Return False
+            End If
+
+            _Zip = New FTSecurityProvider
+            _Zip.LogOn(Title, Language, RDOSession.CurrentUser.Address)
+            _Zip.EncryptionKey = RDOSession.CurrentUser.Address
+
+            _Database = New FTDatabase(PersonalDir & Environment.UserName & ProfileName & "DB.db3")
+            CheckshareLiteDB()
+
+            LogUpdates = CBool(Registry.GetValue(RegistryPathDefault, "LogUpdates", "0"))
+            DebugMode = CBool(Registry.GetValue(RegistryPathDefault, "Debug", "0"))
+            ManageDuplicates = CBool(Registry.GetValue(RegistryPathDefault, "ManageDuplicates", "0"))
+            TechMailSubjectPrefix = Trim(Registry.GetValue(RegistryPathDefault, "SubjectText", ""))
+            UpdatesNotificationIcon = CBool(Registry.GetValue(RegistryPath, "TrayIcon", "1"))
+
+            _shareLiteLibrary = CreateObject("shareLite3.Library")
+            _ShareLiteExt = New FTLibAddin
+            _ShareLiteSession = _shareLiteLibrary.Logon(_ShareLiteExt)
+            AddSharedFolders()
+
+            UpdatedFoldersListSysIcon = New frmTryIconForUpdate
+            If UpdatesNotificationIcon Then UpdatedFoldersListSysIcon.Init()
+
+            _processReceiveMailsTimer.Interval = 60000
+            _processReceiveMailsTimer.Start()
+            _updateAllTimer.Interval = 600000
+            _updateAllTimer.Start()
+            _timerCleanup = New Timer With {.Interval = 60000, .Tag = "Cleanup Timer"}
+            _timerCleanup.Start()
+            Return True
+        Catch ex As Exception
+            FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
+            Return False
+        End Try
+    End Function
+
     Public Sub AddinLoaded()
         Try
             ' Above Outlook 9, found mails are processed at once. For 9 and below they are only

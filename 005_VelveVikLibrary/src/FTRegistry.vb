@@ -119,7 +119,7 @@ Public Class FTRegistry
                 End If
             End If
 
-            regKey.SetValue(valueName, valueObject, valueKind)
+            regKey.SetValue(valueName, IIf(valueKind = Microsoft.Win32.RegistryValueKind.String, CStr(valueObject), valueObject), valueKind)
 
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, "CRegistry_SetValue()", ex.StackTrace.ToString)

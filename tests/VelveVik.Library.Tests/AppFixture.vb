@@ -1,0 +1,39 @@
+''' <summary>
+''' One started FTApplication for the whole run: its application data, mail store and post office
+''' lie in a temporary folder. Registry keys that the start creates are removed again.
+''' </summary>
+Public Class AppFixture
+    Implements IDisposable
+
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "VelveVikLibraryTests-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Started As Boolean
+    Private ReadOnly App As FTApplication
+    Private ReadOnly NewKeys As New List(Of String)
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
+        Environment.SetEnvironmentVariable("REDEMPTION_STORE", Path.Combine(Root, "store"))
+        Environment.SetEnvironmentVariable("REDEMPTION_POSTOFFICE", Path.Combine(Root, "postoffice"))
+        Environment.SetEnvironmentVariable("REDEMPTION_USER_ADDRESS", "tester@localhost")
+        Environment.SetEnvironmentVariable("REDEMPTION_PROFILE", "Tests")
+        For Each key In {"Software\braveBex", "Software\Microsoft\Office"}
+            If Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key) Is Nothing Then NewKeys.Add(key)
+        Next
+        App = New FTApplication("ShareO")
+        Started = App.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If FTApplication.Database IsNot Nothing Then FTApplication.Database.Dispose()
+        App.Dispose()
+        For Each key In NewKeys
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(key, False)
+        Next
+        Directory.Delete(Root, True)
+    End Sub
+End Class
+
+<CollectionDefinition("App")>
+Public Class AppCollection
+    Implements ICollectionFixture(Of AppFixture)
+End Class
