@@ -64,7 +64,7 @@ Public Class frmMyMails
     End Sub
 
     Private Sub lvAccounts_DblClick(ByVal eventSender As System.Object, _
-                                    ByVal eventArgs As System.EventArgs)
+                                    ByVal eventArgs As System.EventArgs) Handles lvAccounts.DoubleClick
         Try
             Accept_Click(Accept, New System.EventArgs)
         Catch ex As Exception

@@ -101,7 +101,7 @@ Partial Public Class frmUpdatesLog
 				Exit Function
 			End If
 
-			FTApplication.TechMailSubjectPrefix = Mid(infoText, startCutIndex, length)
+			strReturn = Mid(infoText, startCutIndex, length)
 
 			If Len(strReturn) = 0 Then
 				GetSubjectTipText = ""

@@ -558,7 +558,7 @@ Partial Public Class frmWizard
 
     Private Delegate Sub ItemsSentHandler(ByVal FolderID As String)
 
-    Private Sub filterHandler_OnFiltered(ByVal folderID As String)
+    Private Sub filterHandler_OnFiltered(ByVal folderID As String) Handles filterHandler.OnFiltered
         Dim d As OnFilteredEventHandler
 
         Try
