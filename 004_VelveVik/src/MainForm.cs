@@ -45,6 +45,7 @@ namespace VelveVik
 		{
 			Text = Title;
 			ClientSize = new Size(360, 60);
+			StartPosition = FormStartPosition.CenterScreen;
 			Controls.Add(new Label { Dock = DockStyle.Fill, Text = ServiceAddress, TextAlign = ContentAlignment.MiddleCenter });
 		}
 

@@ -1868,14 +1868,14 @@ ErrorHandler:
             Try
                 ' COM objects are released with the session last, after the folder and shareLite
                 ' objects.
-                Marshal.ReleaseComObject(_ShareLiteSession)
-                Marshal.ReleaseComObject(_shareLiteLibrary)
+                FTHelper.ReleaseComObject(_ShareLiteSession)
+                FTHelper.ReleaseComObject(_shareLiteLibrary)
 
                 If Not _HiddenFolder Is Nothing Then
-                    Marshal.ReleaseComObject(_HiddenFolder)
+                    FTHelper.ReleaseComObject(_HiddenFolder)
                 End If
 
-                Marshal.ReleaseComObject(_RDOSession)
+                FTHelper.ReleaseComObject(_RDOSession)
             Catch
                 'no exception in dispose
             End Try

@@ -445,7 +445,7 @@ ErrorHandler:
                             oRDOFD = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderDeletedItems)
                             mail.CopyTo(oRDOFD)
                         Finally
-                            If oRDOFD IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRDOFD)
+                            If oRDOFD IsNot Nothing Then FTHelper.ReleaseComObject(oRDOFD)
                         End Try
                     End If
                     mail.Delete()
@@ -683,6 +683,14 @@ ErrorHandler:
     End Function
 
     ''' <summary>
+    ''' Releases a COM object. Objects that are not COM objects, such as managed replacements of
+    ''' the COM libraries, are left to the garbage collector.
+    ''' </summary>
+    Public Shared Sub ReleaseComObject(ByVal comObject As Object)
+        If System.Runtime.InteropServices.Marshal.IsComObject(comObject) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(comObject)
+    End Sub
+
+    ''' <summary>
     ''' Doubles single quotes for use in SQL literals, or removes them when bCut is set. For
     ''' example, "it's" becomes "it''s", or "its" with bCut.
     ''' </summary>
@@ -764,7 +772,7 @@ ErrorHandler:
         Finally
             ' The folder reference is released on every exit path, including the early returns
             ' above.
-            If oFolder IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oFolder)
+            If oFolder IsNot Nothing Then FTHelper.ReleaseComObject(oFolder)
         End Try
     End Function
 

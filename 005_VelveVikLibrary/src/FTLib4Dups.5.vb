@@ -69,7 +69,7 @@ Partial Public Class FTLib4Dups
             Next
 
             oMAPI.Cleanup()
-            Marshal.ReleaseComObject(oMAPI)
+            FTHelper.ReleaseComObject(oMAPI)
 
             ' Flags the receiving process that a conflict is waiting to be shown.
             FTApplication.CurrentApplication.ItemsReceivingProcess.ShowConflict = True

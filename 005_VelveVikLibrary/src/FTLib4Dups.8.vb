@@ -154,7 +154,7 @@ Partial Public Class FTLib4Dups
                                         obBusiUrl = New Redemption.MAPIUtils
                                         obBusiUrl.HrSetOneProp(FoundContactItem.MAPIOBJECT, &H3A51001E, ReceivedContactItem.WebPage, True)
                                         obBusiUrl.Cleanup()
-                                        Marshal.ReleaseComObject(obBusiUrl)
+                                        FTHelper.ReleaseComObject(obBusiUrl)
                                         obBusiUrl = Nothing
                                         LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Web Page")
                                     End If

@@ -221,7 +221,7 @@ Public Class FTLibAddin
         objNewApp = Nothing
         oRecPattern = Nothing
         If oFolder IsNot Nothing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(oFolder)
+            FTHelper.ReleaseComObject(oFolder)
         End If
 
         Exit Function
@@ -286,7 +286,7 @@ Err_BlankAppointment:
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         Finally
             If cMail IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(cMail)
+                FTHelper.ReleaseComObject(cMail)
             End If
         End Try
     End Sub
@@ -477,7 +477,7 @@ Err_BlankAppointment:
                             End Try
                             Try
                                 If oRDOFolder IsNot Nothing Then
-                                    Runtime.InteropServices.Marshal.ReleaseComObject(oRDOFolder)
+                                    FTHelper.ReleaseComObject(oRDOFolder)
                                 End If
                             Catch
                             Finally
@@ -584,7 +584,7 @@ Err_BlankAppointment:
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         Finally
             If oRDOFolder IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(oRDOFolder)
+                FTHelper.ReleaseComObject(oRDOFolder)
             End If
         End Try
 
@@ -645,7 +645,7 @@ Err_BlankAppointment:
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         Finally
             If objRDOItem IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(objRDOItem)
+                FTHelper.ReleaseComObject(objRDOItem)
             End If
         End Try
 
@@ -722,7 +722,7 @@ Err_BlankAppointment:
                                 Catch
                                 Finally
                                     If oRDOMail IsNot Nothing Then
-                                        Runtime.InteropServices.Marshal.ReleaseComObject(oRDOMail)
+                                        FTHelper.ReleaseComObject(oRDOMail)
                                     End If
                                 End Try
                             End If
@@ -820,7 +820,7 @@ Err_BlankAppointment:
                                     Catch
                                     Finally
                                         If iFolderDeletedItems IsNot Nothing Then
-                                            Runtime.InteropServices.Marshal.ReleaseComObject(iFolderDeletedItems)
+                                            FTHelper.ReleaseComObject(iFolderDeletedItems)
                                         End If
                                     End Try
                                 End If
@@ -830,7 +830,7 @@ Err_BlankAppointment:
                         Catch
                         Finally
                             If oRDOMail IsNot Nothing Then
-                                Runtime.InteropServices.Marshal.ReleaseComObject(oRDOMail)
+                                FTHelper.ReleaseComObject(oRDOMail)
                             End If
                         End Try
                     Else
@@ -858,7 +858,7 @@ Err_BlankAppointment:
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         Finally
             If oRDOFolder IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(oRDOFolder)
+                FTHelper.ReleaseComObject(oRDOFolder)
             End If
         End Try
     End Sub
@@ -1252,7 +1252,7 @@ Err_BlankAppointment:
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         Finally  'return to nothing even in case of errors
             If objRDOItem IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(objRDOItem)
+                FTHelper.ReleaseComObject(objRDOItem)
             End If
         End Try
     End Sub
@@ -1273,7 +1273,7 @@ Err_BlankAppointment:
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         Finally
             If objRDOItem IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(objRDOItem)
+                FTHelper.ReleaseComObject(objRDOItem)
             End If
         End Try
     End Sub
@@ -1313,7 +1313,7 @@ Err_BlankAppointment:
         Finally
             Try
                 If objRDOItem IsNot Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(objRDOItem)
+                    FTHelper.ReleaseComObject(objRDOItem)
                 End If
             Catch
             End Try
@@ -1613,31 +1613,31 @@ Err_BlankAppointment:
             End If
             Try
                 If Not oRestrict Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(oRestrict)
+                    FTHelper.ReleaseComObject(oRestrict)
                 End If
                 If Not restr_SentTime Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(restr_SentTime)
+                    FTHelper.ReleaseComObject(restr_SentTime)
                 End If
                 If Not restr_attendee Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(restr_attendee)
+                    FTHelper.ReleaseComObject(restr_attendee)
                 End If
                 If Not restr_fin1 Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(restr_fin1)
+                    FTHelper.ReleaseComObject(restr_fin1)
                 End If
                 If Not restr_fin2 Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(restr_fin2)
+                    FTHelper.ReleaseComObject(restr_fin2)
                 End If
                 If Not restr_fin3 Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(restr_fin3)
+                    FTHelper.ReleaseComObject(restr_fin3)
                 End If
                 If Not objRestr Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(objRestr)
+                    FTHelper.ReleaseComObject(objRestr)
                 End If
                 If Not restr_fin4 Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(restr_fin4)
+                    FTHelper.ReleaseComObject(restr_fin4)
                 End If
                 If Not oTable Is Nothing Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(oTable)
+                    FTHelper.ReleaseComObject(oTable)
                 End If
             Catch
             End Try

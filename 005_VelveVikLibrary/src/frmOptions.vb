@@ -490,7 +490,7 @@ EH:
     Private Sub frmOptions_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' oFolder may be Nothing here. The resulting exception is swallowed.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oFolder)
+            FTHelper.ReleaseComObject(oFolder)
         Catch
         End Try
     End Sub

@@ -367,15 +367,14 @@ namespace ShareLite
         internal static XElement Read(string file)
         {
             if (!File.Exists(file)) return null;
-            using (var r = XmlReader.Create(file, new XmlReaderSettings { CheckCharacters = false })) return XElement.Load(r);
+            using (var r = XmlReader.Create(file, new XmlReaderSettings { CheckCharacters = false, IgnoreWhitespace = true })) return XElement.Load(r);
         }
 
         internal static void Write(string file, XElement x)
         {
             string tmp = file + ".part";
             using (var w = XmlWriter.Create(tmp, new XmlWriterSettings { Indent = true, NewLineHandling = NewLineHandling.Entitize, CheckCharacters = false })) x.Save(w);
-            if (File.Exists(file)) File.Delete(file);
-            File.Move(tmp, file);
+            if (File.Exists(file)) File.Replace(tmp, file, null); else File.Move(tmp, file);
         }
     }
 }
