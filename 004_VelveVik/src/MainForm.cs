@@ -20,12 +20,12 @@ namespace VelveVik
 	{
 		public static string Title
 		{
-			get { return Setting("Title", "ShareO"); }
+			get { return Setting("VELVEVIK_TITLE", "Title", "ShareO"); }
 		}
 
 		public static string ServiceAddress
 		{
-			get { return "net.tcp://localhost:" + Setting("ServicePort", "8731") + "/VelveVikService"; }
+			get { return "net.tcp://localhost:" + Setting("VELVEVIK_PORT", "ServicePort", "8731") + "/VelveVikService"; }
 		}
 
 		FTApplication app;
@@ -36,9 +36,9 @@ namespace VelveVik
 		int callsInProgress;
 		readonly Queue<Action> waitingCallbacks = new Queue<Action>();
 
-		static string Setting(string name, string defaultValue)
+		static string Setting(string variable, string name, string defaultValue)
 		{
-			return Environment.GetEnvironmentVariable("VELVEVIK_" + name.ToUpperInvariant()) ?? ConfigurationManager.AppSettings[name] ?? defaultValue;
+			return Environment.GetEnvironmentVariable(variable) ?? ConfigurationManager.AppSettings[name] ?? defaultValue;
 		}
 
 		public MainForm()
