@@ -1583,6 +1583,8 @@ ErrorHandler:
             _Zip.EncryptionKey = RDOSession.CurrentUser.Address
 
             _Database = New FTDatabase(PersonalDir & Environment.UserName & ProfileName & "DB.db3")
+            ' The row that holds this PC's GUID, and the master password beside it, is made here.
+            Database.GetMyGUID()
             CheckshareLiteDB()
 
             LogUpdates = CBool(Registry.GetValue(RegistryPathDefault, "LogUpdates", "0"))

@@ -752,7 +752,7 @@ Public Class FTDatabase
           If bFilterByCategories Then
             For Each tCat As FTCategory In colCategories
               command.CommandText = "INSERT INTO CategoryFilters (JobID, Category) VALUES (@txtJobID, @txtCategory)"
-              command.Parameters.Add("@txtCategory", DbType.String).Value = txtCategoryName
+              command.Parameters.Add("@txtCategory", DbType.String).Value = tCat.Category
               command.ExecuteNonQuery()
             Next
           End If

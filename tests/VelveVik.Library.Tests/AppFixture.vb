@@ -1,6 +1,7 @@
 ''' <summary>
-''' One started FTApplication for the whole run: its application data, mail store and post office
-''' lie in a temporary folder. Registry keys that the start creates are removed again.
+''' One started FTApplication (ShareO) for the whole run, as the program starts it: application
+''' data, mail store and post office lie in a temporary folder. Registry keys that did not exist
+''' before are removed again at the end.
 ''' </summary>
 Public Class AppFixture
     Implements IDisposable
@@ -16,15 +17,19 @@ Public Class AppFixture
         Environment.SetEnvironmentVariable("REDEMPTION_POSTOFFICE", Path.Combine(Root, "postoffice"))
         Environment.SetEnvironmentVariable("REDEMPTION_USER_ADDRESS", "tester@localhost")
         Environment.SetEnvironmentVariable("REDEMPTION_PROFILE", "Tests")
-        For Each key In {"Software\braveBex", "Software\Microsoft\Office"}
+        For Each key In {"Software", "Software\braveBex", "Software\Microsoft", "Software\Microsoft\Office"}
             If Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key) Is Nothing Then NewKeys.Add(key)
         Next
         App = New FTApplication("ShareO")
         Started = App.Start()
     End Sub
 
+    ''' <summary>A new folder under the Inbox; Type is a default-folder number (6 mail, 10 contacts...).</summary>
+    Public Function NewFolder(Optional Type As Integer = 6) As Redemption.RDOFolder
+        Return FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderInbox).Folders.Add("F" & Guid.NewGuid().ToString("N"), Type)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
-        If FTApplication.Database IsNot Nothing Then FTApplication.Database.Dispose()
         App.Dispose()
         For Each key In NewKeys
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(key, False)

@@ -1,0 +1,56 @@
+''' <summary>The FTHelper and FTConverter rules that sharing, sending and receiving rest on.</summary>
+<Collection("App")>
+Public Class RulesTests
+    Private ReadOnly F As AppFixture
+
+    Public Sub New(f As AppFixture)
+        Me.F = f
+    End Sub
+
+    <Fact>
+    Public Sub ItemClassesGiveItemTypes()
+        Assert.Equal(New Short() {1, 2, 3, 4, 4, 5, 7, 0, 0},
+                     {"IPM.Appointment", "IPM.Contact", "IPM.Task", "IPM.Activity", "IPM.Journal", "IPM.StickyNote", "IPM.DistList", "IPM.Note", "IPM.Post"}.Select(Function(c) FTHelper.GetItemIndexByClass(c)))
+        Assert.True(FTHelper.IsItemClass("IPM.Schedule.Meeting.Request", Redemption.rdoItemType.olAppointmentItem))
+        Assert.False(FTHelper.IsItemClass("IPM.Task", Redemption.rdoItemType.olAppointmentItem))
+        Assert.True(FTHelper.IsItemClass("IPM.Contact", Redemption.rdoItemType.olContactItem))
+        Assert.False(FTHelper.IsItemClass("IPM.DistList", Redemption.rdoItemType.olContactItem))
+        Assert.True(FTHelper.IsItemClass("IPM.Note", Redemption.rdoItemType.olMailItem))
+        Assert.False(FTHelper.IsItemClass("IPM.Appointment", Redemption.rdoItemType.olMailItem))
+    End Sub
+
+    <Fact>
+    Public Sub ApostrophesAreDoubledOrCut()
+        Assert.Equal("O''Neil''s", FTHelper.DoubleApostrophe("O'Neil's"))
+        Assert.Equal("ONeils", "O'Neil's".DoubleApostrophe(True))
+    End Sub
+
+    <Fact>
+    Public Sub OnlyOrdinaryFoldersAreShareable()
+        Dim session = FTApplication.RDOSession
+        Dim shareable = Function(folder As Redemption.RDOFolder) FTHelper.FolderShareable(folder.EntryID, folder.StoreID)
+        Dim inbox = session.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderInbox)
+        Assert.True(shareable(inbox))
+        Assert.Equal(1, FTApplication.CurrentApplication.IsSharedFolder(inbox.EntryID, inbox.StoreID))
+        Assert.True(shareable(session.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)))
+        Assert.False(shareable(session.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderDrafts)))
+        Assert.False(shareable(session.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderDeletedItems)))
+        Assert.False(shareable(session.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderOutbox)))
+        Assert.False(shareable(inbox.Parent))
+        Assert.False(FTHelper.FolderShareable("no such folder", inbox.StoreID))
+    End Sub
+
+    <Fact>
+    Public Sub FolderPathFindsOrMakesTheFolderOnReceipt()
+        Dim folder = F.NewFolder(10)
+        FTApplication.Database.SetUpdateable(folder.EntryID, folder.StoreID, True)
+        Dim encoded = FTConverter.FolderPathEncode(folder)
+        Assert.Equal(folder.EntryID, encoded.Split({vbCrLf}, StringSplitOptions.None)(0))
+        Dim folderPath = FTConverter.FolderPathDecode(encoded, "")
+        Assert.Equal(folder.EntryID, New FTReceiveMail().Set_Folder(folderPath, True).EntryID)
+        ' A folder the receiver lacks is made in the same place, holding the sender's kind of item.
+        Dim made = New FTReceiveMail().Set_Folder(folderPath.Replace(folder.Name, "Copy"), False)
+        Assert.Equal(folder.Parent.EntryID, made.Parent.EntryID)
+        Assert.Equal(Redemption.rdoItemType.olContactItem, CType(made.DefaultItemType, Redemption.rdoItemType))
+    End Sub
+End Class
