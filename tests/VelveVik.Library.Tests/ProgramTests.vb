@@ -1,0 +1,116 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.ServiceModel
+Imports System.Windows.Forms
+Imports VelveVik.ServiceLibrary
+
+''' <summary>
+''' VelveVik.exe as a colleague runs it: its own HOME, mail address and service port, and the post
+''' office it shares with the test's own started program.
+''' </summary>
+<Collection("App")>
+Public Class ProgramTests
+    Private ReadOnly Fixture As AppFixture
+
+    Public Sub New(ByVal fixture As AppFixture)
+        Me.Fixture = fixture
+    End Sub
+
+    Private Class NoCallbacks
+        Implements IFTVelveVikServiceCallback
+        Public Function PickFolderCallback() As FTVelveVikServiceData Implements IFTVelveVikServiceCallback.PickFolderCallback
+            Return Nothing
+        End Function
+        Public Sub BringWindowToForegroundCallback(ByVal hWnd As IntPtr) Implements IFTVelveVikServiceCallback.BringWindowToForegroundCallback
+        End Sub
+        Public Sub SendMailByAccountCallback(ByVal ItemID As String, ByVal StoreID As String, ByVal AccountName As String) Implements IFTVelveVikServiceCallback.SendMailByAccountCallback
+        End Sub
+        Public Function GetCategoriesCallback(ByVal ItemType As String) As String Implements IFTVelveVikServiceCallback.GetCategoriesCallback
+            Return ""
+        End Function
+        Public Sub OpenFolderInOutlookCallback(ByVal FolderID As String, ByVal StoreID As String) Implements IFTVelveVikServiceCallback.OpenFolderInOutlookCallback
+        End Sub
+        Public Sub RefreshSensitiveFoldersListCallback(ByVal FoldersList As Dictionary(Of String, String)) Implements IFTVelveVikServiceCallback.RefreshSensitiveFoldersListCallback
+        End Sub
+    End Class
+
+    Private Class Colleague
+        Implements IDisposable
+        Public Home As String
+        Public Program As Process
+        Public Service As IFTVelveVikService
+
+        Public Sub New(ByVal root As String, ByVal address As String)
+            Home = Path.Combine(root, address)
+            Dim listener As New TcpListener(IPAddress.Loopback, 0)
+            listener.Start()
+            Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
+            listener.Stop()
+            Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "004_VelveVik", "src", "bin", "Debug", "VelveVik.exe") & """") With {.UseShellExecute = False}
+            start.EnvironmentVariables("HOME") = Home
+            start.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
+            start.EnvironmentVariables.Remove("REDEMPTION_STORE")
+            start.EnvironmentVariables.Remove("REDEMPTION_PROFILE")
+            start.EnvironmentVariables("REDEMPTION_USER_ADDRESS") = address
+            start.EnvironmentVariables("VELVEVIK_PORT") = port.ToString()
+            Program = Process.Start(start)
+            Dim factory As New DuplexChannelFactory(Of IFTVelveVikService)(New InstanceContext(New NoCallbacks), New NetTcpBinding(SecurityMode.None) With {.SendTimeout = TimeSpan.FromMinutes(3)}, "net.tcp://localhost:" & port & "/VelveVikService")
+            Dim until As Date = Now.AddSeconds(60)
+            Do
+                Try
+                    Service = Remote(Function(unused)
+                                         Dim channel = factory.CreateChannel()
+                                         channel.GetUpdateable("", "")
+                                         Return channel
+                                     End Function)
+                    Exit Do
+                Catch When Now < until AndAlso Not Program.HasExited
+                    Threading.Thread.Sleep(500)
+                End Try
+            Loop
+        End Sub
+
+        ''' <summary>
+        ''' Works with the colleague's service on a thread of its own: under Mono a channel can leave an
+        ''' ambient transaction on its thread, in which a new database of the test's program would enlist.
+        ''' </summary>
+        Public Function Remote(Of T)(ByVal operation As Func(Of IFTVelveVikService, T)) As T
+            Dim result As T
+            Dim failure As Exception = Nothing
+            Dim caller As New Threading.Thread(Sub()
+                                                   Try
+                                                       result = operation(Service)
+                                                   Catch ex As Exception
+                                                       failure = ex
+                                                   End Try
+                                               End Sub)
+            caller.Start()
+            caller.Join()
+            If failure IsNot Nothing Then Throw failure
+            Return result
+        End Function
+
+        ''' <summary>The items of the colleague's store with this subject, read from its files.</summary>
+        Public Function ItemsWithSubject(ByVal subject As String) As List(Of String)
+            Return Directory.GetFiles(Path.Combine(Home, ".redemption"), "*.xml", SearchOption.AllDirectories).Where(Function(f) File.ReadAllText(f).Contains(">" & subject & "<")).ToList()
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Remote(Function(service)
+                       CType(service, ICommunicationObject).Abort()
+                       Return 0
+                   End Function)
+            If Not Program.HasExited Then Program.Kill()
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ProgramStartsWithItsDatabaseAndShareLiteAndAnswersTheAddIn()
+        ' The program opens its service only once its start, the ShareLite logon last, has succeeded.
+        Using b As New Colleague(Fixture.Root, "starter@localhost")
+            Dim personal As String = Path.Combine(b.Home, ".config", "braveBex", "ShareO")
+            Assert.True(File.Exists(Path.Combine(personal, Environment.UserName & "OutlookDB.db3")))
+            Assert.Equal(FTVelveVikServiceData.ActivationState.Trial, b.Remote(Function(service) service.GetProductActivation()).ProductActivation)
+        End Using
+    End Sub
+End Class
