@@ -52,6 +52,7 @@ Public Class ProgramTests
             start.EnvironmentVariables.Remove("REDEMPTION_STORE")
             start.EnvironmentVariables.Remove("REDEMPTION_PROFILE")
             start.EnvironmentVariables("REDEMPTION_USER_ADDRESS") = address
+            start.EnvironmentVariables("REDEMPTION_USER_NAME") = address.Split("@"c)(0)
             start.EnvironmentVariables("VELVEVIK_PORT") = port.ToString()
             Program = Process.Start(start)
             Dim factory As New DuplexChannelFactory(Of IFTVelveVikService)(New InstanceContext(New NoCallbacks), New NetTcpBinding(SecurityMode.None) With {.SendTimeout = TimeSpan.FromMinutes(3)}, "net.tcp://localhost:" & port & "/VelveVikService")
@@ -111,6 +112,86 @@ Public Class ProgramTests
             Dim personal As String = Path.Combine(b.Home, ".config", "braveBex", "ShareO")
             Assert.True(File.Exists(Path.Combine(personal, Environment.UserName & "OutlookDB.db3")))
             Assert.Equal(FTVelveVikServiceData.ActivationState.Trial, b.Remote(Function(service) service.GetProductActivation()).ProductActivation)
+        End Using
+    End Sub
+    ''' <summary>Runs the message loop of this thread until the condition holds.</summary>
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 60)
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until condition()
+            Assert.True(Now < until, "timed out")
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>Works the colleague's window with the mouse and keys, as a person would.</summary>
+    Private Shared Function Xdotool(ByVal arguments As String) As String
+        Using tool As Process = Process.Start(New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim output As String = tool.StandardOutput.ReadToEnd().Trim()
+            tool.WaitForExit()
+            Threading.Thread.Sleep(500)
+            Return output
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub FolderSharedByAReachesBAndAnItemAddedLaterFollows()
+        Using b As New Colleague(Fixture.Root, "colleague@localhost")
+            ' A, this test's own program, shares a calendar with one appointment through the wizard.
+            Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Team", Redemption.rdoDefaultFolders.olFolderCalendar)
+            Dim first As Object = folder.Items.Add()
+            first.Subject = "Kick-off"
+            first.Start = Today.AddDays(1).AddHours(9)
+            first.Save()
+            Dim wizard As New frmWizard
+            wizard.Init(folder.EntryID, folder.StoreID)
+            ' The address book lists the colleagues of the post office: pick B.
+            Dim pick As New Timer With {.Interval = 200}
+            AddHandler pick.Tick, Sub()
+                                      For Each book As Form In Application.OpenForms
+                                          Dim list = book.Controls.OfType(Of ListBox).FirstOrDefault()
+                                          If list Is Nothing Then Continue For
+                                          pick.Stop()
+                                          list.SelectedIndex = list.FindString("colleague <")
+                                          book.AcceptButton.PerformClick()
+                                          Exit For
+                                      Next
+                                  End Sub
+            pick.Start()
+            wizard.cmdAdd.PerformClick()
+            wizard.cmdNext.PerformClick()
+            wizard.cmdNext.PerformClick()
+            WaitFor(Function() wizard.cmdFinish.Enabled)
+            wizard.cmdFinish.PerformClick()
+
+            ' B receives the invitation on its send/receive and says where the folder goes.
+            Dim receiving = Threading.Tasks.Task.Run(Sub() b.Remote(Function(service)
+                                                                         service.SendReceiveEnd()
+                                                                         Return 0
+                                                                     End Function))
+            Dim invitation As String = Xdotool("search --sync --name ""Shared Folder Invitation""")
+            Xdotool("windowraise " & invitation)
+            ' "As a sub-folder", the first place in the list, then Accept.
+            Xdotool("mousemove --window " & invitation & " 150 118 click 1")
+            Xdotool("key Down Return")
+            Xdotool("mousemove --window " & invitation & " 404 361 click 1")
+            Assert.True(receiving.Wait(60000))
+            Assert.NotEmpty(b.ItemsWithSubject("Kick-off"))
+
+            ' Later A adds an appointment, and its update reaches B on B's next send/receive.
+            Dim second As Object = folder.Items.Add()
+            second.Subject = "Review"
+            second.Start = Today.AddDays(2).AddHours(9)
+            second.Save()
+            FTApplication.CurrentApplication.UpdateAll()
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        b.Remote(Function(service)
+                                     service.SendReceiveEnd()
+                                     Return 0
+                                 End Function)
+                        Return b.ItemsWithSubject("Review").Count > 0
+                    End Function)
         End Using
     End Sub
 End Class
