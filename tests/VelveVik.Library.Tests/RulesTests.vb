@@ -77,4 +77,17 @@ Public Class RulesTests
             fb.RemoveUser("fb@localhost")
         End Try
     End Sub
+    <Fact>
+    Public Sub HousekeepingDeletesOnlyTheTechnicalMailsOfSentItems()
+        Dim sent = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail)
+        For Each subject In {"[Team] " & FTApplication.TechMailSubject, "Lunch"}
+            Dim mail = sent.Items.Add()
+            mail.Subject = subject
+            mail.Save()
+        Next
+        FTApplication.CurrentApplication.DeleteTechMails()
+        Dim subjects = sent.Items.Cast(Of Object)().Select(Function(m) CStr(m.Subject)).ToList()
+        Assert.DoesNotContain(subjects, Function(subject) subject.Contains(FTApplication.TechMailSubject))
+        Assert.Contains("Lunch", subjects)
+    End Sub
 End Class
