@@ -9,7 +9,7 @@ Public Class frmSysTrayIcon
     Public Event OnFinishReceive()
 
     Private WithEvents notifyIcon As New System.Windows.Forms.NotifyIcon
-    Private WithEvents receiveTimer As New System.Windows.Forms.Timer With {.Interval = 5000}
+    Private WithEvents receiveTimer As New System.Timers.Timer With {.Interval = 5000, .AutoReset = False}
     Private _folderName As String = ""
     Private _count As Integer
     Private _max As Integer
@@ -62,7 +62,7 @@ Public Class frmSysTrayIcon
         receiveTimer.Stop()
     End Sub
 
-    Private Sub receiveTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles receiveTimer.Tick
+    Private Sub receiveTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles receiveTimer.Elapsed
         receiveTimer.Stop()
         notifyIcon.Visible = False
         RaiseEvent OnFinishReceive()

@@ -178,20 +178,26 @@ Public Class ProgramTests
             Assert.True(receiving.Wait(60000))
             Assert.NotEmpty(b.ItemsWithSubject("Kick-off"))
 
-            ' Later A adds an appointment, and its update reaches B on B's next send/receive.
-            Dim second As Object = folder.Items.Add()
-            second.Subject = "Review"
-            second.Start = Today.AddDays(2).AddHours(9)
-            second.Save()
-            FTApplication.CurrentApplication.UpdateAll()
-            WaitFor(Function()
-                        Threading.Thread.Sleep(1000)
-                        b.Remote(Function(service)
-                                     service.SendReceiveEnd()
-                                     Return 0
-                                 End Function)
-                        Return b.ItemsWithSubject("Review").Count > 0
-                    End Function)
+            ' Later A adds two appointments, and B's next send/receive brings both. B's send/receive after
+            ' that, while B still shows that receipt, returns and brings A's next change.
+            For Each subject In {"Review", "Retro", "Wrap-up"}
+                Dim later As Object = folder.Items.Add()
+                later.Subject = subject
+                later.Start = Today.AddDays(2).AddHours(9)
+                later.Save()
+                If subject = "Review" Then Continue For
+                FTApplication.CurrentApplication.UpdateAll()
+                WaitFor(Function()
+                            Threading.Thread.Sleep(1000)
+                            Dim sendReceive = Threading.Tasks.Task.Run(Sub() b.Remote(Function(service)
+                                                                                          service.SendReceiveStart()
+                                                                                          service.SendReceiveEnd()
+                                                                                          Return 0
+                                                                                      End Function))
+                            Assert.True(sendReceive.Wait(60000), "send/receive did not return")
+                            Return b.ItemsWithSubject(subject).Count > 0
+                        End Function)
+            Next
         End Using
     End Sub
 End Class
