@@ -1439,32 +1439,30 @@ ErrorHandler:
                                         End If
 
                                         'this is the code to copy the recipient list
+                                        Dim masterRecipients As New DataTable
                                         Using sqlCmdDeleteRec As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                                             sqlCmdDeleteRec.CommandText = "SELECT * FROM Recipients WHERE folderID = @folderID"
                                             sqlCmdDeleteRec.Parameters.Add("@folderID", DbType.String).Value = masterID
-                                            sqlCmdDeleteRec.ExecuteNonQuery()
+                                            masterRecipients.Load(sqlCmdDeleteRec.ExecuteReader())
                                             sqlCmdDeleteRec.CommandText = "DELETE FROM Recipients WHERE folderID = @folderID"
                                             sqlCmdDeleteRec.Parameters.Add("@folderID", DbType.String).Value = copyID
                                             sqlCmdDeleteRec.ExecuteNonQuery()
                                         End Using
 
-                                        While True
+                                        For Each recipient As DataRow In masterRecipients.Rows
                                             Using sqlCmdInsertRec As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                                                 sqlCmdInsertRec.CommandText = "INSERT INTO Recipients (fullname, email, lastupdated, lastreceived, bool, status, folderID, StatusChanged) " + _
                                                         "VALUES (@fullName, @eMail, @unifyTime, @unifyTime, @bool, @status, @folderID, @timeNow)"
-                                                sqlCmdInsertRec.Parameters.Add("@fullName", DbType.String).Value = sqlReader(0).ToString()
-                                                sqlCmdInsertRec.Parameters.Add("@eMail", DbType.String).Value = sqlReader(1).ToString()
+                                                sqlCmdInsertRec.Parameters.Add("@fullName", DbType.String).Value = recipient(0).ToString()
+                                                sqlCmdInsertRec.Parameters.Add("@eMail", DbType.String).Value = recipient(1).ToString()
                                                 sqlCmdInsertRec.Parameters.Add("@unifyTime", DbType.String).Value = DateSerial(1990, 1, 1).ToString("yyyy-MM-dd HH:mm:ss")
-                                                sqlCmdInsertRec.Parameters.Add("@bool", DbType.Int32).Value = Convert.ToInt32(sqlReader(4))
-                                                sqlCmdInsertRec.Parameters.Add("@status", DbType.Int32).Value = Convert.ToInt32(sqlReader(5))
+                                                sqlCmdInsertRec.Parameters.Add("@bool", DbType.Int32).Value = Convert.ToInt32(recipient(4))
+                                                sqlCmdInsertRec.Parameters.Add("@status", DbType.Int32).Value = Convert.ToInt32(recipient(5))
                                                 sqlCmdInsertRec.Parameters.Add("@folderID", DbType.String).Value = copyID
                                                 sqlCmdInsertRec.Parameters.Add("@timeNow", DbType.String).Value = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                                                 sqlCmdInsertRec.ExecuteNonQuery()
                                             End Using
-                                            If Not sqlReader.Read() Then
-                                                Exit While
-                                            End If
-                                        End While
+                                        Next
                                     End Using
                                 End Using
                             End Using

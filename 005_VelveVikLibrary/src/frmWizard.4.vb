@@ -438,6 +438,12 @@ Partial Public Class frmWizard
             FTApplication.Database.SetFlag(m_oFolder.EntryID, m_oFolder.StoreID, FTApplication.FolderFlag.BirthdaysAndAnniversaries, IIf(chkBirthdaysAndAnniversaries.CheckState = System.Windows.Forms.CheckState.Checked, True, False))
             FTApplication.Database.SetFlag(m_oFolder.EntryID, m_oFolder.StoreID, FTApplication.FolderFlag.Holidays, IIf(chkHolidays.CheckState = System.Windows.Forms.CheckState.Checked, True, False))
             FTApplication.Database.SetFlag(m_oFolder.EntryID, m_oFolder.StoreID, FTApplication.FolderFlag.SubFolders, IIf(chkSubFolders.CheckState = System.Windows.Forms.CheckState.Checked, True, False))
+            If chkSubFolders.CheckState = System.Windows.Forms.CheckState.Checked Then
+                ' Watched from now on, as the Management Panel does, so a new subfolder is offered.
+                If FTApplication.SharedFolders Is Nothing Then FTApplication.SharedFolders = New Dictionary(Of String, FTSharedFolder)()
+                If FTApplication.SharedFolders.ContainsKey(m_oFolder.EntryID) Then FTApplication.SharedFolders.Remove(m_oFolder.EntryID)
+                FTApplication.SharedFolders.Add(m_oFolder.EntryID, New FTSharedFolder().AddFolder(m_oFolder.EntryID))
+            End If
             If chkPrivateByDefault.CheckState = System.Windows.Forms.CheckState.Checked Then
                 FTApplication.Database.SetFlag(m_oFolder.EntryID, m_oFolder.StoreID, FTApplication.FolderFlag.PrivateOnTop, True)
                 ' The in-memory sensitive list is kept in step with the PrivateOnTop flag. It is

@@ -22,6 +22,8 @@ namespace Redemption
         public void Logon(object ProfileName = null, object Password = null, object ShowDialog = null, object NewSession = null, object ParentWindowHandle = null, object NoMail = null)
         {
             St = MsgStore.Open(ProfileName as string);
+            // The store's notifications of other processes' work reach the session on its own thread.
+            if (SynchronizationContext.Current != null) St.Context = SynchronizationContext.Current;
         }
 
         public RDOFolder GetDefaultFolder(rdoDefaultFolders FolderType) => St.Default((int)FolderType);
@@ -216,6 +218,9 @@ namespace Redemption
 
     // One profile's store on disk: store.xml (StoreID, default folders), one directory per folder with
     // its folder.xml, one <EntryID>.xml per item. Items and folders are indexed by EntryID in memory.
+    // Every process of the profile works on the same files, as MAPI's clients share one store: what
+    // this process does not know yet is looked up in the files, and a folder that another process
+    // makes is announced through FolderAdd.
     internal sealed class MsgStore
     {
         internal static int Generation;
@@ -229,6 +234,8 @@ namespace Redemption
         readonly Dictionary<string, string> dirs = new Dictionary<string, string>();
         readonly Dictionary<string, Dictionary<string, object>> metas = new Dictionary<string, Dictionary<string, object>>();
         readonly Dictionary<string, string> items = new Dictionary<string, string>();
+        readonly FileSystemWatcher watcher;
+        internal SynchronizationContext Context;
 
         static string Env(string name, string fallback)
         {
@@ -270,6 +277,41 @@ namespace Redemption
                 dirs[id] = dir;
                 metas[id] = meta;
                 foreach (var m in MessageFiles(dir)) items[Path.GetFileNameWithoutExtension(m)] = id;
+            }
+            // A folder.xml is written as folder.xml.part and then renamed.
+            watcher = new FileSystemWatcher(root, "folder.xml*") { IncludeSubdirectories = true };
+            watcher.Created += (o, e) => Appeared(e.FullPath);
+            watcher.Renamed += (o, e) => Appeared(e.FullPath);
+            watcher.EnableRaisingEvents = true;
+        }
+
+        // A folder.xml in a directory this process does not know: another process made the folder.
+        void Appeared(string file)
+        {
+            if (Path.GetFileName(file) != "folder.xml") return;
+            string dir = Path.GetDirectoryName(file), id, parentId;
+            lock (this)
+            {
+                if (dirs.ContainsValue(dir)) return;
+                try { id = IdOfDir(dir); parentId = IdOfDir(Path.GetDirectoryName(dir)); }
+                catch (IOException) { return; }
+            }
+            if (id != null && parentId != null) RaiseFolderAdded(parentId, new RDOFolder(this, id));
+        }
+
+        // The folder kept in a directory of the store, read from its folder.xml when this process
+        // does not know it yet; null for a directory that holds no folder.
+        string IdOfDir(string dir)
+        {
+            lock (this)
+            {
+                string id = dirs.FirstOrDefault(kv => kv.Value == dir).Key;
+                if (id != null || !File.Exists(Path.Combine(dir, "folder.xml"))) return id;
+                var meta = Disk.Read(Path.Combine(dir, "folder.xml"));
+                id = (string)meta["EntryID"];
+                dirs[id] = dir;
+                if (!metas.ContainsKey(id)) metas[id] = meta;
+                return id;
             }
         }
 
@@ -333,7 +375,12 @@ namespace Redemption
 
         internal RDOFolder Folder(string id)
         {
-            lock (this) if (id == null || !dirs.ContainsKey(id)) throw NotFound();
+            lock (this)
+            {
+                if (id != null && !dirs.ContainsKey(id))
+                    foreach (var f in Directory.GetFiles(Root, "folder.xml", SearchOption.AllDirectories)) IdOfDir(Path.GetDirectoryName(f));
+                if (id == null || !dirs.ContainsKey(id)) throw NotFound();
+            }
             return new RDOFolder(this, id);
         }
 
@@ -345,20 +392,17 @@ namespace Redemption
         {
             lock (this)
             {
-                string up = Path.GetDirectoryName(dirs[id]);
-                string pid = id == defaults["root"] ? null : dirs.FirstOrDefault(kv => kv.Value == up).Key;
+                string pid = id == defaults["root"] ? null : IdOfDir(Path.GetDirectoryName(dirs[id]));
                 return pid == null ? null : new RDOFolder(this, pid);
             }
         }
 
+        // As they are on disk, with the folders other processes made.
         internal List<RDOFolder> Children(string id)
         {
             lock (this)
-            {
-                string dir = dirs[id];
-                return dirs.Where(kv => kv.Key != defaults["root"] && Path.GetDirectoryName(kv.Value) == dir)
-                    .OrderBy(kv => (DateTime)metas[kv.Key]["CreationTime"]).Select(kv => new RDOFolder(this, kv.Key)).ToList();
-            }
+                return Directory.GetDirectories(dirs[id]).Select(IdOfDir).Where(c => c != null)
+                    .OrderBy(c => (DateTime)metas[c]["CreationTime"]).Select(c => new RDOFolder(this, c)).ToList();
         }
 
         internal RDOFolder AddFolder(string parentId, string name, int itemType)
@@ -410,12 +454,12 @@ namespace Redemption
             Interlocked.Increment(ref Generation);
         }
 
-        static void RaiseFolderAdded(string parentId, RDOFolder f)
+        void RaiseFolderAdded(string parentId, RDOFolder f)
         {
             var h = FolderAdded;
             if (h == null) return;
             // Store notifications arrive through the message loop, as MAPI's do.
-            var ctx = SynchronizationContext.Current;
+            var ctx = SynchronizationContext.Current ?? Context;
             if (ctx != null) ctx.Post(_ => h(parentId, f), null); else h(parentId, f);
         }
 
@@ -425,8 +469,16 @@ namespace Redemption
 
         internal RDOMail Message(string id)
         {
-            string fid;
-            lock (this) if (id == null || !items.TryGetValue(id, out fid) || !File.Exists(FileOf(fid, id))) throw NotFound();
+            string fid = null;
+            lock (this)
+                if (id == null || !items.TryGetValue(id, out fid) || !File.Exists(FileOf(fid, id)))
+                {
+                    // Made or moved by another process.
+                    string file = id == null || id.IndexOfAny(Path.GetInvalidFileNameChars().Concat("*?").ToArray()) >= 0 ? null
+                        : Directory.GetFiles(Root, id + ".xml", SearchOption.AllDirectories).FirstOrDefault();
+                    if (file == null || (fid = IdOfDir(Path.GetDirectoryName(file))) == null) throw NotFound();
+                    items[id] = fid;
+                }
             return RDOMail.Load(this, fid, id);
         }
 
@@ -464,8 +516,9 @@ namespace Redemption
             foreach (var f in Directory.GetFiles(dir, "*.xml"))
             {
                 string id = Path.GetFileNameWithoutExtension(f);
-                File.Copy(f, FileOf(inbox, id), true);
-                File.Delete(f);
+                // Another process of the profile may be collecting the same mail.
+                try { File.Copy(f, FileOf(inbox, id), true); File.Delete(f); }
+                catch (IOException) { continue; }
                 Saved(id, inbox);
                 Interlocked.Increment(ref Generation);
             }

@@ -134,48 +134,67 @@ Public Class ProgramTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' A, this test's own program, shares the folder with the colleague through the wizard: the address
+    ''' book lists the colleagues of the post office, and the test picks the one whose name starts so.
+    ''' Settings can be made on the wizard's second page before it saves them.
+    ''' </summary>
+    Private Shared Sub ShareThroughWizard(ByVal folder As Redemption.RDOFolder, ByVal colleagueName As String, Optional ByVal settings As Action(Of frmWizard) = Nothing)
+        Dim wizard As New frmWizard
+        wizard.Init(folder.EntryID, folder.StoreID)
+        Dim pick As New Timer With {.Interval = 200}
+        AddHandler pick.Tick, Sub()
+                                  For Each book As Form In Application.OpenForms
+                                      Dim list = book.Controls.OfType(Of ListBox).FirstOrDefault()
+                                      If list Is Nothing Then Continue For
+                                      pick.Stop()
+                                      list.SelectedIndex = list.FindString(colleagueName & " <")
+                                      book.AcceptButton.PerformClick()
+                                      Exit For
+                                  Next
+                              End Sub
+        pick.Start()
+        wizard.cmdAdd.PerformClick()
+        wizard.cmdNext.PerformClick()
+        If settings IsNot Nothing Then settings(wizard)
+        wizard.cmdNext.PerformClick()
+        WaitFor(Function() wizard.cmdFinish.Enabled)
+        wizard.cmdFinish.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The colleague's send/receive, which must return; each invitation it shows meanwhile is accepted
+    ''' "As a sub-folder", the first place in the list.
+    ''' </summary>
+    Private Shared Sub SendReceive(ByVal b As Colleague)
+        Dim receiving = Threading.Tasks.Task.Run(Sub() b.Remote(Function(service)
+                                                                     service.SendReceiveStart()
+                                                                     service.SendReceiveEnd()
+                                                                     Return 0
+                                                                 End Function))
+        Dim until As Date = Now.AddSeconds(60)
+        Do Until receiving.Wait(500)
+            Assert.True(Now < until, "send/receive did not return")
+            Dim invitation As String = Xdotool("search --onlyvisible --name ""Shared Folder Invitation""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).LastOrDefault()
+            If invitation Is Nothing Then Continue Do
+            Xdotool("windowraise " & invitation)
+            Xdotool("mousemove --window " & invitation & " 150 118 click 1")
+            Xdotool("key Down Return")
+            Xdotool("mousemove --window " & invitation & " 404 361 click 1")
+        Loop
+    End Sub
+
     <Fact>
     Public Sub FolderSharedByAReachesBAndAnItemAddedLaterFollows()
         Using b As New Colleague(Fixture.Root, "colleague@localhost")
-            ' A, this test's own program, shares a calendar with one appointment through the wizard.
+            ' A shares a calendar with one appointment, and B's send/receive brings it.
             Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Team", Redemption.rdoDefaultFolders.olFolderCalendar)
             Dim first As Object = folder.Items.Add()
             first.Subject = "Kick-off"
             first.Start = Today.AddDays(1).AddHours(9)
             first.Save()
-            Dim wizard As New frmWizard
-            wizard.Init(folder.EntryID, folder.StoreID)
-            ' The address book lists the colleagues of the post office: pick B.
-            Dim pick As New Timer With {.Interval = 200}
-            AddHandler pick.Tick, Sub()
-                                      For Each book As Form In Application.OpenForms
-                                          Dim list = book.Controls.OfType(Of ListBox).FirstOrDefault()
-                                          If list Is Nothing Then Continue For
-                                          pick.Stop()
-                                          list.SelectedIndex = list.FindString("colleague <")
-                                          book.AcceptButton.PerformClick()
-                                          Exit For
-                                      Next
-                                  End Sub
-            pick.Start()
-            wizard.cmdAdd.PerformClick()
-            wizard.cmdNext.PerformClick()
-            wizard.cmdNext.PerformClick()
-            WaitFor(Function() wizard.cmdFinish.Enabled)
-            wizard.cmdFinish.PerformClick()
-
-            ' B receives the invitation on its send/receive and says where the folder goes.
-            Dim receiving = Threading.Tasks.Task.Run(Sub() b.Remote(Function(service)
-                                                                         service.SendReceiveEnd()
-                                                                         Return 0
-                                                                     End Function))
-            Dim invitation As String = Xdotool("search --sync --name ""Shared Folder Invitation""")
-            Xdotool("windowraise " & invitation)
-            ' "As a sub-folder", the first place in the list, then Accept.
-            Xdotool("mousemove --window " & invitation & " 150 118 click 1")
-            Xdotool("key Down Return")
-            Xdotool("mousemove --window " & invitation & " 404 361 click 1")
-            Assert.True(receiving.Wait(60000))
+            ShareThroughWizard(folder, "colleague")
+            SendReceive(b)
             Assert.NotEmpty(b.ItemsWithSubject("Kick-off"))
 
             ' Later A adds two appointments, and B's next send/receive brings both. B's send/receive after
@@ -189,15 +208,45 @@ Public Class ProgramTests
                 FTApplication.CurrentApplication.UpdateAll()
                 WaitFor(Function()
                             Threading.Thread.Sleep(1000)
-                            Dim sendReceive = Threading.Tasks.Task.Run(Sub() b.Remote(Function(service)
-                                                                                          service.SendReceiveStart()
-                                                                                          service.SendReceiveEnd()
-                                                                                          Return 0
-                                                                                      End Function))
-                            Assert.True(sendReceive.Wait(60000), "send/receive did not return")
+                            SendReceive(b)
                             Return b.ItemsWithSubject(subject).Count > 0
                         End Function)
             Next
+        End Using
+    End Sub
+
+    ''' <summary>Outlook's own session, in a domain of its own as in a process of its own.</summary>
+    Private Shared Sub MakeSubfolderInOutlook()
+        Dim outlook As New Redemption.RDOSession
+        outlook.Logon()
+        outlook.GetFolderFromID(CStr(AppDomain.CurrentDomain.GetData("parent"))).Folders.Add("Milestones")
+    End Sub
+
+    <Fact>
+    Public Sub SubfolderMadeInOutlookUnderAnAutoSharedFolderReachesTheColleague()
+        Using b As New Colleague(Fixture.Root, "auto@localhost")
+            Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Projects", Redemption.rdoDefaultFolders.olFolderCalendar)
+            ShareThroughWizard(folder, "auto", Sub(wizard) wizard.chkSubFolders.Checked = True)
+            Dim outlook = AppDomain.CreateDomain("Outlook", Nothing, AppDomain.CurrentDomain.SetupInformation)
+            outlook.SetData("parent", folder.EntryID)
+            outlook.DoCallBack(AddressOf MakeSubfolderInOutlook)
+            AppDomain.Unload(outlook)
+            ' A asks whether to share the new subfolder too: yes.
+            Dim question As String = Xdotool("search --sync --onlyvisible --name ""share sub-folder""")
+            Xdotool("windowraise " & question)
+            Xdotool("key --window " & question & " Return")
+            Dim subfolder As Redemption.RDOFolder = folder.Folders.Item("Milestones")
+            WaitFor(Function() FTApplication.Database.GetUpdateable(subfolder.EntryID))
+            Dim item As Object = subfolder.Items.Add()
+            item.Subject = "Go-live"
+            item.Start = Today.AddDays(3).AddHours(9)
+            item.Save()
+            FTApplication.CurrentApplication.UpdateAll()
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        SendReceive(b)
+                        Return b.ItemsWithSubject("Go-live").Count > 0
+                    End Function)
         End Using
     End Sub
 End Class
