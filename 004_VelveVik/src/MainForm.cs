@@ -34,6 +34,9 @@ namespace VelveVik
 		// Under Mono a two-way callback reaches the add-in only while one of its calls is in
 		// progress; callbacks made at another time wait for its next call.
 		int callsInProgress;
+		// Panels whose calls wait for their forms, and whether the window is closing.
+		int panelsOpen;
+		volatile bool closing;
 		readonly Queue<Action> waitingCallbacks = new Queue<Action>();
 
 		static string Setting(string variable, string name, string defaultValue)
@@ -68,6 +71,16 @@ namespace VelveVik
 
 		protected override void OnFormClosed(FormClosedEventArgs e)
 		{
+			// Closing the window ends the program: the library's forms close first, so that the
+			// add-in's calls that wait for them return before the service closes.
+			closing = true;
+			foreach (Form form in Application.OpenForms.Cast<Form>().Where(form => form != this).ToList())
+				form.Close();
+			for (int i = 0; panelsOpen > 0 && i < 100; i++)
+			{
+				Application.DoEvents();
+				Thread.Sleep(50);
+			}
 			if (host != null)
 			{
 				try { host.Close(TimeSpan.FromSeconds(2)); }
@@ -131,25 +144,28 @@ namespace VelveVik
 		}
 
 		/// <summary>
-		/// Opens a panel and keeps the add-in's call open until the forms it opened are closed, so
-		/// the panel can ask the add-in for a folder or categories.
+		/// Opens a panel and keeps the add-in's call open while a form opened since the call began
+		/// (the panel, or a form it opened later), hidden or shown, is still open, so the panel and
+		/// its dialogs can ask the add-in for a folder or categories.
 		/// </summary>
 		void Panel(Action open)
 		{
 			Interlocked.Increment(ref callsInProgress);
+			Interlocked.Increment(ref panelsOpen);
 			try
 			{
-				List<Form> opened = Call(() =>
+				List<Form> before = Call(() =>
 				{
-					List<Form> before = Application.OpenForms.Cast<Form>().ToList();
+					List<Form> openBefore = Application.OpenForms.Cast<Form>().ToList();
 					open();
-					return Application.OpenForms.Cast<Form>().Except(before).ToList();
+					return openBefore;
 				});
-				while (opened.Exists(form => !form.IsDisposed && form.Visible))
+				while (!closing && Call(() => Application.OpenForms.Cast<Form>().Except(before).Any()))
 					Thread.Sleep(200);
 			}
 			finally
 			{
+				Interlocked.Decrement(ref panelsOpen);
 				Interlocked.Decrement(ref callsInProgress);
 			}
 		}

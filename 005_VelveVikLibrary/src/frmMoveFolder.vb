@@ -133,6 +133,8 @@ L0:
 
         ' Points the management panel at the new folder before this dialog closes.
         _managementPanelDialog.Init(newFolder.EntryID, newFolder.StoreID, False)
+        ' Mono does not close a disabled form.
+        Me.Enabled = True
         Me.Close()
 
         Exit Sub

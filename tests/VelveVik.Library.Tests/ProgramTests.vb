@@ -91,6 +91,16 @@ Public Class ProgramTests
             Return result
         End Function
 
+        ''' <summary>A count read from the colleague's database.</summary>
+        Public Function Count(ByVal sql As String) As Long
+            Using db As New SQLiteConnection("Data Source=" & Path.Combine(Home, ".config", "braveBex", "ShareO", Environment.UserName & "OutlookDB.db3") & ";Enlist=False")
+                db.Open()
+                Using command As New SQLiteCommand(sql, db)
+                    Return CLng(command.ExecuteScalar())
+                End Using
+            End Using
+        End Function
+
         ''' <summary>The items of the colleague's store with this subject, read from its files.</summary>
         Public Function ItemsWithSubject(ByVal subject As String) As List(Of String)
             Return Directory.GetFiles(Path.Combine(Home, ".redemption"), "*.xml", SearchOption.AllDirectories).Where(Function(f) File.ReadAllText(f).Contains(">" & subject & "<")).ToList()
@@ -134,6 +144,18 @@ Public Class ProgramTests
         End Using
     End Function
 
+    ''' <summary>Acts on the first open form that matches, once it shows; a modal one holds up the caller till then.</summary>
+    Private Shared Sub WhenShown(ByVal matches As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+        Dim poll As New Timer With {.Interval = 200}
+        AddHandler poll.Tick, Sub()
+                                  Dim shown As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(matches)
+                                  If shown Is Nothing Then Return
+                                  poll.Stop()
+                                  act(shown)
+                              End Sub
+        poll.Start()
+    End Sub
+
     ''' <summary>
     ''' A, this test's own program, shares the folder with the colleague through the wizard: the address
     ''' book lists the colleagues of the post office, and the test picks the one whose name starts so.
@@ -142,18 +164,12 @@ Public Class ProgramTests
     Private Shared Sub ShareThroughWizard(ByVal folder As Redemption.RDOFolder, ByVal colleagueName As String, Optional ByVal settings As Action(Of frmWizard) = Nothing)
         Dim wizard As New frmWizard
         wizard.Init(folder.EntryID, folder.StoreID)
-        Dim pick As New Timer With {.Interval = 200}
-        AddHandler pick.Tick, Sub()
-                                  For Each book As Form In Application.OpenForms
-                                      Dim list = book.Controls.OfType(Of ListBox).FirstOrDefault()
-                                      If list Is Nothing Then Continue For
-                                      pick.Stop()
-                                      list.SelectedIndex = list.FindString(colleagueName & " <")
-                                      book.AcceptButton.PerformClick()
-                                      Exit For
-                                  Next
-                              End Sub
-        pick.Start()
+        WhenShown(Function(form) form.Controls.OfType(Of ListBox).Any(),
+                  Sub(book)
+                      Dim list = book.Controls.OfType(Of ListBox).First()
+                      list.SelectedIndex = list.FindString(colleagueName & " <")
+                      book.AcceptButton.PerformClick()
+                  End Sub)
         wizard.cmdAdd.PerformClick()
         wizard.cmdNext.PerformClick()
         If settings IsNot Nothing Then settings(wizard)
@@ -246,6 +262,77 @@ Public Class ProgramTests
                         Threading.Thread.Sleep(1000)
                         SendReceive(b)
                         Return b.ItemsWithSubject("Go-live").Count > 0
+                    End Function)
+        End Using
+    End Sub
+
+    ''' <summary>Opens the panel's "Advanced Actions" menu and clicks one of its items.</summary>
+    Private Shared Sub ChooseAdvancedAction(ByVal panel As frmManagement, ByVal item As String)
+        panel.cmdMove.PerformClick()
+        panel.MPContextMenuStrip.Close()
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(panel.MPContextMenuStrip, {New ToolStripItemClickedEventArgs(panel.MPContextMenuStrip.Items(item))})
+    End Sub
+
+    <Fact>
+    Public Sub ShareMovedToAnotherFolderKeepsReachingTheColleague()
+        Using b As New Colleague(Fixture.Root, "mover@localhost")
+            Dim calendar As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
+            Dim folder As Redemption.RDOFolder = calendar.Folders.Add("Old plans", Redemption.rdoDefaultFolders.olFolderCalendar)
+            ShareThroughWizard(folder, "mover")
+            SendReceive(b)
+            ' "Advanced Actions", "Re-configure to Other Folder" in the management panel asks the add-in for the new folder
+            ' and moves the share there with its items.
+            Dim target As Redemption.RDOFolder = calendar.Folders.Add("New plans", Redemption.rdoDefaultFolders.olFolderCalendar)
+            Dim picker As FTApplication.OnGetPickedFolderDelegate = Sub(ByRef picked As Object) picked = target
+            AddHandler FTApplication.CurrentApplication.OnGetPickedFolder, picker
+            Dim panel As New frmManagement
+            panel.Init(folder.EntryID, folder.StoreID)
+            ChooseAdvancedAction(panel, "ReconfigurateToOtherFolderToolStripMenuItem")
+            Dim move As frmMoveFolder = Application.OpenForms.OfType(Of frmMoveFolder)().Single()
+            move.cmdBrowse.PerformClick()
+            RemoveHandler FTApplication.CurrentApplication.OnGetPickedFolder, picker
+            move.optMove.Checked = True
+            WhenShown(Function(form) form.Text.EndsWith("Move Complete"), Sub(done) done.Close())
+            move.cmdMove.PerformClick()
+            ' The move window closes, so the add-in's call for the panel can end with the panel.
+            Assert.True(move.IsDisposed)
+            panel.cmdSave.PerformClick()
+
+            Dim item As Object = target.Items.Add()
+            item.Subject = "Moved on"
+            item.Start = Today.AddDays(4).AddHours(9)
+            item.Save()
+            FTApplication.CurrentApplication.UpdateAll()
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        SendReceive(b)
+                        Return b.ItemsWithSubject("Moved on").Count > 0
+                    End Function)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveAllEndsTheShareOnBothSides()
+        Using b As New Colleague(Fixture.Root, "leaver@localhost")
+            Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Retired", Redemption.rdoDefaultFolders.olFolderCalendar)
+            ShareThroughWizard(folder, "leaver")
+            SendReceive(b)
+            Assert.Equal(1L, b.Count("SELECT COUNT(*) FROM GeneralINFO"))
+            ' "Advanced Actions", "Disable Folder Sharing" in the management panel: "Cancel this folder
+            ' sharing process".
+            Dim panel As New frmManagement
+            panel.Init(folder.EntryID, folder.StoreID)
+            WhenShown(Function(form) TypeOf form Is frmDisableFolderSharing,
+                      Sub(dialog)
+                          CType(dialog, frmDisableFolderSharing).optUnshare.Checked = True
+                          CType(dialog, frmDisableFolderSharing).cmdOK.PerformClick()
+                      End Sub)
+            ChooseAdvancedAction(panel, "DisableFolderSharingToolStripMenuItem")
+            panel.cmdSave.PerformClick()
+            Assert.False(FTApplication.Database.IsSharedFolder(folder.EntryID))
+            WaitFor(Function()
+                        SendReceive(b)
+                        Return b.Count("SELECT COUNT(*) FROM GeneralINFO") + b.Count("SELECT COUNT(*) FROM Recipients") = 0
                     End Function)
         End Using
     End Sub
