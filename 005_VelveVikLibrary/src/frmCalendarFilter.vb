@@ -25,7 +25,7 @@ Public Class frmCalendarFilter
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         On Error GoTo ErrHandler
         bResend = False
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Exit Sub
 ErrHandler:
         ' After an error the form stays visible and bResend stays False.
@@ -79,7 +79,7 @@ ErrHandler:
         bResend = True
         ' The form is hidden, not closed, so the caller can still read the public fields
         ' afterwards.
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Exit Sub
 ErrHandler:
         FTErrorLogger.Log(Err, Err.Description, "frmCalendarFilter_cmdResend_Click()", " Line = " & Erl)

@@ -132,7 +132,7 @@ PROC_ERR:
 
         On Error GoTo PROC_ERR
         bResend = False
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Exit Sub
 
 PROC_ERR:
@@ -202,11 +202,11 @@ PROC_ERR:
         ' This is set even when categories are off, so read it only when bFilterByCategories is
         ' True.
         bInclude = IncludeRadioButton.Checked
-        ' bResend is the dialog's result. Hide ends the modal loop but keeps the form, so the
-        ' caller can still read the public fields.
+        ' bResend is the dialog's result. The DialogResult ends the modal loop but keeps the form,
+        ' so the caller can still read the public fields.
         bResend = True
 
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Exit Sub
 
 PROC_ERR:

@@ -25,18 +25,18 @@ Public Class frmDuplicates
             ' The new item is deleted only after its file has replaced the old attachment.
             Delete_Item(NewItem)
             NewItemExist = 1
-            Me.Hide()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         ElseIf optDuplicate.Checked Then
             ' The localized prefix gives the copy a subject that differs from the existing one.
             NewItem.Subject = FTApplication.GetLocalizedText(Me.Name, "NewItem.Subject") & " " & NewItem.Subject
             NewItem.Save()
             NewItem.UnRead = True
             NewItemExist = 2
-            Me.Hide()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         ElseIf optCancel.Checked Then
             Delete_Item(NewItem)
             NewItemExist = 3
-            Me.Hide()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
         Exit Sub
 L0:

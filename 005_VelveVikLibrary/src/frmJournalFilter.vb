@@ -1,6 +1,6 @@
 ''' <summary>
-''' Dialog that returns a start date in dtChangedFrom and whether to resend in bResend. It hides
-''' instead of closing, so the caller can still read those fields afterwards.
+''' Dialog that returns a start date in dtChangedFrom and whether to resend in bResend. It ends with a
+''' DialogResult instead of closing, so the caller can still read those fields afterwards.
 ''' </summary>
 Public Class frmJournalFilter
     Inherits System.Windows.Forms.Form
@@ -80,7 +80,7 @@ End Sub
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         On Error GoTo ERRORCALL
 10:     bResend = False
-20:     Me.Hide()
+20:     Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 30:     Exit Sub
 ERRORCALL:
 40:     FTErrorLogger.Log(Err, Err.Description, "frmJournalFilter_cmdCancel_Click()", " Line = " & Erl())
@@ -130,7 +130,7 @@ End Sub
         End Select
 
 340:    bResend = True
-350:    Me.Hide()
+350:    Me.DialogResult = System.Windows.Forms.DialogResult.OK
 360:    Exit Sub
 ERRORCALL:
 370:    FTErrorLogger.Log(Err, Err.Description, "frmJournalFilter_cmdResend_Click()", " Line = " & Erl())

@@ -194,7 +194,7 @@ err_Renamed:
         bResend = False
         ' The form is hidden, not closed, so the caller can still read bResend and the filter
         ' fields afterwards. False here means nothing is sent.
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 
         Exit Sub
 err_Renamed:
@@ -261,7 +261,7 @@ err_Renamed:
 
         bResend = True
         ' bResend True tells the caller to send using the fields set above.
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
         Exit Sub
 err_Renamed:

@@ -9,9 +9,9 @@ Public Class frmManAutoSharing
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         On Error GoTo ErrHandler
 
-        ' Hide rather than Close keeps the instance alive so the caller can still read OK and
+        ' A DialogResult rather than Close keeps the instance alive so the caller can still read OK and
         ' AfterSndRcv. m_bOk stays False here, which marks the dialog as cancelled.
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 
         Exit Sub
 ErrHandler:
@@ -37,7 +37,7 @@ ErrHandler:
         ' default, so confirming without a change gives False.
         m_bAfterSndRcv = _optManAuto_0.Checked
 
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
         Exit Sub
 ErrHandler:

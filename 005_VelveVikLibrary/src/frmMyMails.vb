@@ -17,7 +17,7 @@ Public Class frmMyMails
                              ByVal eventArgs As System.EventArgs) Handles Accept.Click
         Try
             ' Both name and e-mail must be non-empty. With nothing selected, SelectedItems(0)
-            ' throws, the error is logged, Hide is skipped and the dialog stays open.
+            ' throws, the error is logged, no DialogResult is set and the dialog stays open.
             If Not Len(lvAccounts.SelectedItems(0).SubItems(1).Text) = 0 And Not Len(lvAccounts.SelectedItems(0).SubItems(2).Text) = 0 Then
                 ' The arguments go in the order e-mail, name, account, which is not the column
                 ' order.
@@ -28,9 +28,9 @@ Public Class frmMyMails
             Else
                 MsgBox(FTApplication.GetLocalizedText(Me.Name, "msgbox3"))
             End If
-            ' Hide ends ShowDialog in Init but keeps the form so the chosen fields can still be
+            ' The DialogResult ends ShowDialog in Init but keeps the form so the chosen fields can still be
             ' read. After the message box the dialog also closes, leaving the fields unset.
-            Me.Hide()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         End Try
@@ -41,7 +41,7 @@ Public Class frmMyMails
         Try
             ' Init reads this flag after ShowDialog returns.
             m_bCancel = True
-            Me.Hide()
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Catch
         End Try
     End Sub

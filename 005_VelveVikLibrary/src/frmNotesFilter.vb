@@ -68,7 +68,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         bResend = False
         ' The form is hidden rather than closed, so the caller can still read bResend.
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Exit Sub
 ErrorHandler:
         FTErrorLogger.Log(Err, Err.Description, "frmNotesFilter_cmdCancel_Click()", " Line = " & Erl)
@@ -118,7 +118,7 @@ ErrorHandler:
         End Select
 
         bResend = True
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Exit Sub
 ErrorHandler:
         FTErrorLogger.Log(Err, Err.Description, "frmNotesFilter_cmdResend_Click()", " Line = " & Erl)

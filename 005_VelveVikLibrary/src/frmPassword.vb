@@ -32,9 +32,9 @@ ErrorHandler:
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		On Error Resume Next
 		
-		'Hide
+		'End the dialog
 		m_bCancel = True
-		Me.Hide()
+		Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 	End Sub
 	
 	Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
@@ -51,7 +51,7 @@ ErrorHandler:
 		On Error Resume Next
 		
 		' m_bCancel is left unset, so Init goes on to check the entries.
-		Me.Hide()
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 	End Sub
 	
 	Private Sub frmPassword_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -123,7 +123,7 @@ ErrorHandler:
 			End If
         End If
 
-		' ShowDialog blocks until OK or Cancel hides the form. The form stays alive, so both text
+		' ShowDialog blocks until OK or Cancel sets the DialogResult. The form stays alive, so both text
 		' boxes can still be read below.
 		Me.ShowDialog()
 		

@@ -19,6 +19,6 @@ Public Class frmSensitivityWarning
 
     Private Sub cmdShare_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdShare.Click
         _share = True
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 End Class

@@ -37,7 +37,7 @@ Partial Public Class frmTasksFilter
     On Error GoTo err_l
     
     bResend = False
-    Hide()
+    DialogResult = System.Windows.Forms.DialogResult.Cancel
 
     Exit Sub
 err_l:
@@ -57,8 +57,8 @@ err_l:
     bDeferred = (chkDeferred.CheckState = 1)
 
     bResend = True
-    ' Hide keeps the form and its fields alive for the caller to read.
-    Hide()
+    ' The DialogResult keeps the form and its fields alive for the caller to read.
+    DialogResult = System.Windows.Forms.DialogResult.OK
 
     Exit Sub
 err_l:

@@ -336,4 +336,36 @@ Public Class ProgramTests
                     End Function)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CategoryFilterSharesOnlyTheContactsInThatCategory()
+        Using b As New Colleague(Fixture.Root, "filter@localhost")
+            Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderContacts).Folders.Add("Clients", Redemption.rdoDefaultFolders.olFolderContacts)
+            For Each category In {"Blue", "Red"}
+                Dim contact As Object = folder.Items.Add()
+                contact.Subject = category & " client"
+                contact.Categories = category
+                contact.Save()
+            Next
+            ' The wizard's Filters... opens the contacts filter; its Add... lists Outlook's categories
+            ' through the add-in, which picks Blue.
+            Dim categories As FTApplication.OnGetCategoriesDelegate = Sub(itemType As String, ByRef picked As String) picked = "Blue"
+            AddHandler FTApplication.CurrentApplication.OnGetCategories, categories
+            ShareThroughWizard(folder, "filter", Sub(wizard)
+                                                     WhenShown(Function(form) TypeOf form Is frmContactsFilter,
+                                                               Sub(form)
+                                                                   Dim filter = CType(form, frmContactsFilter)
+                                                                   filter.chkFilter.CheckState = CheckState.Checked
+                                                                   filter.cmdAdd.PerformClick()
+                                                                   filter.IncludeRadioButton.Checked = True
+                                                                   filter.cmdResend.PerformClick()
+                                                               End Sub)
+                                                     wizard.cmdFilters.PerformClick()
+                                                 End Sub)
+            RemoveHandler FTApplication.CurrentApplication.OnGetCategories, categories
+            SendReceive(b)
+            Assert.NotEmpty(b.ItemsWithSubject("Blue client"))
+            Assert.Empty(b.ItemsWithSubject("Red client"))
+        End Using
+    End Sub
 End Class
