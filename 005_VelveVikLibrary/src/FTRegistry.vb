@@ -38,6 +38,8 @@ Public Class FTRegistry
     ''' becomes False for a Boolean return.
     ''' </summary>
     Public Function KeyExists(ByVal key As String) As Boolean
+        ' Mono keeps "key\" and "key" as two keys; Windows reads them as one.
+        key = key.TrimEnd("\"c)
         Try
             If selectedRegistryLocation = RegistryLocation.CurrentUser Then
                 If Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key) Is Nothing Then
@@ -86,6 +88,7 @@ Public Class FTRegistry
     ''' product key into existence too.
     ''' </summary>
     Public Sub CreateKey(ByVal key As String)
+        key = key.TrimEnd("\"c)
         Try
 
             If selectedRegistryLocation = RegistryLocation.CurrentUser Then
@@ -104,6 +107,7 @@ Public Class FTRegistry
     ''' text "15".
     ''' </summary>
     Public Sub SetValue(ByVal key As String, ByVal valueName As String, ByVal valueObject As Object, Optional ByVal valueKind As Microsoft.Win32.RegistryValueKind = Microsoft.Win32.RegistryValueKind.String)
+        key = key.TrimEnd("\"c)
         Try
             Dim regKey As Microsoft.Win32.RegistryKey = Nothing
             If valueObject Is Nothing Then Exit Sub
@@ -127,6 +131,7 @@ Public Class FTRegistry
     End Sub
 
     Public Sub DeleteValue(ByVal key As String, ByVal valueName As String)
+        key = key.TrimEnd("\"c)
         Try
             Dim regKey As Microsoft.Win32.RegistryKey
             If selectedRegistryLocation = RegistryLocation.CurrentUser Then
@@ -152,6 +157,7 @@ Public Class FTRegistry
     ''' come back through ToString, so a DWord of 5 reads as "5".
     ''' </summary>
     Public Function GetValue(ByVal key As String, ByVal valueName As String, Optional ByVal defaultValue As String = "") As String
+        key = key.TrimEnd("\"c)
         Try
             Dim regKey As Microsoft.Win32.RegistryKey = Nothing
             Select Case selectedRegistryLocation

@@ -90,4 +90,15 @@ Public Class RulesTests
         Assert.DoesNotContain(subjects, Function(subject) subject.Contains(FTApplication.TechMailSubject))
         Assert.Contains("Lunch", subjects)
     End Sub
+
+    <Fact>
+    Public Sub RegistryKeysWithAndWithoutATrailingBackslashAreOne()
+        ' The start's RegInit writes the defaults under "<product>\"; the program reads them under "<product>".
+        Assert.Equal("5000", FTApplication.Registry.GetValue(FTApplication.RegistryPath, "SendFileSize"))
+        FTApplication.Registry.SetValue(FTApplication.RegistryPath & "\default\", "Tested", "yes")
+        Assert.Equal("yes", FTApplication.Registry.GetValue(FTApplication.RegistryPathDefault, "Tested"))
+        Assert.Equal("yes", Microsoft.Win32.Registry.CurrentUser.OpenSubKey(FTApplication.RegistryPathDefault).GetValue("Tested"))
+        FTApplication.Registry.DeleteValue(FTApplication.RegistryPathDefault & "\", "Tested")
+        Assert.Equal("", FTApplication.Registry.GetValue(FTApplication.RegistryPathDefault, "Tested"))
+    End Sub
 End Class
