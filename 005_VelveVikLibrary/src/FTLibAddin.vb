@@ -361,7 +361,7 @@ Err_BlankAppointment:
         Try
             If (_rejectedUpdatesList IsNot Nothing) Then
                 For Each item As FTFolder In _rejectedUpdatesList.Values
-                    If (item.EntryID = EntryID And item.eMail = sName) Or (item.eMail = sEmail) Then
+                    If item.EntryID = EntryID And (item.eMail = sName Or item.eMail = sEmail) Then
                         IsRejectedFolder = True
                         Return IsRejectedFolder
                     End If

@@ -181,13 +181,13 @@ Public Class FTReceiveMail
         Using command As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
 
             command.CommandText = "UPDATE Recipients SET bool = 0 WHERE email = @eMail AND folderID = @folderID"
-            command.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(tAdr.ToUpper(), True)
+            command.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(tAdr, True)
             command.Parameters.Add("@folderID", DbType.String).Value = folderID
             command.ExecuteNonQuery()
 
             If bDeleteUser = True Then
                 command.CommandText = "DELETE FROM Recipients WHERE email = @eMail AND folderID = @folderID"
-                command.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(tAdr.ToUpper(), True)
+                command.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(tAdr, True)
                 command.Parameters.Add("@folderID", DbType.String).Value = folderID
                 command.ExecuteNonQuery()
             End If

@@ -553,7 +553,7 @@ Partial Public Class frmManagement
         Try
             If lvRecipients.SelectedItems.Count = 0 Then Exit Sub
 
-            Dim reply As Short = MsgBox(FTApplication.GetLocalizedText(Me.Name, "msgbox2a") & " " & lvRecipients.SelectedItems(0).SubItems(0).Text & FTApplication.GetLocalizedText(Me.Name, "msgbox2b"), MsgBoxStyle.OkCancel)
+            Dim reply As Short = MsgBox(FTApplication.GetLocalizedText(Me.Name, "msgbox2a") & " " & lvRecipients.SelectedItems(0).SubItems(1).Text & FTApplication.GetLocalizedText(Me.Name, "msgbox2b"), MsgBoxStyle.OkCancel)
 
             If reply = MsgBoxResult.Ok Then
                 ' The removal is recorded by sub-item 2 before the item is removed from the list,

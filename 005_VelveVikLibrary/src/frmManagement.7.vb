@@ -209,6 +209,9 @@ L0:
 
         ' The remove button is enabled only when rows exist, and the first row is selected so it
         ' has a target.
+        ' Under Mono the rows that ItemCheck selected while the list was filled stay selected
+        ' beside the row the user clicks; only the first row is kept.
+        For Each item As ListViewItem In lv.Items : item.Selected = False : Next
         remButton.Enabled = (lv.Items.Count > 0)
         If remButton.Enabled Then lv.Items(0).Selected = True
     End Sub

@@ -101,4 +101,35 @@ Public Class RulesTests
         FTApplication.Registry.DeleteValue(FTApplication.RegistryPathDefault & "\", "Tested")
         Assert.Equal("", FTApplication.Registry.GetValue(FTApplication.RegistryPathDefault, "Tested"))
     End Sub
+
+    <Fact>
+    Public Sub RemovalNoticeSetsTheSubscriberInactiveOrDeletesHim()
+        Dim db = FTApplication.Database
+        Dim folder = F.NewFolder()
+        db.FolderID_AddCor(folder.EntryID, folder.StoreID, "their folder", "{removal}")
+        For Each colleague In {"ben", "carl", "dan"}
+            For i = 1 To 2
+                db.InsertRecipient(folder.EntryID, folder.StoreID, New CRecipient With {.Name = colleague, .eMail = colleague & "@removal.example", .isPresent = True})
+            Next
+        Next
+        Dim recipients = Function() db.GetRecipientString(folder.EntryID, False)
+        ' The notices ben and carl send when they leave, as they reach the send/receive: carl's is marked :Delete:.
+        For Each notice In {":StartOfRemoved:ben@removal.example; :EndOfRemoved::{ben-pc}:", ":StartOfRemoved:carl@removal.example; :EndOfRemoved::Delete::{carl-pc}:"}
+            Dim mail = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderInbox).Items.Add()
+            mail.Subject = FTApplication.TechMailSubject
+            mail.Body = "Removed:their folder:$$:" & vbCrLf & notice
+            mail.Save()
+        Next
+        FTApplication.CurrentApplication.SendAndReceiveEnded()
+        Assert.Equal("dan@removal.example;", recipients())
+        Assert.Equal({"ben@removal.example", "dan@removal.example"}, db.GetRecipientString(folder.EntryID, True).TrimEnd(";"c).Split(";"c).OrderBy(Function(a) a))
+    End Sub
+
+    <Fact>
+    Public Sub RejectingOneFolderOfASenderLeavesHisOtherFoldersToBeAsked()
+        Dim ext = FTApplication.ShareLiteExt
+        ext.AddToRecjectOrAccpetLater("\\Personal Folders\Rejected", "Eve", "eve@reject.example")
+        Assert.True(ext.IsRejectedFolder("\\Personal Folders\Rejected", "Eve", "eve@reject.example"))
+        Assert.False(ext.IsRejectedFolder("\\Personal Folders\Offered later", "Eve", "eve@reject.example"))
+    End Sub
 End Class
