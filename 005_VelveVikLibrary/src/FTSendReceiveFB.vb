@@ -43,9 +43,14 @@ Public Class FTSendReceiveFB
             If vfbPath = "" Then Exit Sub
             Dim users(,) As String = MyFB.GetAllUsers(MyFB.CountUsers())
             If users Is Nothing Then Exit Sub
+            ' Sent as FTUpdateMail sends a storage file, zipped into an SHL file, which is what the
+            ' receiving side takes in.
+            Dim zipPath As String = FTApplication.PersonalDir & FTHelper.TemporalFolderName(FTHelper.TempType.ch_Sending) & "SHL" & IO.Path.GetFileNameWithoutExtension(vfbPath) & "." & FTApplication.Registry.GetValue(FTApplication.RegistryPathDefault, "Extension", "txt")
+            If FTApplication.Zip.Zip(zipPath, New List(Of String) From {vfbPath}, "", 0) <> VelveVik.SecurityEdition.eErrors.NO_ERROR Then Exit Sub
             For i As Integer = 1 To UBound(users, 1)
-                CreateDraft(users(i, 2), vfbPath)
+                CreateDraft(users(i, 2), zipPath)
             Next
+            Kill(zipPath)
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         End Try

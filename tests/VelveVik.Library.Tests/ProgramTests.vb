@@ -368,4 +368,37 @@ Public Class ProgramTests
             Assert.Empty(b.ItemsWithSubject("Red client"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OwnFreeBusyIsMailedToTheColleaguesInTheListWhenItChangedAndStoredThere()
+        Using b As New Colleague(Fixture.Root, "fb@localhost")
+            Dim sent = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail)
+            Dim toColleague = Function() sent.Items.Cast(Of Object)().Where(Function(m) m.BCC = "fb@localhost").ToList()
+            FTApplication.Registry.SetValue(FTApplication.RegistryPath, "ShareFreeBusy", "1")
+            Dim fb As New FTFreeBusy
+            Assert.True(fb.AddNewUser("Colleague", "fb@localhost", Today, 0))
+            ' Outlook publishes the user's own free/busy file where the program pointed it.
+            File.WriteAllText(fb.GetReadDir() & "tester.vfb", "BEGIN:VCALENDAR" & vbCrLf & "END:VCALENDAR")
+            Try
+                Dim update As New FTSendReceiveFB
+                update.Send(False)
+                Assert.Equal(1, toColleague().Count)
+                ' Unchanged since, it is sent again only when asked to.
+                update.Send(False)
+                Assert.Equal(1, toColleague().Count)
+                update.Send(True)
+                Assert.Equal(2, toColleague().Count)
+            Finally
+                FTApplication.Registry.SetValue(FTApplication.RegistryPath, "ShareFreeBusy", "0")
+                fb.RemoveUser("fb@localhost")
+            End Try
+            ' The colleague's send/receive takes both in: asked whether to add the sender to his
+            ' free/busy list, he says yes, and the file and the row are stored.
+            Dim answer = Threading.Tasks.Task.Run(Sub() Xdotool("mousemove --window " & Xdotool("search --sync --onlyvisible --name ""^Yes$""").Split({vbLf}, StringSplitOptions.None)(0) & " 5 5 click 1"))
+            SendReceive(b)
+            Assert.True(answer.Wait(0))
+            Assert.True(File.Exists(Path.Combine(b.Home, ".config", "braveBex", "ShareO", "FreeBusy", "tester.vfb")))
+            Assert.Equal(1L, b.Count("SELECT COUNT(*) FROM FreeBusyTime WHERE email = 'tester@localhost'"))
+        End Using
+    End Sub
 End Class

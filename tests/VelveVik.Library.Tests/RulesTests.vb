@@ -54,30 +54,6 @@ Public Class RulesTests
         Assert.Equal(Redemption.rdoItemType.olContactItem, CType(made.DefaultItemType, Redemption.rdoItemType))
     End Sub
     <Fact>
-    Public Sub OwnFreeBusyIsMailedToTheColleaguesInTheListWhenItChanged()
-        Dim sent = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail)
-        Dim toColleague = Function() sent.Items.Cast(Of Object)().Where(Function(m) m.BCC = "fb@localhost").ToList()
-        FTApplication.Registry.SetValue(FTApplication.RegistryPath, "ShareFreeBusy", "1")
-        Dim fb As New FTFreeBusy
-        Assert.True(fb.AddNewUser("Colleague", "fb@localhost", Today, 0))
-        ' Outlook publishes the user's own free/busy file where the program pointed it.
-        File.WriteAllText(fb.GetReadDir() & "tester.vfb", "BEGIN:VCALENDAR" & vbCrLf & "END:VCALENDAR")
-        Try
-            Dim update As New FTSendReceiveFB
-            update.Send(False)
-            Assert.Equal(1, toColleague().Count)
-            Assert.Equal("tester.vfb", toColleague()(0).Attachments.Item(1).FileName)
-            ' Unchanged since, it is sent again only when asked to.
-            update.Send(False)
-            Assert.Equal(1, toColleague().Count)
-            update.Send(True)
-            Assert.Equal(2, toColleague().Count)
-        Finally
-            FTApplication.Registry.SetValue(FTApplication.RegistryPath, "ShareFreeBusy", "0")
-            fb.RemoveUser("fb@localhost")
-        End Try
-    End Sub
-    <Fact>
     Public Sub HousekeepingDeletesOnlyTheTechnicalMailsOfSentItems()
         Dim sent = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail)
         For Each subject In {"[Team] " & FTApplication.TechMailSubject, "Lunch"}
