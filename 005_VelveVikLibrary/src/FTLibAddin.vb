@@ -317,7 +317,8 @@ Err_BlankAppointment:
                     tRec = New CRecipient
                     tRec.eMail = asCustom(3)
                     tRec.Name = asCustom(2)
-                    tRec.Status = CRecipient.eRights.OnlyView
+                    ' The sender keeps full rights on his folder, as ImportRecipients gives them.
+                    tRec.Status = CRecipient.eRights.FullRights
                     Try
                         If (FTHelper.Email_is_ours((tRec.eMail)) = False) Then cList.Add(tRec.eMail, tRec)
                     Catch
@@ -546,7 +547,8 @@ Err_BlankAppointment:
                         End If
                     End If
                 End If
-                If (bCanNotModify = False) Then
+                ' A folder linked to one already shared keeps its own ID; the others adopt it.
+                If (bIsMerged = True) Then
                     Try
                         FTApplication.ShareLiteSession.Folders.Remove(oRDOFolder.EntryID)
                     Catch
@@ -554,7 +556,7 @@ Err_BlankAppointment:
                     Dim folderMapi As shareLite3.Folder
                     folderMapi = FTApplication.ShareLiteSession.Folders.Add(oRDOFolder.EntryID, oRDOFolder.StoreID, Folder.ID, )
                     folderMapi.IgnoreEvents = True
-                Else
+                ElseIf (bCanNotModify = True) Then
                     If (_rejectedUpdatesList Is Nothing) Then
                         _rejectedUpdatesList = New Dictionary(Of String, FTFolder)
                     End If
@@ -1783,7 +1785,7 @@ Err_BlankAppointment:
                     rec1.eMail = sDelimited(3)
                     rec1.Name = sDelimited(2)
                     rec1.isPresent = True
-                    rec1.Status = CRecipient.eRights.OnlyView
+                    rec1.Status = CRecipient.eRights.FullRights
                     Using tran As SQLite.SQLiteTransaction = FTApplication.Database.Connection.BeginTransaction()
                         Using cmd As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                             cmd.CommandText = "DELETE FROM Recipients WHERE email = @eMail AND folderID = @folderID"

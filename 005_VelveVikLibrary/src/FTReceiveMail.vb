@@ -503,6 +503,8 @@ Public Class FTReceiveMail
                         Dim sFName As String = ""
 
                         For i = LBound(sArray) To UBound(sArray)
+                            sPath = ""
+                            sFName = ""
                             Try
                                 rights = CType(Convert.ToInt32(Left$(sArray(i), 1)), CRecipient.eRights)
                                 sPath = Mid$(sArray(i), 2, InStr(sArray(i), "|") - 2)

@@ -54,6 +54,7 @@ Partial Class frmMergeSharedFolder
         '
         'lvRecipients
         '
+        Me.lvRecipients.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {New System.Windows.Forms.ColumnHeader(), New System.Windows.Forms.ColumnHeader(), New System.Windows.Forms.ColumnHeader(), New System.Windows.Forms.ColumnHeader(), New System.Windows.Forms.ColumnHeader()})
         Me.lvRecipients.Location = New System.Drawing.Point(12, 73)
         Me.lvRecipients.Name = "lvRecipients"
         Me.lvRecipients.Size = New System.Drawing.Size(393, 132)

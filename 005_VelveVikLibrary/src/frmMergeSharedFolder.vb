@@ -18,19 +18,16 @@ Partial Public Class frmMergeSharedFolder
         Dim j As Short
         Dim objFile As Object
         Dim objSharedUser As CRecipient
-        ' Both lists are read by the keys "1" through Count, so they must be keyed that way.
-        For i = 1 To cOldList.Count
-            objSharedUser = cOldList.Item(CStr(i))
+        For Each objSharedUser In cOldList.Values
             objFile = lvRecipients.Items.Add(objSharedUser.Name)
-            objFile.SubItems(1) = objSharedUser.Name
-            objFile.SubItems(2) = objSharedUser.eMail
-            objFile.SubItems(3) = FTApplication.GetLocalizedText(Me.Name, "Existing")
+            objFile.SubItems.Add(objSharedUser.Name)
+            objFile.SubItems.Add(objSharedUser.eMail)
+            objFile.SubItems.Add(FTApplication.GetLocalizedText(Me.Name, "Existing"))
         Next
-        For i = 1 To cNewList.Count
-            objSharedUser = cNewList.Item(CStr(i))
+        For Each objSharedUser In cNewList.Values
             ' The match is on e-mail, ignoring case, against every row so far, so an e-mail
             ' repeated in the new list is listed once.
-            For j = 1 To lvRecipients.Items.Count
+            For j = 0 To lvRecipients.Items.Count - 1
                 If StrComp(objSharedUser.eMail, lvRecipients.Items.Item(j).SubItems(2).Text, CompareMethod.Text) = 0 Then
                     bFound = True
                     Exit For
@@ -38,9 +35,9 @@ Partial Public Class frmMergeSharedFolder
             Next
             If Not bFound Then
                 objFile = lvRecipients.Items.Add(objSharedUser.Name)
-                objFile.SubItems(1) = objSharedUser.Name
-                objFile.SubItems(2) = objSharedUser.eMail
-                objFile.SubItems(3) = FTApplication.GetLocalizedText(Me.Name, "Will_be_added")
+                objFile.SubItems.Add(objSharedUser.Name)
+                objFile.SubItems.Add(objSharedUser.eMail)
+                objFile.SubItems.Add(FTApplication.GetLocalizedText(Me.Name, "Will_be_added"))
             End If
             ' Reset for each recipient, or one match would hide every later one.
             bFound = False

@@ -37,11 +37,13 @@ Public Class ProgramTests
     Private Class Colleague
         Implements IDisposable
         Public Home As String
+        Public Address As String
         Public Program As Process
         Public Service As IFTVelveVikService
 
         Public Sub New(ByVal root As String, ByVal address As String)
             Home = Path.Combine(root, address)
+            Me.Address = address
             Dim listener As New TcpListener(IPAddress.Loopback, 0)
             listener.Start()
             Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
@@ -90,6 +92,10 @@ Public Class ProgramTests
             If failure IsNot Nothing Then Throw failure
             Return result
         End Function
+
+        Public Sub InOutlook(ByVal code As String)
+            RunOutlook(Home, Address, code)
+        End Sub
 
         ''' <summary>A count read from the colleague's database.</summary>
         Public Function Count(ByVal sql As String) As Long
@@ -144,6 +150,23 @@ Public Class ProgramTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' Runs C# lines against the mail store as a user's Outlook does, in a process of its own; the
+    ''' session is "outlook". Its logon also lists the user in the post office.
+    ''' </summary>
+    Private Shared Sub RunOutlook(ByVal home As String, ByVal address As String, ByVal code As String)
+        Dim start As New ProcessStartInfo("csharp", "-r:" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Redemption.dll") & " -e ""var outlook = new Redemption.RDOSession(); outlook.Logon(); " & code.Replace("""", "\""") & """") With {.UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables.Remove("REDEMPTION_STORE")
+        start.EnvironmentVariables.Remove("REDEMPTION_PROFILE")
+        start.EnvironmentVariables("REDEMPTION_USER_ADDRESS") = address
+        start.EnvironmentVariables("REDEMPTION_USER_NAME") = address.Split("@"c)(0)
+        Using outlook As Process = Process.Start(start)
+            outlook.WaitForExit()
+            Assert.Equal(0, outlook.ExitCode)
+        End Using
+    End Sub
+
     ''' <summary>Acts on the first open form that matches, once it shows; a modal one holds up the caller till then.</summary>
     Private Shared Sub WhenShown(ByVal matches As Func(Of Form, Boolean), ByVal act As Action(Of Form))
         Dim poll As New Timer With {.Interval = 200}
@@ -167,7 +190,9 @@ Public Class ProgramTests
         WhenShown(Function(form) form.Controls.OfType(Of ListBox).Any(),
                   Sub(book)
                       Dim list = book.Controls.OfType(Of ListBox).First()
-                      list.SelectedIndex = list.FindString(colleagueName & " <")
+                      For Each name In colleagueName.Split(" "c)
+                          list.SetSelected(list.FindString(name & " <"), True)
+                      Next
                       book.AcceptButton.PerformClick()
                   End Sub)
         wizard.cmdAdd.PerformClick()
@@ -180,9 +205,9 @@ Public Class ProgramTests
 
     ''' <summary>
     ''' The colleague's send/receive, which must return; each invitation it shows meanwhile is accepted
-    ''' "As a sub-folder", the first place in the list.
+    ''' "As a sub-folder", the first place in the list, or in the place given (2, his default folder).
     ''' </summary>
-    Private Shared Sub SendReceive(ByVal b As Colleague)
+    Private Shared Sub SendReceive(ByVal b As Colleague, Optional ByVal place As Integer = 1)
         Dim receiving = Threading.Tasks.Task.Run(Sub() b.Remote(Function(service)
                                                                      service.SendReceiveStart()
                                                                      service.SendReceiveEnd()
@@ -195,7 +220,7 @@ Public Class ProgramTests
             If invitation Is Nothing Then Continue Do
             Xdotool("windowraise " & invitation)
             Xdotool("mousemove --window " & invitation & " 150 118 click 1")
-            Xdotool("key Down Return")
+            Xdotool("key " & String.Join(" ", Enumerable.Repeat("Down", place)) & " Return")
             Xdotool("mousemove --window " & invitation & " 404 361 click 1")
         Loop
     End Sub
@@ -399,6 +424,50 @@ Public Class ProgramTests
             Assert.True(answer.Wait(0))
             Assert.True(File.Exists(Path.Combine(b.Home, ".config", "braveBex", "ShareO", "FreeBusy", "tester.vfb")))
             Assert.Equal(1L, b.Count("SELECT COUNT(*) FROM FreeBusyTime WHERE email = 'tester@localhost'"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FolderLinkedToTheColleaguesSharedCalendarKeepsHisIDAndUpdatesFlowBothWays()
+        Using b As New Colleague(Fixture.Root, "linker@localhost")
+            RunOutlook(Path.Combine(Fixture.Root, "third@localhost"), "third@localhost", "")
+            ' B takes A's first calendar, shared with him and a third, into his default Calendar.
+            Dim calendar As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
+            ShareThroughWizard(calendar.Folders.Add("Board", Redemption.rdoDefaultFolders.olFolderCalendar), "linker third")
+            SendReceive(b, 2)
+            ' A's second calendar he links to it, "Use my default folder of this type (already shared)";
+            ' his connection mail lists him, A and the third.
+            Dim folder As Redemption.RDOFolder = calendar.Folders.Add("Linked", Redemption.rdoDefaultFolders.olFolderCalendar)
+            ShareThroughWizard(folder, "linker")
+            SendReceive(b, 2)
+            WaitFor(Function()
+                        FTApplication.CurrentApplication.SendAndReceiveEnded()
+                        Return FTApplication.Database.GetRecipientString(folder.EntryID, False).Contains("third@localhost")
+                    End Function)
+
+            Dim item As Object = folder.Items.Add()
+            item.Subject = "Agenda"
+            item.Start = Today.AddDays(5).AddHours(9)
+            item.Save()
+            FTApplication.CurrentApplication.UpdateAll()
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        SendReceive(b)
+                        Return b.ItemsWithSubject("Agenda").Count > 0
+                    End Function)
+            ' B's own change comes after his display of that receipt ends (five seconds without one),
+            ' which sets the update point of what he received.
+            Threading.Thread.Sleep(6000)
+            b.InOutlook("dynamic minutes = outlook.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Items.Add(); minutes.Subject = ""Minutes""; minutes.Start = System.DateTime.Today.AddDays(6); minutes.Save();")
+            b.Remote(Function(service)
+                         service.UpdateAll()
+                         Return 0
+                     End Function)
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        FTApplication.CurrentApplication.SendAndReceiveEnded()
+                        Return folder.Items.Cast(Of Object)().Any(Function(i) i.Subject = "Minutes")
+                    End Function)
         End Using
     End Sub
 End Class
