@@ -73,11 +73,11 @@ lPickFolder:
 			txtPath.Text = CStr(CObj(oFolder).FolderPath)
 			cmdAdd.Enabled = True
 			lvFiles.Enabled = True
-			lvFiles.BackColor = ColorTranslator.FromOle(&H80000005)
+			lvFiles.BackColor = SystemColors.Window
 			cmdRemove.Enabled = False
 			cmdAdd.Enabled = True
 			lvFiles.Enabled = True
-			lvFiles.BackColor = ColorTranslator.FromOle(&H80000005)
+			lvFiles.BackColor = SystemColors.Window
 			Exit Sub
 		End If
 		MsgBox(FTApplication.GetLocalizedText((Me.Name), "msgbox1a"), MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, FTApplication.GetLocalizedText((Me.Name), "msgbox1b"))
@@ -256,12 +256,12 @@ lEXIT:
 		If oFolder Is Nothing Then
 			cmdAdd.Enabled = False
 			lvFiles.Enabled = False
-			lvFiles.BackColor = ColorTranslator.FromOle(&H8000000B)
+			lvFiles.BackColor = SystemColors.Control
 			cmdOK.Enabled = False
 		Else
 			cmdAdd.Enabled = True
 			lvFiles.Enabled = True
-			lvFiles.BackColor = ColorTranslator.FromOle(&H80000005)
+			lvFiles.BackColor = SystemColors.Window
 		End If
 		
 		FTHelper.ShowForm(Me)
