@@ -97,14 +97,18 @@ Public Class ProgramTests
             RunOutlook(Home, Address, code)
         End Sub
 
-        ''' <summary>A count read from the colleague's database.</summary>
-        Public Function Count(ByVal sql As String) As Long
+        ''' <summary>A value read from the colleague's database.</summary>
+        Public Function Query(ByVal sql As String) As Object
             Using db As New SQLiteConnection("Data Source=" & Path.Combine(Home, ".config", "braveBex", "ShareO", Environment.UserName & "OutlookDB.db3") & ";Enlist=False")
                 db.Open()
                 Using command As New SQLiteCommand(sql, db)
-                    Return CLng(command.ExecuteScalar())
+                    Return command.ExecuteScalar()
                 End Using
             End Using
+        End Function
+
+        Public Function Count(ByVal sql As String) As Long
+            Return CLng(Query(sql))
         End Function
 
         ''' <summary>The items of the colleague's store with this subject, read from its files.</summary>
@@ -165,6 +169,16 @@ Public Class ProgramTests
             outlook.WaitForExit()
             Assert.Equal(0, outlook.ExitCode)
         End Using
+    End Sub
+
+    Private Shared Function Descendants(ByVal control As Control) As IEnumerable(Of Control)
+        Return control.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(Descendants(child)))
+    End Function
+
+    ''' <summary>Answers Yes to the message box that asks, once it shows.</summary>
+    Private Shared Sub AnswerYes()
+        WhenShown(Function(form) Descendants(form).OfType(Of Button)().Any(Function(button) button.Text.Replace("&", "") = "Yes"),
+                  Sub(box) Descendants(box).OfType(Of Button)().First(Function(button) button.Text.Replace("&", "") = "Yes").PerformClick())
     End Sub
 
     ''' <summary>Acts on the first open form that matches, once it shows; a modal one holds up the caller till then.</summary>
@@ -469,5 +483,168 @@ Public Class ProgramTests
                         Return folder.Items.Cast(Of Object)().Any(Function(i) i.Subject = "Minutes")
                     End Function)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdatesOptionsLeaveAReceivedItemReadAndWithoutItsReminder()
+        Using b As New Colleague(Fixture.Root, "options@localhost")
+            Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Rota", Redemption.rdoDefaultFolders.olFolderCalendar)
+            ShareThroughWizard(folder, "options")
+            SendReceive(b)
+            ' The management panel's Updates Options...: do not mark unread, ignore reminders.
+            Dim panel As New frmManagement
+            panel.Init(folder.EntryID, folder.StoreID)
+            WhenShown(Function(form) TypeOf form Is frmUpdatesOptions,
+                      Sub(form)
+                          Dim options = CType(form, frmUpdatesOptions)
+                          options.chkDoNotMarkUnread.CheckState = CheckState.Checked
+                          options.chkIgnoreReminders.CheckState = CheckState.Checked
+                          options.cmdOK.PerformClick()
+                      End Sub)
+            panel.cmdUpdatesOptions.PerformClick()
+            panel.cmdSave.PerformClick()
+            ' B adds an appointment with a reminder after his receipt's update point, and sends it.
+            Threading.Thread.Sleep(6000)
+            b.InOutlook("dynamic shift = outlook.GetFolderFromID(""" & CStr(b.Query("SELECT folderID FROM GeneralINFO")) & """).Items.Add(); shift.Subject = ""Night shift""; shift.Start = System.DateTime.Today.AddDays(7); shift.ReminderSet = true; shift.Save();")
+            b.Remote(Function(service)
+                         service.UpdateAll()
+                         Return 0
+                     End Function)
+            Dim received As Object = Nothing
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        FTApplication.CurrentApplication.SendAndReceiveEnded()
+                        received = folder.Items.Cast(Of Object)().FirstOrDefault(Function(i) i.Subject = "Night shift")
+                        Return received IsNot Nothing
+                    End Function)
+            Assert.False(received.UnRead)
+            Assert.False(received.ReminderSet)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DocumentsAddedToASharedFolderReachTheColleague()
+        Using b As New Colleague(Fixture.Root, "docs@localhost")
+            Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderInbox).Folders.Add("Papers", Redemption.rdoDefaultFolders.olFolderInbox)
+            ShareThroughWizard(folder, "docs")
+            SendReceive(b)
+            ' Add Documents, Add... twice, each file picked in the file dialog, then OK.
+            FTApplication.CurrentApplication.ShowAddDocs(folder.EntryID, folder.StoreID)
+            Dim addDocs As frmAddDocs = Application.OpenForms.OfType(Of frmAddDocs)().Single()
+            For Each name In {"minutes.txt", "budget.txt"}
+                Dim file As String = Path.Combine(Fixture.Root, name)
+                System.IO.File.WriteAllText(file, name)
+                WhenShown(Function(form) form.Text = "Open",
+                          Sub(dialog)
+                              Descendants(dialog).OfType(Of ComboBox)().First(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                              Descendants(dialog).OfType(Of Button)().First(Function(button) button.Text = "Open").PerformClick()
+                          End Sub)
+                addDocs.cmdAdd.PerformClick()
+            Next
+            addDocs.cmdOK.PerformClick()
+            Dim documents = folder.Items.Cast(Of Object)().Where(Function(i) CStr(i.MessageClass).StartsWith("IPM.Document")).ToList()
+            Assert.Equal({"budget.txt", "minutes.txt"}, documents.Select(Function(d) CStr(d.Subject)).OrderBy(Function(subject) subject))
+            Assert.All(documents, Sub(d) Assert.Equal(1, CInt(d.Attachments.Count)))
+            FTApplication.CurrentApplication.UpdateAll()
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        SendReceive(b)
+                        Return b.ItemsWithSubject("minutes.txt").Count > 0 AndAlso b.ItemsWithSubject("budget.txt").Count > 0
+                    End Function)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveRemindersTurnsOffTheRemindersOfTheFoldersItems()
+        Dim folder As Redemption.RDOFolder = Fixture.NewFolder(9)
+        For Each subject In {"Standup", "Lunch"}
+            Dim appointment As Object = folder.Items.Add()
+            appointment.Subject = subject
+            appointment.Start = Today.AddDays(1).AddHours(12)
+            appointment.ReminderSet = (subject = "Standup")
+            appointment.Save()
+        Next
+        Dim item = Function(subject As String) folder.Items.Cast(Of Object)().Single(Function(i) i.Subject = subject)
+        Dim lunchChanged As Date = item("Lunch").LastModificationTime
+        AnswerYes()
+        FTApplication.CurrentApplication.RemoveReminders(folder.EntryID, folder.StoreID)
+        Assert.False(item("Standup").ReminderSet)
+        Assert.Equal(lunchChanged, item("Lunch").LastModificationTime)
+    End Sub
+
+    ''' <summary>The program's next start, in a domain of its own; it reports what it read.</summary>
+    Private Shared Sub StartAgain()
+        Dim program As New FTApplication("ShareO")
+        program.Start()
+        AppDomain.CurrentDomain.SetData("LogUpdates", FTApplication.LogUpdates)
+        program.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub OptionsSavedAreReadBackByTheNextStart()
+        FTApplication.Registry.SetValue(FTApplication.RegistryPathDefault, "LogUpdates", "0")
+        Try
+            FTApplication.CurrentApplication.ShowMP("", "", 3)
+            Dim options As frmOptions = Application.OpenForms.OfType(Of frmOptions)().Single()
+            options.chkUpdateReports.CheckState = CheckState.Checked
+            options.cmdOK.PerformClick()
+            ' As when the program ends: Mono's registry writes its files when a key is closed.
+            Microsoft.Win32.Registry.CurrentUser.OpenSubKey(FTApplication.RegistryPathDefault).Close()
+            Dim nextStart = AppDomain.CreateDomain("Next start", Nothing, AppDomain.CurrentDomain.SetupInformation)
+            nextStart.DoCallBack(AddressOf StartAgain)
+            Assert.True(CBool(nextStart.GetData("LogUpdates")))
+            AppDomain.Unload(nextStart)
+        Finally
+            FTApplication.Registry.SetValue(FTApplication.RegistryPathDefault, "LogUpdates", "0")
+            FTApplication.LogUpdates = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AccountChosenInTheOptionsIsStoredAsTheUsersAddress()
+        Using command As New SQLiteCommand("DELETE FROM UserInfo", FTApplication.Database.Connection)
+            command.ExecuteNonQuery()
+        End Using
+        ' Options, Select Account...: the profile's account.
+        FTApplication.CurrentApplication.ShowMP("", "", 3)
+        Dim options As frmOptions = Application.OpenForms.OfType(Of frmOptions)().Single()
+        WhenShown(Function(form) TypeOf form Is frmMyMails,
+                  Sub(form)
+                      CType(form, frmMyMails).lvAccounts.Items(0).Selected = True
+                      CType(form, frmMyMails).Accept.PerformClick()
+                  End Sub)
+        options.cmdBrowseAccount.PerformClick()
+        options.cmdCancel.PerformClick()
+        Dim mail As String = "", name As String = "", account As String = ""
+        FTApplication.Database.GetMyMailMyName(mail, name, account)
+        Assert.Equal({"tester@localhost", "tester@localhost"}, {mail, account})
+        Assert.Equal(mail, FTApplication.UserInfo.Email)
+    End Sub
+
+    <Fact>
+    Public Sub FolderSharedWithNewItemsPrivateIsInTheSensitiveFoldersListOfTheAddin()
+        RunOutlook(Path.Combine(Fixture.Root, "sensitive@localhost"), "sensitive@localhost", "")
+        Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Private plans", Redemption.rdoDefaultFolders.olFolderCalendar)
+        Dim refreshed As Dictionary(Of String, String) = Nothing
+        Dim refresh As FTApplication.OnRefreshSensitiveFoldersListDelegate = Sub(list) refreshed = list
+        AddHandler FTApplication.CurrentApplication.OnRefreshSensitiveFoldersList, refresh
+        ShareThroughWizard(folder, "sensitive", Sub(wizard) wizard.chkPrivateByDefault.CheckState = CheckState.Checked)
+        RemoveHandler FTApplication.CurrentApplication.OnRefreshSensitiveFoldersList, refresh
+        ' What MonitorSensitiveFolders answers the add-in, and what the refresh hands it.
+        Assert.Equal(folder.StoreID, FTApplication.CurrentApplication.SensitiveFoldersList(folder.EntryID))
+        Assert.True(refreshed.ContainsKey(folder.EntryID))
+    End Sub
+
+    <Fact>
+    Public Sub FolderStateQueriesAnswerFromTheDatabase()
+        RunOutlook(Path.Combine(Fixture.Root, "state@localhost"), "state@localhost", "")
+        Dim calendar As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
+        Dim folder As Redemption.RDOFolder = calendar.Folders.Add("Stated", Redemption.rdoDefaultFolders.olFolderCalendar)
+        Dim other As Redemption.RDOFolder = calendar.Folders.Add("Unshared", Redemption.rdoDefaultFolders.olFolderCalendar)
+        ShareThroughWizard(folder, "state", Sub(wizard) wizard.chkAttachments.CheckState = CheckState.Unchecked)
+        Dim app = FTApplication.CurrentApplication
+        Assert.Equal({True, False}, {app.GetUpdateable(folder.EntryID, folder.StoreID), app.GetUpdateable(other.EntryID, other.StoreID)})
+        Assert.Equal({False, True}, {app.GetFlag(folder.EntryID, folder.StoreID, FTApplication.FolderFlag.Attachment), app.GetFlag(other.EntryID, other.StoreID, FTApplication.FolderFlag.Attachment)})
+        Assert.Equal({True, False}, {app.IsReadOnlyFolder(folder.EntryID, folder.StoreID, CRecipient.eRights.FullRights), app.IsReadOnlyFolder(other.EntryID, other.StoreID, CRecipient.eRights.FullRights)})
     End Sub
 End Class

@@ -164,5 +164,17 @@ namespace VelveVik.Tests
             // closed; without a folder it would end the call at once.
             Assert.False(done.Wait(TimeSpan.FromSeconds(5)), "the program did not open the wizard on the folder picked");
         }
+
+        [Fact]
+        public void ServiceCallWithABadFolderIdIsAnsweredFalseAndLogged()
+        {
+            ConnectAddin();
+
+            Assert.False(addin.Service.GetFlag(null, null, 6));
+
+            // The library logs through the licensing component, into its log under the user's application data.
+            string log = Path.Combine(dir, "home", ".config", "JaldaRel.Licensing", "ShareO.log");
+            Assert.Contains("Object reference not set", File.ReadAllText(log));
+        }
     }
 }
