@@ -239,6 +239,32 @@ Public Class ProgramTests
         Loop
     End Sub
 
+    ''' <summary>A sends its updates, and B's send/receives bring an item of each of these subjects.</summary>
+    Private Shared Sub UpdateReaches(ByVal b As Colleague, ByVal ParamArray subjects() As String)
+        FTApplication.CurrentApplication.UpdateAll()
+        WaitFor(Function()
+                    Threading.Thread.Sleep(1000)
+                    SendReceive(b)
+                    Return subjects.All(Function(subject) b.ItemsWithSubject(subject).Count > 0)
+                End Function)
+    End Sub
+
+    ''' <summary>B sends his updates, and A's send/receives bring the item of this subject into the folder.</summary>
+    Private Shared Function UpdateComesBack(ByVal b As Colleague, ByVal folder As Redemption.RDOFolder, ByVal subject As String) As Object
+        b.Remote(Function(service)
+                     service.UpdateAll()
+                     Return 0
+                 End Function)
+        Dim received As Object = Nothing
+        WaitFor(Function()
+                    Threading.Thread.Sleep(1000)
+                    FTApplication.CurrentApplication.SendAndReceiveEnded()
+                    received = folder.Items.Cast(Of Object)().FirstOrDefault(Function(i) i.Subject = subject)
+                    Return received IsNot Nothing
+                End Function)
+        Return received
+    End Function
+
     <Fact>
     Public Sub FolderSharedByAReachesBAndAnItemAddedLaterFollows()
         Using b As New Colleague(Fixture.Root, "colleague@localhost")
@@ -260,12 +286,7 @@ Public Class ProgramTests
                 later.Start = Today.AddDays(2).AddHours(9)
                 later.Save()
                 If subject = "Review" Then Continue For
-                FTApplication.CurrentApplication.UpdateAll()
-                WaitFor(Function()
-                            Threading.Thread.Sleep(1000)
-                            SendReceive(b)
-                            Return b.ItemsWithSubject(subject).Count > 0
-                        End Function)
+                UpdateReaches(b, subject)
             Next
         End Using
     End Sub
@@ -296,12 +317,7 @@ Public Class ProgramTests
             item.Subject = "Go-live"
             item.Start = Today.AddDays(3).AddHours(9)
             item.Save()
-            FTApplication.CurrentApplication.UpdateAll()
-            WaitFor(Function()
-                        Threading.Thread.Sleep(1000)
-                        SendReceive(b)
-                        Return b.ItemsWithSubject("Go-live").Count > 0
-                    End Function)
+            UpdateReaches(b, "Go-live")
         End Using
     End Sub
 
@@ -341,12 +357,7 @@ Public Class ProgramTests
             item.Subject = "Moved on"
             item.Start = Today.AddDays(4).AddHours(9)
             item.Save()
-            FTApplication.CurrentApplication.UpdateAll()
-            WaitFor(Function()
-                        Threading.Thread.Sleep(1000)
-                        SendReceive(b)
-                        Return b.ItemsWithSubject("Moved on").Count > 0
-                    End Function)
+            UpdateReaches(b, "Moved on")
         End Using
     End Sub
 
@@ -463,25 +474,12 @@ Public Class ProgramTests
             item.Subject = "Agenda"
             item.Start = Today.AddDays(5).AddHours(9)
             item.Save()
-            FTApplication.CurrentApplication.UpdateAll()
-            WaitFor(Function()
-                        Threading.Thread.Sleep(1000)
-                        SendReceive(b)
-                        Return b.ItemsWithSubject("Agenda").Count > 0
-                    End Function)
+            UpdateReaches(b, "Agenda")
             ' B's own change comes after his display of that receipt ends (five seconds without one),
             ' which sets the update point of what he received.
             Threading.Thread.Sleep(6000)
             b.InOutlook("dynamic minutes = outlook.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Items.Add(); minutes.Subject = ""Minutes""; minutes.Start = System.DateTime.Today.AddDays(6); minutes.Save();")
-            b.Remote(Function(service)
-                         service.UpdateAll()
-                         Return 0
-                     End Function)
-            WaitFor(Function()
-                        Threading.Thread.Sleep(1000)
-                        FTApplication.CurrentApplication.SendAndReceiveEnded()
-                        Return folder.Items.Cast(Of Object)().Any(Function(i) i.Subject = "Minutes")
-                    End Function)
+            UpdateComesBack(b, folder, "Minutes")
         End Using
     End Sub
 
@@ -506,17 +504,7 @@ Public Class ProgramTests
             ' B adds an appointment with a reminder after his receipt's update point, and sends it.
             Threading.Thread.Sleep(6000)
             b.InOutlook("dynamic shift = outlook.GetFolderFromID(""" & CStr(b.Query("SELECT folderID FROM GeneralINFO")) & """).Items.Add(); shift.Subject = ""Night shift""; shift.Start = System.DateTime.Today.AddDays(7); shift.ReminderSet = true; shift.Save();")
-            b.Remote(Function(service)
-                         service.UpdateAll()
-                         Return 0
-                     End Function)
-            Dim received As Object = Nothing
-            WaitFor(Function()
-                        Threading.Thread.Sleep(1000)
-                        FTApplication.CurrentApplication.SendAndReceiveEnded()
-                        received = folder.Items.Cast(Of Object)().FirstOrDefault(Function(i) i.Subject = "Night shift")
-                        Return received IsNot Nothing
-                    End Function)
+            Dim received As Object = UpdateComesBack(b, folder, "Night shift")
             Assert.False(received.UnRead)
             Assert.False(received.ReminderSet)
         End Using
@@ -545,12 +533,7 @@ Public Class ProgramTests
             Dim documents = folder.Items.Cast(Of Object)().Where(Function(i) CStr(i.MessageClass).StartsWith("IPM.Document")).ToList()
             Assert.Equal({"budget.txt", "minutes.txt"}, documents.Select(Function(d) CStr(d.Subject)).OrderBy(Function(subject) subject))
             Assert.All(documents, Sub(d) Assert.Equal(1, CInt(d.Attachments.Count)))
-            FTApplication.CurrentApplication.UpdateAll()
-            WaitFor(Function()
-                        Threading.Thread.Sleep(1000)
-                        SendReceive(b)
-                        Return b.ItemsWithSubject("minutes.txt").Count > 0 AndAlso b.ItemsWithSubject("budget.txt").Count > 0
-                    End Function)
+            UpdateReaches(b, "minutes.txt", "budget.txt")
         End Using
     End Sub
 
