@@ -63,8 +63,8 @@ Public Class frmSysTrayIcon
     End Sub
 
     Private Sub receiveTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles receiveTimer.Elapsed
+        ' Runs on a pool thread: the icon is hidden by the thread that made it, when it disposes the form.
         receiveTimer.Stop()
-        notifyIcon.Visible = False
         RaiseEvent OnFinishReceive()
     End Sub
 

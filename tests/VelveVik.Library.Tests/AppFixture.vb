@@ -30,7 +30,12 @@ Public Class AppFixture
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        App.Dispose()
+        ' A receipt's tray display ends first, as the program's exit waits for its thread: the
+        ' unload of the tests' domain would abort it and leave its icon shown, and the finalizer
+        ' that hides it then waits for the tray for ever.
+        SyncLock FTApplication.LockUpdateProcess
+            App.Dispose()
+        End SyncLock
         For Each key In NewKeys
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(key, False)
         Next

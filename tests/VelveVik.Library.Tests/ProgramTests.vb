@@ -16,8 +16,11 @@ Public Class ProgramTests
         Me.Fixture = fixture
     End Sub
 
-    Private Class NoCallbacks
+    ''' <summary>The colleague's Outlook as the program's callbacks reach it: it notes the folder it is asked to open.</summary>
+    <CallbackBehavior(UseSynchronizationContext:=False, ConcurrencyMode:=ConcurrencyMode.Multiple)>
+    Private Class OutlookCallbacks
         Implements IFTVelveVikServiceCallback
+        Public OpenedFolderID As String
         Public Function PickFolderCallback() As FTVelveVikServiceData Implements IFTVelveVikServiceCallback.PickFolderCallback
             Return Nothing
         End Function
@@ -29,6 +32,7 @@ Public Class ProgramTests
             Return ""
         End Function
         Public Sub OpenFolderInOutlookCallback(ByVal FolderID As String, ByVal StoreID As String) Implements IFTVelveVikServiceCallback.OpenFolderInOutlookCallback
+            OpenedFolderID = FolderID
         End Sub
         Public Sub RefreshSensitiveFoldersListCallback(ByVal FoldersList As Dictionary(Of String, String)) Implements IFTVelveVikServiceCallback.RefreshSensitiveFoldersListCallback
         End Sub
@@ -40,6 +44,7 @@ Public Class ProgramTests
         Public Address As String
         Public Program As Process
         Public Service As IFTVelveVikService
+        Public ReadOnly Outlook As New OutlookCallbacks
 
         Public Sub New(ByVal root As String, ByVal address As String)
             Home = Path.Combine(root, address)
@@ -57,7 +62,7 @@ Public Class ProgramTests
             start.EnvironmentVariables("REDEMPTION_USER_NAME") = address.Split("@"c)(0)
             start.EnvironmentVariables("VELVEVIK_PORT") = port.ToString()
             Program = Process.Start(start)
-            Dim factory As New DuplexChannelFactory(Of IFTVelveVikService)(New InstanceContext(New NoCallbacks), New NetTcpBinding(SecurityMode.None) With {.SendTimeout = TimeSpan.FromMinutes(3)}, "net.tcp://localhost:" & port & "/VelveVikService")
+            Dim factory As New DuplexChannelFactory(Of IFTVelveVikService)(New InstanceContext(Outlook), New NetTcpBinding(SecurityMode.None) With {.SendTimeout = TimeSpan.FromMinutes(3)}, "net.tcp://localhost:" & port & "/VelveVikService")
             Dim until As Date = Now.AddSeconds(60)
             Do
                 Try
@@ -146,10 +151,15 @@ Public Class ProgramTests
 
     ''' <summary>Works the colleague's window with the mouse and keys, as a person would.</summary>
     Private Shared Function Xdotool(ByVal arguments As String) As String
-        Using tool As Process = Process.Start(New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output As String = X11Tool("xdotool " & arguments)
+        Threading.Thread.Sleep(500)
+        Return output
+    End Function
+
+    Private Shared Function X11Tool(ByVal command As String) As String
+        Using tool As Process = Process.Start(New ProcessStartInfo("timeout", "60 " & command) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim output As String = tool.StandardOutput.ReadToEnd().Trim()
             tool.WaitForExit()
-            Threading.Thread.Sleep(500)
             Return output
         End Using
     End Function
@@ -288,6 +298,48 @@ Public Class ProgramTests
                 If subject = "Review" Then Continue For
                 UpdateReaches(b, subject)
             Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The colleague's visible windows: those of the X client that made the main window of his program,
+    ''' the only one running (an X client's windows share the bits of the ID above the lowest 21).
+    ''' </summary>
+    Private Shared Function ColleaguesWindows() As List(Of String)
+        Dim client As Long = CLng(Xdotool("search --onlyvisible --name ""^ShareO$""").Split(CChar(vbLf))(0)) >> 21
+        Return Xdotool("search --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(id) CLng(id) >> 21 = client).ToList()
+    End Function
+
+    ''' <summary>The colleague's icons in the system tray: his windows that the tray embeds.</summary>
+    Private Shared Function ColleaguesTrayIcons() As List(Of String)
+        Return ColleaguesWindows().Where(Function(id) X11Tool("xprop -id " & id & " _XEMBED_INFO").Contains("=")).ToList()
+    End Function
+
+    <Fact>
+    Public Sub ReceiptWithATrayEndsAndTheListIconOpensTheFolderInOutlook()
+        Using b As New Colleague(Fixture.Root, "tray@localhost")
+            Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Crew", Redemption.rdoDefaultFolders.olFolderCalendar)
+            ShareThroughWizard(folder, "tray")
+            SendReceive(b)
+            ' Each receipt shows B's progress icon till five seconds pass without an update; then it
+            ' ends, and his next send/receive brings A's next change.
+            For Each subject In {"Standup", "Planning"}
+                Dim item As Object = folder.Items.Add()
+                item.Subject = subject
+                item.Start = Today.AddDays(8).AddHours(9)
+                item.Save()
+                UpdateReaches(b, subject)
+                WaitFor(Function() ColleaguesTrayIcons().Count = 1)
+            Next
+            Dim crewID As String = CStr(b.Query("SELECT folderID FROM GeneralINFO"))
+            Assert.Equal(1L, b.Count("SELECT COUNT(*) FROM NewUpdates WHERE FolderID = '" & crewID & "'"))
+            ' The list icon's menu lists the folder; choosing it opens the folder in his Outlook, at
+            ' the add-in's next call.
+            Dim before As List(Of String) = ColleaguesWindows()
+            Xdotool("mousemove --window " & ColleaguesTrayIcons().Single() & " 12 12 click 3")
+            Xdotool("mousemove --window " & ColleaguesWindows().Except(before).First() & " 30 10 click 1")
+            b.Remote(Function(service) service.GetUpdateable("", ""))
+            Assert.Equal(crewID, b.Outlook.OpenedFolderID)
         End Using
     End Sub
 
