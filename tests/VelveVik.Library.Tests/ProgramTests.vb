@@ -249,6 +249,14 @@ Public Class ProgramTests
         Loop
     End Sub
 
+    ''' <summary>Saves a new appointment in the folder, as the user makes one in Outlook.</summary>
+    Private Shared Sub AddAppointment(ByVal folder As Redemption.RDOFolder, ByVal subject As String, ByVal start As Date)
+        Dim appointment As Object = folder.Items.Add()
+        appointment.Subject = subject
+        appointment.Start = start
+        appointment.Save()
+    End Sub
+
     ''' <summary>A sends its updates, and B's send/receives bring an item of each of these subjects.</summary>
     Private Shared Sub UpdateReaches(ByVal b As Colleague, ByVal ParamArray subjects() As String)
         FTApplication.CurrentApplication.UpdateAll()
@@ -280,10 +288,7 @@ Public Class ProgramTests
         Using b As New Colleague(Fixture.Root, "colleague@localhost")
             ' A shares a calendar with one appointment, and B's send/receive brings it.
             Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Team", Redemption.rdoDefaultFolders.olFolderCalendar)
-            Dim first As Object = folder.Items.Add()
-            first.Subject = "Kick-off"
-            first.Start = Today.AddDays(1).AddHours(9)
-            first.Save()
+            AddAppointment(folder, "Kick-off", Today.AddDays(1).AddHours(9))
             ShareThroughWizard(folder, "colleague")
             SendReceive(b)
             Assert.NotEmpty(b.ItemsWithSubject("Kick-off"))
@@ -291,10 +296,7 @@ Public Class ProgramTests
             ' Later A adds two appointments, and B's next send/receive brings both. B's send/receive after
             ' that, while B still shows that receipt, returns and brings A's next change.
             For Each subject In {"Review", "Retro", "Wrap-up"}
-                Dim later As Object = folder.Items.Add()
-                later.Subject = subject
-                later.Start = Today.AddDays(2).AddHours(9)
-                later.Save()
+                AddAppointment(folder, subject, Today.AddDays(2).AddHours(9))
                 If subject = "Review" Then Continue For
                 UpdateReaches(b, subject)
             Next
@@ -324,10 +326,7 @@ Public Class ProgramTests
             ' Each receipt shows B's progress icon till five seconds pass without an update; then it
             ' ends, and his next send/receive brings A's next change.
             For Each subject In {"Standup", "Planning"}
-                Dim item As Object = folder.Items.Add()
-                item.Subject = subject
-                item.Start = Today.AddDays(8).AddHours(9)
-                item.Save()
+                AddAppointment(folder, subject, Today.AddDays(8).AddHours(9))
                 UpdateReaches(b, subject)
                 WaitFor(Function() ColleaguesTrayIcons().Count = 1)
             Next
@@ -365,10 +364,7 @@ Public Class ProgramTests
             Xdotool("key --window " & question & " Return")
             Dim subfolder As Redemption.RDOFolder = folder.Folders.Item("Milestones")
             WaitFor(Function() FTApplication.Database.GetUpdateable(subfolder.EntryID))
-            Dim item As Object = subfolder.Items.Add()
-            item.Subject = "Go-live"
-            item.Start = Today.AddDays(3).AddHours(9)
-            item.Save()
+            AddAppointment(subfolder, "Go-live", Today.AddDays(3).AddHours(9))
             UpdateReaches(b, "Go-live")
         End Using
     End Sub
@@ -405,10 +401,7 @@ Public Class ProgramTests
             Assert.True(move.IsDisposed)
             panel.cmdSave.PerformClick()
 
-            Dim item As Object = target.Items.Add()
-            item.Subject = "Moved on"
-            item.Start = Today.AddDays(4).AddHours(9)
-            item.Save()
+            AddAppointment(target, "Moved on", Today.AddDays(4).AddHours(9))
             UpdateReaches(b, "Moved on")
         End Using
     End Sub
@@ -522,10 +515,7 @@ Public Class ProgramTests
                         Return FTApplication.Database.GetRecipientString(folder.EntryID, False).Contains("third@localhost")
                     End Function)
 
-            Dim item As Object = folder.Items.Add()
-            item.Subject = "Agenda"
-            item.Start = Today.AddDays(5).AddHours(9)
-            item.Save()
+            AddAppointment(folder, "Agenda", Today.AddDays(5).AddHours(9))
             UpdateReaches(b, "Agenda")
             ' B's own change comes after his display of that receipt ends (five seconds without one),
             ' which sets the update point of what he received.
