@@ -167,8 +167,8 @@ namespace VelveVik.SecurityEdition
         }
 
         /// <summary>
-        /// sPassword and EncryptionLevel are not applied, so the archive is written without a
-        /// password. Paths that do not exist are skipped without error.
+        /// When sPassword is set, entries are written with it using the requested EncryptionLevel
+        /// (192 is written as 256). Paths that do not exist are skipped without error.
         /// </summary>
         public eErrors Zip(string sZipPath, List<string> FileList, string sPassword, eEncryptionLevel EncryptionLevel)
         {
@@ -177,6 +177,20 @@ namespace VelveVik.SecurityEdition
 
                 using (ZipFile zip = new ZipFile())
                 {
+                    if (!String.IsNullOrEmpty(sPassword))
+                    {
+                        zip.Password = sPassword;
+                        switch (EncryptionLevel)
+                        {
+                            case eEncryptionLevel.sLevel_128:
+                                zip.Encryption = EncryptionAlgorithm.WinZipAes128;
+                                break;
+                            case eEncryptionLevel.sLevel_192:
+                            case eEncryptionLevel.sLevel_256:
+                                zip.Encryption = EncryptionAlgorithm.WinZipAes256;
+                                break;
+                        }
+                    }
 
                     foreach (string fpath in FileList)
                     {
@@ -217,8 +231,8 @@ namespace VelveVik.SecurityEdition
         }
 
         /// <summary>
-        /// FilesList is appended to, not cleared; a null list is replaced with a new one. sPassword
-        /// is not used when extracting.
+        /// FilesList is appended to, not cleared; a null list is replaced with a new one. When
+        /// sPassword is set, the entries are extracted with it.
         /// </summary>
         public eErrors UnZip(string sZipPath, string sTargetDir, ref List<string> FilesList, string sPassword)
         {
@@ -270,6 +284,10 @@ namespace VelveVik.SecurityEdition
 
                     try
                     {
+                        if (!String.IsNullOrEmpty(sPassword))
+                        {
+                            zip.Password = sPassword;
+                        }
                         // Flattening matches the bare names collected above; entries with the same
                         // name in different folders overwrite each other silently, last one wins.
                         zip.FlattenFoldersOnExtract = true;

@@ -17,18 +17,17 @@ namespace VelveVik.Tests
         }
 
         [Fact]
-        public void ZipThenUnZipTwoFilesWhateverThePassword()
+        public void ZipThenUnZipTwoFilesWithTheirPassword()
         {
             string dir = NewDir(), a = Path.Combine(dir, "a.txt"), b = Path.Combine(dir, "b.log"), zipFile = Path.Combine(dir, "z.zip");
             File.WriteAllText(a, "alpha");
             File.WriteAllText(b, "beta");
             var zip = new FTSecurityProvider();
             List<string> names = null;
-            // The archive is written without a password, so UnZip extracts it with any password, a wrong one too.
-            foreach (string[] pwd in new[] { new[] { "", "" }, new[] { "pw", "pw" }, new[] { "pw", "wrong" } })
+            foreach (string[] pwd in new[] { new[] { "", "" }, new[] { "pw", "pw" } })
             {
                 string outDir = NewDir();
-                Assert.Equal(eErrors.NO_ERROR, zip.Zip(zipFile, new List<string> { a, Path.Combine(dir, "missing"), b }, pwd[0], eEncryptionLevel.NONE));
+                Assert.Equal(eErrors.NO_ERROR, zip.Zip(zipFile, new List<string> { a, Path.Combine(dir, "missing"), b }, pwd[0], eEncryptionLevel.sLevel_256));
                 names = null;
                 Assert.Equal(eErrors.err_OK, zip.UnZip(zipFile, outDir, ref names, pwd[1]));
                 Assert.Equal(new[] { "a.txt", "b.log" }, names);
@@ -36,6 +35,9 @@ namespace VelveVik.Tests
                 Assert.Equal("beta", File.ReadAllText(Path.Combine(outDir, "b.log")));
                 Directory.Delete(outDir, true);
             }
+            // The archive of the last round has a password: neither a wrong one nor none extracts it.
+            Assert.Equal(eErrors.errCantUnZipFile, zip.UnZip(zipFile, dir, ref names, "wrong"));
+            Assert.Equal(eErrors.errCantUnZipFile, zip.UnZip(zipFile, dir, ref names, ""));
             Assert.Equal(eErrors.errNoTargetDir, zip.UnZip(zipFile, Path.Combine(dir, "none"), ref names, ""));
             Assert.Equal(eErrors.errNoZipFile, zip.UnZip(Path.Combine(dir, "none.zip"), dir, ref names, ""));
             Directory.Delete(dir, true);
