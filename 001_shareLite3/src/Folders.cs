@@ -1,13 +1,13 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
 /// Coclass interface of the shared folder collection.
 /// </summary>
-[OLECOMSERVICES.ComImport]
-[OLECOMSERVICES.Guid("05DD14CA-FEC9-4E06-9302-E753C4D1E871")]
-[OLECOMSERVICES.CoClass(typeof(FoldersClass))]
+[ComImport]
+[Guid("05DD14CA-FEC9-4E06-9302-E753C4D1E871")]
+[CoClass(typeof(FoldersClass))]
 public interface Folders : IFolders
 {
 }

@@ -1,30 +1,30 @@
 using System;
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
 /// Dual interface of the session that ILibrary.Logon returns; it holds the shared folders, the
 /// storage files waiting to be mailed, and the map between universal item IDs and local EntryIDs.
 /// </summary>
-[OLECOMSERVICES.ComImport]
-[OLECOMSERVICES.TypeLibType(OLECOMSERVICES.TypeLibTypeFlags.FDual | OLECOMSERVICES.TypeLibTypeFlags.FNonExtensible | OLECOMSERVICES.TypeLibTypeFlags.FDispatchable)]
-[OLECOMSERVICES.Guid("4EB0095E-3EEA-40CE-8923-F6A244142462")]
-[OLECOMSERVICES.InterfaceType(OLECOMSERVICES.ComInterfaceType.InterfaceIsDual)]
+[ComImport]
+[TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
+[Guid("4EB0095E-3EEA-40CE-8923-F6A244142462")]
+[InterfaceType(ComInterfaceType.InterfaceIsDual)]
 public interface ISession2
 {
-   [OLECOMSERVICES.DispId(1)]
+   [DispId(1)]
    Folders Folders
    {
-      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface)]
+      [return: MarshalAs(UnmanagedType.Interface)]
       [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
       get;
    }
 
-   [OLECOMSERVICES.DispId(2)]
+   [DispId(2)]
    StorageFiles StorageFiles
    {
-      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface)]
+      [return: MarshalAs(UnmanagedType.Interface)]
       [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
       get;
    }
@@ -32,47 +32,47 @@ public interface ISession2
    /// <summary>
    /// Looks an item up by its universal ID, or by EntryID and StoreID when ID is omitted.
    /// </summary>
-   [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface)]
+   [return: MarshalAs(UnmanagedType.Interface)]
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(3)]
-   Item GetItemFromID([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object ID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object EntryID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Struct),OLECOMSERVICES.In(), OLECOMSERVICES.Optional()] object StoreID);
+   [DispId(3)]
+   Item GetItemFromID([MarshalAs(UnmanagedType.Struct),In(), Optional()] object ID, [MarshalAs(UnmanagedType.Struct),In(), Optional()] object EntryID, [MarshalAs(UnmanagedType.Struct),In(), Optional()] object StoreID);
 
    /// <summary>
    /// ID is the universal item ID.
    /// </summary>
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(4)]
-   void DeleteItem([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string ID);
+   [DispId(4)]
+   void DeleteItem([MarshalAs(UnmanagedType.BStr),In()] string ID);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(5)]
-   void ImportItem([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string ID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string EntryID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string StoreID);
+   [DispId(5)]
+   void ImportItem([MarshalAs(UnmanagedType.BStr),In()] string ID, [MarshalAs(UnmanagedType.BStr),In()] string EntryID, [MarshalAs(UnmanagedType.BStr),In()] string StoreID);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(6)]
-   void LockItem([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string EntryID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string StoreID, [OLECOMSERVICES.In()] bool Temporary);
+   [DispId(6)]
+   void LockItem([MarshalAs(UnmanagedType.BStr),In()] string EntryID, [MarshalAs(UnmanagedType.BStr),In()] string StoreID, [In()] bool Temporary);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(7)]
-   void UnlockItem([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string EntryID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string StoreID);
+   [DispId(7)]
+   void UnlockItem([MarshalAs(UnmanagedType.BStr),In()] string EntryID, [MarshalAs(UnmanagedType.BStr),In()] string StoreID);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(8)]
-   bool IsItemLocked([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string EntryID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string StoreID);
+   [DispId(8)]
+   bool IsItemLocked([MarshalAs(UnmanagedType.BStr),In()] string EntryID, [MarshalAs(UnmanagedType.BStr),In()] string StoreID);
 
    /// <summary>
    /// Tag is handed on unchanged to IShareLiteExt.onFolderReceived and onItemReceived.
    /// </summary>
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(9)]
-   void ProcessStorageFile([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string Path, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string Tag);
+   [DispId(9)]
+   void ProcessStorageFile([MarshalAs(UnmanagedType.BStr),In()] string Path, [MarshalAs(UnmanagedType.BStr),In()] string Tag);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(10)]
-   void ResumeJobs([OLECOMSERVICES.In()] int Flags);
+   [DispId(10)]
+   void ResumeJobs([In()] int Flags);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(11)]
+   [DispId(11)]
    void CancelResend();
 }
 }

@@ -1,5 +1,5 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
@@ -7,27 +7,27 @@ namespace shareLite3{
 /// and calls it back for every folder and item it sends or receives. Setting ignoreEvent to true
 /// makes the component skip that item.
 /// </summary>
-[OLECOMSERVICES.ComImport]
-[OLECOMSERVICES.TypeLibType(OLECOMSERVICES.TypeLibTypeFlags.FDual | OLECOMSERVICES.TypeLibTypeFlags.FNonExtensible | OLECOMSERVICES.TypeLibTypeFlags.FDispatchable)]
-[OLECOMSERVICES.Guid("3EF680C6-04F6-4A8C-8AF3-D47EBE9E2AF7")]
-[OLECOMSERVICES.InterfaceType(OLECOMSERVICES.ComInterfaceType.InterfaceIsDual)]
+[ComImport]
+[TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
+[Guid("3EF680C6-04F6-4A8C-8AF3-D47EBE9E2AF7")]
+[InterfaceType(ComInterfaceType.InterfaceIsDual)]
 public interface IShareLiteExt
 {
    /// <summary>
    /// Full path of the component's database file.
    /// </summary>
-   [OLECOMSERVICES.DispId(1)]
+   [DispId(1)]
    string DatabasePath
    {
-      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [return: MarshalAs(UnmanagedType.BStr)]
       [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
       get;
    }
 
-   [OLECOMSERVICES.DispId(2)]
+   [DispId(2)]
    string ProductCode
    {
-      [return: OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr)]
+      [return: MarshalAs(UnmanagedType.BStr)]
       [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
       get;
    }
@@ -37,30 +37,30 @@ public interface IShareLiteExt
    /// ISession2.ProcessStorageFile.
    /// </summary>
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(3)]
-   void onFolderReceived([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface),OLECOMSERVICES.In()] Folder Folder, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string tag);
+   [DispId(3)]
+   void onFolderReceived([MarshalAs(UnmanagedType.Interface),In()] Folder Folder, [MarshalAs(UnmanagedType.BStr),In()] string tag);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(4)]
-   void onItemAdded([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface),OLECOMSERVICES.In()] Item Item, [OLECOMSERVICES.In(), OLECOMSERVICES.Out()] ref bool ignoreEvent);
+   [DispId(4)]
+   void onItemAdded([MarshalAs(UnmanagedType.Interface),In()] Item Item, [In(), Out()] ref bool ignoreEvent);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(5)]
-   void onItemChanged([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface),OLECOMSERVICES.In()] Item Item, [OLECOMSERVICES.In(), OLECOMSERVICES.Out()] ref bool ignoreEvent);
+   [DispId(5)]
+   void onItemChanged([MarshalAs(UnmanagedType.Interface),In()] Item Item, [In(), Out()] ref bool ignoreEvent);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(6)]
-   void onItemDeleted([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface),OLECOMSERVICES.In()] Item Item, [OLECOMSERVICES.In(), OLECOMSERVICES.Out()] ref bool ignoreEvent);
+   [DispId(6)]
+   void onItemDeleted([MarshalAs(UnmanagedType.Interface),In()] Item Item, [In(), Out()] ref bool ignoreEvent);
 
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(7)]
-   void onItemReceived([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.Interface),OLECOMSERVICES.In()] Item Item, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string Tag, [OLECOMSERVICES.In(), OLECOMSERVICES.Out()] ref bool ignoreEvent);
+   [DispId(7)]
+   void onItemReceived([MarshalAs(UnmanagedType.Interface),In()] Item Item, [MarshalAs(UnmanagedType.BStr),In()] string Tag, [In(), Out()] ref bool ignoreEvent);
 
    /// <summary>
    /// Called after a received item has been written; ItemID is its local EntryID.
    /// </summary>
    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
-   [OLECOMSERVICES.DispId(8)]
-   void onPostprocess([OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string ItemID, [OLECOMSERVICES.MarshalAs(OLECOMSERVICES.UnmanagedType.BStr),OLECOMSERVICES.In()] string StoreID);
+   [DispId(8)]
+   void onPostprocess([MarshalAs(UnmanagedType.BStr),In()] string ItemID, [MarshalAs(UnmanagedType.BStr),In()] string StoreID);
 }
 }

@@ -3,7 +3,6 @@ namespace shareLite3
 using System;
 using System.Runtime.InteropServices;
 using ComTypes = System.Runtime.InteropServices.ComTypes;
-using System.Runtime.InteropServices;
 using System.Collections;
 
 	internal sealed partial class _ISession2Events_EventProvider : _ISession2Events_Event, IDisposable

@@ -1,12 +1,12 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
 /// Coclass interface of an item the component reports or looks up.
 /// </summary>
-[OLECOMSERVICES.ComImport]
-[OLECOMSERVICES.Guid("218C6102-441C-4262-937D-6658D2EDBF85")]
+[ComImport]
+[Guid("218C6102-441C-4262-937D-6658D2EDBF85")]
 public interface Item : IItem
 {
 }

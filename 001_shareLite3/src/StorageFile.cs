@@ -1,12 +1,12 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
 /// Coclass interface of a storage file.
 /// </summary>
-[OLECOMSERVICES.ComImport]
-[OLECOMSERVICES.Guid("DBDCAB5D-8868-4F6A-8F26-94FAE21B74F3")]
+[ComImport]
+[Guid("DBDCAB5D-8868-4F6A-8F26-94FAE21B74F3")]
 public interface StorageFile : IStorageFile
 {
 }

@@ -1,7 +1,7 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
-[OLECOMSERVICES.ComVisible(false)]
+[ComVisible(false)]
 public delegate void _IFolderEvents_ResendCompleteEventHandler();
 }

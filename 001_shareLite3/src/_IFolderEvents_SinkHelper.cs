@@ -1,12 +1,12 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
 /// Event sink that forwards the component's ResendComplete notification to a managed delegate.
 /// </summary>
-[OLECOMSERVICES.ClassInterface(OLECOMSERVICES.ClassInterfaceType.None)]
-[OLECOMSERVICES.TypeLibType(OLECOMSERVICES.TypeLibTypeFlags.FHidden)]
+[ClassInterface(ClassInterfaceType.None)]
+[TypeLibType(TypeLibTypeFlags.FHidden)]
 public sealed class _IFolderEvents_SinkHelper : _IFolderEvents
 {
    /// <summary>

@@ -1,13 +1,13 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
 /// Event sink for message store events; like the session sink it implements no callbacks and holds
 /// only the advise cookie.
 /// </summary>
-[OLECOMSERVICES.ClassInterface(OLECOMSERVICES.ClassInterfaceType.None)]
-[OLECOMSERVICES.TypeLibType(OLECOMSERVICES.TypeLibTypeFlags.FHidden)]
+[ClassInterface(ClassInterfaceType.None)]
+[TypeLibType(TypeLibTypeFlags.FHidden)]
 public sealed class _IMsgStoresEvents_SinkHelper : _IMsgStoresEvents
 {
    /// <summary>

@@ -1,9 +1,9 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
-[OLECOMSERVICES.ComEventInterface(typeof(_ISession2Events), typeof(_ISession2Events_EventProvider))]
-[OLECOMSERVICES.ComVisible(false)]
+[ComEventInterface(typeof(_ISession2Events), typeof(_ISession2Events_EventProvider))]
+[ComVisible(false)]
 public interface _ISession2Events_Event
 {
 }

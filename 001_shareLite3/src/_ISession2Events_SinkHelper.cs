@@ -1,13 +1,13 @@
 using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
-using OLECOMSERVICES = System.Runtime.InteropServices;
+using System.Runtime.InteropServices;
 
 namespace shareLite3{
 /// <summary>
 /// Event sink for session events; the interface declares no members this class must implement, so
 /// it only carries the connection cookie.
 /// </summary>
-[OLECOMSERVICES.ClassInterface(OLECOMSERVICES.ClassInterfaceType.None)]
-[OLECOMSERVICES.TypeLibType(OLECOMSERVICES.TypeLibTypeFlags.FHidden)]
+[ClassInterface(ClassInterfaceType.None)]
+[TypeLibType(TypeLibTypeFlags.FHidden)]
 public sealed class _ISession2Events_SinkHelper : _ISession2Events
 {
 /// <summary>
