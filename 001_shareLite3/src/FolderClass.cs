@@ -1,5 +1,4 @@
 using System;
-using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
 using System.Runtime.InteropServices;
 
 namespace shareLite3{

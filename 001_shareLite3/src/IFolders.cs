@@ -1,6 +1,5 @@
 using System;
 using System.Collections;
-using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
 using System.Runtime.InteropServices;
 
 namespace shareLite3{

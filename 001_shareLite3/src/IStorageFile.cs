@@ -1,4 +1,3 @@
-using OLECOMIFACES = System.Runtime.InteropServices.ComTypes;
 using System.Runtime.InteropServices;
 
 namespace shareLite3{
