@@ -12,7 +12,7 @@ using System.Collections;
 			ComTypes.IConnectionPoint pCP = null;
 			Guid tmp = new Guid(new byte[] { 0x1f, 0xd7, 0x7f, 0xe5, 0xc3, 0xc6, 0xc3, 0x45, 0x99, 0xb1, 0x43, 0x21, 0x4d, 0xe, 0xa3, 0x1c });
 			m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
-			m_ConnectionPoint = (ComTypes.IConnectionPoint)pCP;
+			m_ConnectionPoint = pCP;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 
@@ -42,7 +42,7 @@ using System.Collections;
 			ComTypes.IConnectionPoint pCP = null;
 			Guid tmp = new Guid(new byte[] { 0xcf, 0x3f, 0x75, 0x61, 0xa7, 0xe6, 0x87, 0x4e, 0x81, 0x48, 0x28, 0x3f, 0xf4, 0xd4, 0xa3, 0x04 });
 			m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
-			m_ConnectionPoint = (ComTypes.IConnectionPoint)pCP;
+			m_ConnectionPoint = pCP;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 
@@ -69,7 +69,7 @@ using System.Collections;
 			ComTypes.IConnectionPoint pCP = null;
 			Guid tmp = new Guid(new byte[] { 0xd9, 0xfb, 0x92, 0x19, 0x6a, 0xac, 0x6c, 0x42, 0xac, 0x58, 0x93, 0xa7, 0xa7, 0xfe, 0x2b, 0x2f });
 			m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
-			m_ConnectionPoint = (ComTypes.IConnectionPoint)pCP;
+			m_ConnectionPoint = pCP;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 
