@@ -30,12 +30,12 @@ namespace JaldaRel.Utils.Encryption
                 Rfc2898DeriveBytes _rfc2898DeriveBytes = new Rfc2898DeriveBytes(Password, _saltbytes);
                 _crypto.Key = _rfc2898DeriveBytes.GetBytes(_crypto.KeySize / 8);
                 _crypto.IV = _rfc2898DeriveBytes.GetBytes(_crypto.BlockSize / 8);
-                Byte[] _encrypted = Encoding.Unicode.GetBytes(Text);
+                Byte[] _plainBytes = Encoding.Unicode.GetBytes(Text);
                 using (MemoryStream _memoryStream = new MemoryStream())
                 {
                     using (CryptoStream _cryptoStream = new CryptoStream(_memoryStream, _crypto.CreateEncryptor(), CryptoStreamMode.Write))
                     {
-                        _cryptoStream.Write(_encrypted, 0, _encrypted.Length);
+                        _cryptoStream.Write(_plainBytes, 0, _plainBytes.Length);
                     }
 
                     _result = Convert.ToBase64String(_memoryStream.ToArray());
@@ -66,8 +66,8 @@ namespace JaldaRel.Utils.Encryption
                 {
                     using (CryptoStream _cryptoStream = new CryptoStream(_memoryStream, _crypto.CreateDecryptor(), CryptoStreamMode.Write))
                     {
-                        Byte[] _decrypted = Convert.FromBase64String(EncryptedText);
-                        _cryptoStream.Write(_decrypted, 0, _decrypted.Length);
+                        Byte[] _encryptedBytes = Convert.FromBase64String(EncryptedText);
+                        _cryptoStream.Write(_encryptedBytes, 0, _encryptedBytes.Length);
                     }
 
                     _result = Encoding.Unicode.GetString(_memoryStream.ToArray());
