@@ -339,7 +339,7 @@ namespace Redemption
             PathName = path;
             FileName = path.Substring(path.LastIndexOfAny(new[] { '/', '\\' }) + 1);
             Type = (rdoAttachmentType)type;
-            if (type != 4) data = File.ReadAllBytes(path);
+            if (type != (int)rdoAttachmentType.olByReference) data = File.ReadAllBytes(path);
         }
 
         internal RDOAttachment(RDOMail mail, RDOAttachment a)

@@ -117,13 +117,13 @@ namespace Redemption
         {
             var v = Tags.Value(m, ulPropTag);
             if (v == null || lpProp == null) return false;
-            var o = ((int)ulFuzzyLevel & 0x10000) != 0 ? CompareOptions.IgnoreCase : CompareOptions.None;
-            if (((int)ulFuzzyLevel & 0x20000) != 0) o |= CompareOptions.IgnoreNonSpace;
+            var o = ((int)ulFuzzyLevel & (int)ContentFuzzyLevel.FL_IGNORECASE) != 0 ? CompareOptions.IgnoreCase : CompareOptions.None;
+            if (((int)ulFuzzyLevel & (int)ContentFuzzyLevel.FL_IGNORENONSPACE) != 0) o |= CompareOptions.IgnoreNonSpace;
             var ci = CultureInfo.InvariantCulture.CompareInfo;
             string p = Convert.ToString(lpProp, CultureInfo.InvariantCulture), s = Convert.ToString(v, CultureInfo.InvariantCulture);
             var values = (ulPropTag & 0x1000) != 0 ? s.Split(',', ';').Select(x => x.Trim()) : new[] { s };
             int how = (int)ulFuzzyLevel & 0xF;
-            return values.Any(x => how == 1 ? ci.IndexOf(x, p, o) >= 0 : how == 2 ? ci.IsPrefix(x, p, o) : ci.Compare(x, p, o) == 0);
+            return values.Any(x => how == (int)ContentFuzzyLevel.FL_SUBSTRING ? ci.IndexOf(x, p, o) >= 0 : how == 2 ? ci.IsPrefix(x, p, o) : ci.Compare(x, p, o) == 0);
         }
     }
 
