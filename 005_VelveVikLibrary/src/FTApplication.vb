@@ -1199,21 +1199,21 @@ Public NotInheritable Class FTApplication
 
     Friend Function GetSecondInbox() As Redemption.RDOFolder
         Try
-            Dim newRegistry As String
+            Dim sSecondInboxID As String
 
             ' The second inbox is stored per profile as an entry ID in the value
             ' "<profile>_SecondInbox" under the default subkey. An empty value means there is
             ' none.
-            newRegistry = Registry.GetValue(RegistryPathDefault, RDOSession.ProfileName & "_SecondInbox", "")
+            sSecondInboxID = Registry.GetValue(RegistryPathDefault, RDOSession.ProfileName & "_SecondInbox", "")
 
-            If newRegistry.Length = 0 Then
+            If sSecondInboxID.Length = 0 Then
                 Return Nothing
             End If
 
             Dim secondInbox As Redemption.RDOFolder = Nothing
 
             Try
-                secondInbox = RDOSession.GetFolderFromID(newRegistry)
+                secondInbox = RDOSession.GetFolderFromID(sSecondInboxID)
             Catch
 
             End Try
@@ -1225,7 +1225,7 @@ Public NotInheritable Class FTApplication
                 For Each tStore As Redemption.RDOStore In RDOSession.Stores
 
                     Try
-                        secondInbox = tStore.GetFolderFromID(newRegistry)
+                        secondInbox = tStore.GetFolderFromID(sSecondInboxID)
                         If Not secondInbox Is Nothing Then Exit For
                     Catch
 
@@ -1729,7 +1729,7 @@ ErrorHandler:
             Dim sFullMsgClass As New Text.StringBuilder
             Dim objAttachInfo As New FileInfo(FilePath)
             Dim extensionReg As New FTRegistry
-            Dim newContact As Redemption.RDOMail
+            Dim newDocument As Redemption.RDOMail
 
             extensionReg.Init(FTRegistry.RegistryLocation.ClassesRoot)
 
@@ -1744,9 +1744,9 @@ ErrorHandler:
                 sFullMsgClass.Append("IPM.Document")
             End If
 
-            newContact = OutlookFolder.Items.Add()
+            newDocument = OutlookFolder.Items.Add()
 
-            With newContact
+            With newDocument
                 .MessageClass = sFullMsgClass.ToString
                 .Save()
                 .Attachments.Add(objAttachInfo.FullName)
@@ -1755,7 +1755,7 @@ ErrorHandler:
                 .Save()
             End With
 
-            Return newContact
+            Return newDocument
 
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")

@@ -212,7 +212,7 @@ Public Class FTDatabase
   ' Changes the flag for the specified folder
   Public Sub SetFlags(ByVal folderID As String, ByVal StoreID As String, ByVal flags As Integer)
 
-    Dim ex As New Boolean
+    Dim bInsert As New Boolean
 
       Me.Flags = Nothing
 
@@ -231,14 +231,14 @@ Public Class FTDatabase
                 command.CommandText = "UPDATE GeneralINFO SET flags = @flags WHERE folderID = @folderID"
                 command.Parameters.Add("@flags", DbType.Int32).Value = flags
               Else
-                ex = True
+                bInsert = True
               End If
             Else
-              ex = True
+              bInsert = True
             End If
           End Using
         End Using
-        If ex Then
+        If bInsert Then
           command.CommandText = "INSERT INTO GeneralINFO (folderID, corfoldID, updateable, import, readonly, flags, storeID, universalID) VALUES (@folderID,'', 0, 0, 0, @flags, @storeID, @universalID)"
           command.Parameters.Add("@flags", DbType.Int32).Value = flags
           command.Parameters.Add("@storeID", DbType.String).Value = StoreID
@@ -1193,15 +1193,15 @@ Public Class FTDatabase
         myCommand.ExecuteNonQuery()
         Exit Sub
       End If
-      Dim myCPFound As Boolean
-      Dim iTypeCP As Integer
-      iTypeCP = FTHelper.GetItemIndexByClass(Item.MessageClass)
+      Dim bEntryFound As Boolean
+      Dim iItemType As Integer
+      iItemType = FTHelper.GetItemIndexByClass(Item.MessageClass)
       myCommand.CommandText = "SELECT * FROM LogEntries WHERE itemId = @universalID"
       myCommand.Parameters.Add("@universalID", DbType.String).Value = strEntryId
       Using reader As SQLiteDataReader = myCommand.ExecuteReader()
-        myCPFound = reader.HasRows
+        bEntryFound = reader.HasRows
       End Using
-      If Not myCPFound Then
+      If Not bEntryFound Then
         myCommand.CommandText = "DELETE FROM LogEntries WHERE subject = '<{notset}>'"
         myCommand.ExecuteNonQuery()
         Exit Sub
@@ -1225,7 +1225,7 @@ Public Class FTDatabase
                 ' An empty subject is stored as a single space, so a completed row never keeps the
                 ' '<{notset}>' marker.
                 .Item("subject") = IIf(tmpSubject.ToString.Length = 0, " ", FTHelper.DoubleApostrophe(tmpSubject.ToString, False))
-                .Item("itemType") = iTypeCP
+                .Item("itemType") = iItemType
                 .Item("modificationDate") = Convert.ToDateTime(Item.LastModificationTime).ToString("yyyy-MM-dd HH:mm:ss")
                 Dim myinfoStr As String = GetInfoByItem(Item)
                 ' When GetInfoByItem returns nothing, the info column keeps its previous value.
@@ -1379,7 +1379,7 @@ Public Class FTDatabase
     Dim Task As Redemption.RDOTaskItem = Nothing
     Dim Mail As Redemption.RDOMail = Nothing
     Dim Activity As Redemption.RDOJournalItem = Nothing
-    Dim Mailbox As Redemption.RDOFolder = Nothing
+    Dim SentItems As Redemption.RDOFolder = Nothing
 
     Select Case Item.MessageClass
       Case "IPM.Appointment"
@@ -1413,18 +1413,18 @@ Public Class FTDatabase
       Case "IPM.Mail", "IPM.Post", "IPM.Note"
         Try
           Mail = CType(Item, Redemption.RDOMail)
-          Mailbox = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail)
+          SentItems = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail)
         Catch
         End Try
-        If Mail Is Nothing Or Mailbox Is Nothing Then Return ""
+        If Mail Is Nothing Or SentItems Is Nothing Then Return ""
         ' Mail in the default Sent Items folder shows its sent time; all other mail shows its
         ' received time.
-        If Mail.Parent.EntryID = Mailbox.EntryID Then
+        If Mail.Parent.EntryID = SentItems.EntryID Then
           minfo = "<SentDate>" + Mail.SentOn.ToString("short date") + " " + FTHelper.GetShortTimeString(Mail.SentOn) + "</SentDate>"
         Else
           minfo = "<receivedDate>" + Mail.ReceivedTime.ToString("short date") + " " + FTHelper.GetShortTimeString(Mail.ReceivedTime) + "</receivedDate>"
         End If
-        Mailbox = Nothing
+        SentItems = Nothing
         Mail = Nothing
       Case "IPM.Activity"
         Try

@@ -336,24 +336,24 @@ ErrorHandler:
         ElseIf minutes < 60 Then
             sReturn = minutes & " " & FTApplication.GetLocalizedText("mSystem", "minutes")
         ElseIf minutes >= 60 Then
-            Dim minutesTimes60 As Integer
+            Dim hours As Integer
             ' minutes / 60 is a floating division, and storing it in an Integer rounds half to
             ' even rather than truncating. So 90 gives 1.5, which rounds to 2, and the check below
             ' then finds 90 - 120 = -30 and steps back to 1 hour with 30 minutes left. 150 gives
             ' 2.5, which rounds to 2, leaving 30 with no correction.
-            minutesTimes60 = minutes / 60
+            hours = minutes / 60
 
-            If (minutes - (minutesTimes60 * 60)) >= 0 Then
-                minutes = minutes - (minutesTimes60 * 60)
+            If (minutes - (hours * 60)) >= 0 Then
+                minutes = minutes - (hours * 60)
             Else
-                minutesTimes60 = minutesTimes60 - 1
-                minutes = minutes - (minutesTimes60 * 60)
+                hours = hours - 1
+                minutes = minutes - (hours * 60)
             End If
 
-            If minutesTimes60 = 1 Then
+            If hours = 1 Then
                 sReturn = "1 " & FTApplication.GetLocalizedText("mSystem", "hour")
-            ElseIf minutesTimes60 > 1 Then
-                sReturn = minutesTimes60 & " " & FTApplication.GetLocalizedText("mSystem", "hours")
+            ElseIf hours > 1 Then
+                sReturn = hours & " " & FTApplication.GetLocalizedText("mSystem", "hours")
             End If
 
             sReturn = sReturn & " " & GetStringFromMinutes(minutes)
@@ -964,9 +964,9 @@ ErrorHandler:
     ''' values follow the item type numbering checked elsewhere, such as 1 for appointments and 2
     ''' for contacts.
     ''' </summary>
-    Public Shared Function GetItemIndexByClass(ByRef Class_Renamed As String) As Short
+    Public Shared Function GetItemIndexByClass(ByRef messageClass As String) As Short
         Try
-            Select Case Class_Renamed
+            Select Case messageClass
                 Case "IPM.Appointment"
                     Return 1
                 Case "IPM.Contact"
@@ -1130,18 +1130,18 @@ ErrorHandler:
     Public Shared Sub CreateRemovedMail(ByRef tData As frmManagement.STRUCT_REMOVEDMAIL)
         Try
 
-            Dim mail As Redemption.RDOMail, strMail As String
+            Dim mail As Redemption.RDOMail, sSubject As String
 
             ' The subject is the optional prefix, one space, and then the tech mail subject.
             If FTApplication.TechMailSubjectPrefix <> "" Then
-                strMail = FTApplication.TechMailSubjectPrefix & " "
+                sSubject = FTApplication.TechMailSubjectPrefix & " "
             Else
-                strMail = ""
+                sSubject = ""
             End If
-            strMail += FTApplication.TechMailSubject
+            sSubject += FTApplication.TechMailSubject
 
             mail = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderDrafts).Items.Add
-            mail.Subject = strMail
+            mail.Subject = sSubject
             mail.BCC = tData.tBCC
             Using sqlCmd As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                 sqlCmd.CommandText = "SELECT * FROM GeneralINFO WHERE folderID = @folderID"
@@ -1163,7 +1163,7 @@ ErrorHandler:
                                         vbCrLf & _
                                         "In order to see Microsoft Outlook shared data please download and install " & FTApplication.Title & " from the" & vbCrLf & _
                                         "link below: http://" & FTApplication.Title & ".vendor.example/" & IIf(FTApplication.Title = "ShareO", "try", "trytrial") & "_" & FTApplication.Title & ".asp" & vbCrLf & vbCrLf & _
-                                        "If this message is not in Inbox folder please move it there, and add an exception with the word" & vbCrLf & strMail & " to your Rules." & vbCrLf & vbCrLf & _
+                                        "If this message is not in Inbox folder please move it there, and add an exception with the word" & vbCrLf & sSubject & " to your Rules." & vbCrLf & vbCrLf & _
                                         "Please visit http://" & FTApplication.Title & ".vendor.example for additional information or support."
                             ' WasMail tells the caller a notice was built. The mail goes out only
                             ' when the folder has a GeneralINFO row with a non-empty column 1.
@@ -1263,7 +1263,7 @@ ErrorHandler:
 
     Public Shared Function Unsubscribe(ByRef folderID As String, ByRef SenderEmail As String) As Boolean
 
-        Dim mail As Redemption.RDOMail, tSendMail As String, strMail As String
+        Dim mail As Redemption.RDOMail, tSendMail As String, sSubject As String
 
         Try
 
@@ -1272,11 +1272,11 @@ ErrorHandler:
                 Try
 
                     If FTApplication.TechMailSubjectPrefix <> "" Then
-                        strMail = FTApplication.TechMailSubjectPrefix & " "
+                        sSubject = FTApplication.TechMailSubjectPrefix & " "
                     Else
-                        strMail = ""
+                        sSubject = ""
                     End If
-                    strMail += FTApplication.TechMailSubject
+                    sSubject += FTApplication.TechMailSubject
 
                     ' For "unknown", no notice is sent and only the local cleanup runs.
                     If SenderEmail <> "unknown" Then
@@ -1286,7 +1286,7 @@ ErrorHandler:
                         ' BCC comes from the Recipients table and its body needs GeneralINFO
                         ' column 1.
                         mail = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderDrafts).Items.Add
-                        mail.Subject = strMail
+                        mail.Subject = sSubject
                         mail.BCC = FTApplication.Database.GetRecipientString(folderID, False)
                         Using sqlCmd As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                             sqlCmd.CommandText = "SELECT * FROM GeneralINFO WHERE folderID = @folderID"
@@ -1476,7 +1476,7 @@ ErrorHandler:
                 If bSend Then
                     ' The tag is the 38-character braced GUID followed by "F", 39 characters in
                     ' all.
-                    Dim strTime As String = CreateGUID() & "F"
+                    Dim sJobID As String = CreateGUID() & "F"
 
                     oRDOFold = FTApplication.RDOSession.GetFolderFromID(copyID, copyStoreID)
                     ' An empty copy folder ends the method here, so neither a resend nor
@@ -1493,7 +1493,7 @@ ErrorHandler:
                     ' Update logs for this folder are ignored before the resend, so the items it
                     ' writes are not picked up as local changes.
                     FTApplication.CurrentApplication.AddFolderToIgnoreUpdateLogs(shrFldr.EntryID)
-                    shrFldr.ResendEx(copyID, FTApplication.ShareLiteExt, True, strTime, FTApplication.ManageProgressBar)
+                    shrFldr.ResendEx(copyID, FTApplication.ShareLiteExt, True, sJobID, FTApplication.ManageProgressBar)
                 Else
                     ' Without a full resend, only the recipient list is sent.
                     SendRecipients(copyID, False)
@@ -1567,22 +1567,22 @@ ErrorHandler:
     End Function
     Public Shared Sub RemoveReminders(ByVal folderID As String)
 
-        Dim ComboIndex As Short, Credential As String, oItem As Object, Answer As Short
+        Dim i As Short, sCaption As String, oItem As Object, Answer As Short
         Dim oFolder As Redemption.RDOFolder = Nothing
         On Error Resume Next
         oFolder = FTApplication.RDOSession.GetFolderFromID(folderID)
         On Error GoTo ErrorHandler
         If oFolder Is Nothing Then Exit Sub
 
-        Credential = FTApplication.Title & FTApplication.GetLocalizedText("mFormSubs", "msgbox3b")
-        Credential = Replace(Credential, "[FolderName]", oFolder.Name, , , CompareMethod.Text)
-        Answer = MessageBox.Show(FTApplication.GetLocalizedText("mFormSubs", "msgbox3a"), Credential, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+        sCaption = FTApplication.Title & FTApplication.GetLocalizedText("mFormSubs", "msgbox3b")
+        sCaption = Replace(sCaption, "[FolderName]", oFolder.Name, , , CompareMethod.Text)
+        Answer = MessageBox.Show(FTApplication.GetLocalizedText("mFormSubs", "msgbox3a"), sCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
 
         ' Nothing changes unless the user answers Yes.
         If Answer <> vbYes Then Exit Sub
-        For ComboIndex = 1 To oFolder.Items.Count
+        For i = 1 To oFolder.Items.Count
 
-            oItem = oFolder.Items.Item(ComboIndex)
+            oItem = oFolder.Items.Item(i)
 
             ' Errors on a single item are ignored, so one bad item does not stop the rest. Items
             ' without a reminder are skipped without saving.
@@ -1597,7 +1597,7 @@ NextStep:
             On Error GoTo ErrorHandler
             Application.DoEvents()
 
-        Next ComboIndex
+        Next i
 
         oItem = Nothing
         oFolder = Nothing

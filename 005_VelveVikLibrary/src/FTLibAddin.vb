@@ -236,25 +236,25 @@ Err_BlankAppointment:
 
         Try
             Dim tRec As CRecipient
-            Dim sss, sCur, sHello As String
+            Dim sRecipientData, sSubject, sBccList As String
 
-            sHello = ""
-            sCur = ""
-            sss = ""
+            sBccList = ""
+            sSubject = ""
+            sRecipientData = ""
             If (cNewRec Is Nothing And cOldRec Is Nothing) Then Return
 
             If (cNewRec IsNot Nothing) Then
                 For Each tRec In cNewRec.Values
-                    sHello = sHello & tRec.eMail & ";"
-                    sss = sss & tRec.Status & tRec.eMail & "|" & tRec.Name & ";"
+                    sBccList = sBccList & tRec.eMail & ";"
+                    sRecipientData = sRecipientData & tRec.Status & tRec.eMail & "|" & tRec.Name & ";"
                 Next
             End If
 
             If (cOldRec IsNot Nothing) Then
                 For Each tRec In cOldRec.Values
-                    If (InStr(sHello, tRec.eMail) = 0) Then
-                        sHello = sHello & tRec.eMail & ";"
-                        sss = sss & tRec.Status & tRec.eMail & "|" & tRec.Name & ";"
+                    If (InStr(sBccList, tRec.eMail) = 0) Then
+                        sBccList = sBccList & tRec.eMail & ";"
+                        sRecipientData = sRecipientData & tRec.Status & tRec.eMail & "|" & tRec.Name & ";"
                     End If
                 Next
             End If
@@ -262,12 +262,12 @@ Err_BlankAppointment:
             cMail = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderDrafts).Items.Add()
 
             If (FTApplication.TechMailSubjectPrefix <> "") Then
-                sCur = FTApplication.TechMailSubjectPrefix & " "
+                sSubject = FTApplication.TechMailSubjectPrefix & " "
             End If
-            sCur = sCur & FTApplication.TechMailSubject
+            sSubject = sSubject & FTApplication.TechMailSubject
 
-            cMail.Subject = sCur
-            cMail.BCC = sHello
+            cMail.Subject = sSubject
+            cMail.BCC = sBccList
             If (FTApplication.Registry.GetValue(FTApplication.RegistryPathDefault, "DoNotSendBody", "0") = "0") Then
                 cMail.Body = "This is a special message generated with " & FTApplication.Title & " software. Please do not delete! It will be" & Chr(13) & Chr(10) & _
                         "deleted automatically once processed." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
@@ -276,10 +276,10 @@ Err_BlankAppointment:
                         "In order to see Microsoft Outlook shared data please download and install " & FTApplication.Title & " from the" & Chr(13) & Chr(10) & _
                         "link below: http://" & FTApplication.Title & ".vendor.example/" & IIf(FTApplication.Title = "ShareO", "try", "trytrial") & "_" & FTApplication.Title & ".asp" & Chr(13) & Chr(10) & Chr(13) & _
                         Chr(10) & "If this message is not in Inbox folder please move it there, and add an exception with the word" & Chr(13) & Chr(10) & _
-                        sCur & " to your Rules." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please visit http://" & _
+                        sSubject & " to your Rules." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Please visit http://" & _
                         FTApplication.Title & ".vendor.example for additional information or support."
             End If
-            cMail.Body = cMail.Body & Chr(13) & Chr(13) & Replace(":ID1:" & ID1 & ":/ID1::ID2:" & ID2 & ":/ID2::Recipients:" & IIf(FTApplication.Database.IsFolderRights(sFolderID, CRecipient.eRights.OnlyView), "1", "0") & FTApplication.UserInfo.Email & "|" & FTApplication.UserInfo.FullName & ";" & sss & ":/Recipients::folderID:" & sFolderID & ":/folderID:", " ", "%20")
+            cMail.Body = cMail.Body & Chr(13) & Chr(13) & Replace(":ID1:" & ID1 & ":/ID1::ID2:" & ID2 & ":/ID2::Recipients:" & IIf(FTApplication.Database.IsFolderRights(sFolderID, CRecipient.eRights.OnlyView), "1", "0") & FTApplication.UserInfo.Email & "|" & FTApplication.UserInfo.FullName & ";" & sRecipientData & ":/Recipients::folderID:" & sFolderID & ":/folderID:", " ", "%20")
             cMail.Save()
             FTApplication.CurrentApplication.SafeSend(cMail, False)
         Catch ex As Exception
@@ -411,7 +411,7 @@ Err_BlankAppointment:
             Dim sCur, sName, sEmail, sFullPath, sPath, sStoreID As String
             Dim sJoinedCustomInfo() As String
             Dim bCanNotModify, bIsShared, bIsMerged, bIsNew, bIsInDeletedItems As Boolean
-            Dim sFolderUniversalID, sSenderName, sOldID As String
+            Dim sFolderEntryID, sSenderName, sOldID As String
 
             sCur = ""
             sOldID = ""
@@ -455,25 +455,25 @@ Err_BlankAppointment:
                 If IsRejectedFolder(sFullPath, sName, sEmail) = True Then Exit Sub
 
                 sPath = FTConverter.FolderPathDecode(sCur, sStoreID)
-                sFolderUniversalID = FTApplication.Database.GetEntryIDFromUniversalID(sOldID)
-                If (sFolderUniversalID.Length <> 0) Then
+                sFolderEntryID = FTApplication.Database.GetEntryIDFromUniversalID(sOldID)
+                If (sFolderEntryID.Length <> 0) Then
                     Try
                         'Try to get this folder from local PC
-                        oRDOFolder = FTApplication.RDOSession.GetFolderFromID(sFolderUniversalID)
+                        oRDOFolder = FTApplication.RDOSession.GetFolderFromID(sFolderEntryID)
                     Catch
                     End Try
                     If (oRDOFolder Is Nothing) Then 'User deleted folder
                         'Come Inside when don't have folder
                         '< Remove from all tables where reffering to this foldar
-                        FTApplication.Database.FolderID_RemCor(sFolderUniversalID)
+                        FTApplication.Database.FolderID_RemCor(sFolderEntryID)
                     Else
                         bIsInDeletedItems = FTHelper.IsInDeletedItems(oRDOFolder.EntryID)
                         'If we have it on local computer and it is in deleted items then clean it and import
                         If (bIsInDeletedItems = True) Then
                             '< Remove from all tables where reffering to this foldar
-                            FTApplication.Database.FolderID_RemCor(sFolderUniversalID)
+                            FTApplication.Database.FolderID_RemCor(sFolderEntryID)
                             Try
-                                FTApplication.ShareLiteSession.Folders.Remove(sFolderUniversalID)
+                                FTApplication.ShareLiteSession.Folders.Remove(sFolderEntryID)
                             Catch
                             End Try
                             Try
@@ -613,20 +613,20 @@ Err_BlankAppointment:
         Dim sCurC(2) As String
         Dim objRDOItem As Object = Nothing
         Dim conflictFolder As Object = Nothing
-        Dim backupFolder As String = ""
+        Dim sFolderID As String = ""
 
         Try
             sEntryID = Item.EntryID
             Dim sStoreID As String = Item.StoreID
 
             Try
-                backupFolder = Item.Folder.EntryID
+                sFolderID = Item.Folder.EntryID
                 objRDOItem = FTApplication.RDOSession.GetMessageFromID(Item.EntryID)
             Catch
             End Try
             FTApplication.Database.LogEntryStart(Item.ID, Item.Folder.EntryID, FTDatabase.ItemActions.ItemDeleted, Now(), "", Item.EntryID)
-            If Len(backupFolder) <> 0 Then
-                If (FTApplication.Database.IsFolderRights(backupFolder, CRecipient.eRights.FullNoDelete) = True) Then
+            If Len(sFolderID) <> 0 Then
+                If (FTApplication.Database.IsFolderRights(sFolderID, CRecipient.eRights.FullNoDelete) = True) Then
                     ignoreEvent = True
                     Exit Sub
                 End If
@@ -870,20 +870,20 @@ Err_BlankAppointment:
         Dim bIsBirthday As Boolean = False
         Dim oRecPattern As Object = Nothing
         Dim oTmpItem As Redemption.SafeAppointmentItem = Nothing
-        Dim sics As Short
+        Dim iRecurrenceType As Short
 
         Try
             If (polItem.IsRecurring = True) Then
                 oRecPattern = polItem.GetRecurrencePattern
-                sics = oRecPattern.RecurrenceType
+                iRecurrenceType = oRecPattern.RecurrenceType
             Else
-                sics = 0
+                iRecurrenceType = 0
             End If
 
             If (FTHelper.IsItemClass(polItem.MessageClass, Redemption.rdoItemType.olAppointmentItem) = True) Then
                 oTmpItem = New Redemption.SafeAppointmentItem
                 oTmpItem.Item = polItem
-                If (polItem.Categories = FTApplication.GetLocalizedText("CLibAddin", "Birthday") Or StrComp(Right(polItem.Subject, 8), FTApplication.GetLocalizedText("CLibAddin", "Birthday"), CompareMethod.Text) = 0) And (sics = 5) Then
+                If (polItem.Categories = FTApplication.GetLocalizedText("CLibAddin", "Birthday") Or StrComp(Right(polItem.Subject, 8), FTApplication.GetLocalizedText("CLibAddin", "Birthday"), CompareMethod.Text) = 0) And (iRecurrenceType = 5) Then
                     bIsBirthday = True
                 End If
             End If
@@ -900,19 +900,19 @@ Err_BlankAppointment:
 
         Dim oRecPattern As Object = Nothing
         Dim oTmpItem As Redemption.SafeAppointmentItem = Nothing
-        Dim sics As Short
+        Dim iRecurrenceType As Short
 
         Try
             If (polItem.IsRecurring = True) Then
                 oRecPattern = polItem.GetRecurrencePattern
-                sics = oRecPattern.RecurrenceType
+                iRecurrenceType = oRecPattern.RecurrenceType
             Else
-                sics = 0
+                iRecurrenceType = 0
             End If
             oTmpItem = New Redemption.SafeAppointmentItem
             If FTHelper.IsItemClass(polItem.MessageClass, Redemption.rdoItemType.olAppointmentItem) = True Then
                 oTmpItem.Item = polItem
-                If (StrComp(Right(polItem.Subject, 11), FTApplication.GetLocalizedText("CLibAddin", "Anniversary"), CompareMethod.Text) = 0 Or polItem.Categories = FTApplication.GetLocalizedText("CLibAddin", "Anniversary")) And (sics = 5) Then
+                If (StrComp(Right(polItem.Subject, 11), FTApplication.GetLocalizedText("CLibAddin", "Anniversary"), CompareMethod.Text) = 0 Or polItem.Categories = FTApplication.GetLocalizedText("CLibAddin", "Anniversary")) And (iRecurrenceType = 5) Then
                     IsAnniversary = True
                 End If
             End If
@@ -1325,13 +1325,13 @@ Err_BlankAppointment:
 
     Private Sub RestrictTable(ByVal Table As Object) Implements shareLite3.IShareLiteRestrict.RestrictTable
 
-        Dim iTimeFilter, bIsFilterSet, bDeletedIsMy, bReceivedIsMy, bJunkIsMy As Boolean
-        Dim bSubjectFilter, bSizeFilter, bEMAILSFilter, bAttachFilter, bCATEGORIESFilter, bImportanceFilter As Boolean
+        Dim bFilterByModified, bResend, bCompleted, bDeferred, bFilterBySenders As Boolean
+        Dim bFilterByStatus, bNotStarted, bFilterByCategories, bOnlyFuture, bInclude, bInProgress As Boolean
         Dim bWasAtLeast1Item As Boolean
-        Dim iFilterMustBeSent As Date
+        Dim dtChangedFrom As Date
         Dim objFolder As Redemption.RDOFolder = Nothing
         Dim oRestrict As Redemption.TableFilter = Nothing
-        Dim bResend, bRestrictionAdded As Boolean
+        Dim bDoNotSendAtt, bRestrictionAdded As Boolean
         Dim obj As Redemption.MAPITable = Nothing
         Dim oTable As Object = Nothing
         Dim objRestr, restr_attendee, restr_SentTime, restr_fin1, restr_fin2, restr_fin3, restr_fin4 As Object
@@ -1353,7 +1353,7 @@ Err_BlankAppointment:
         Dim rCategory As FTCategory = Nothing
         Dim folder As FTFolder = Nothing
         Dim foundFlagResend As Boolean = False
-        Dim filterTime As DateTime
+        Dim dtInFuture As DateTime
 
         Try
             obj = New Redemption.MAPITable
@@ -1415,13 +1415,13 @@ Err_BlankAppointment:
             End If
 
             iItemType = objFolder.DefaultItemType
-            If (frmWizard.GetFilter(bIsFilterSet, iTimeFilter, iFilterMustBeSent, bSubjectFilter, bDeletedIsMy, bSizeFilter, bImportanceFilter, bReceivedIsMy, bAttachFilter, bJunkIsMy, rs, bEMAILSFilter, bCATEGORIESFilter, rsCateg, bResend, filterTime) = False) Then
-                FTHelper.AskToFilter(objFolder, bIsFilterSet, iItemType, iTimeFilter, iFilterMustBeSent, bSubjectFilter, bDeletedIsMy, bSizeFilter, bImportanceFilter, bReceivedIsMy, bAttachFilter, bJunkIsMy, rs, bEMAILSFilter, bCATEGORIESFilter, rsCateg, bResend, False, filterTime, True)
+            If (frmWizard.GetFilter(bResend, bFilterByModified, dtChangedFrom, bFilterByStatus, bCompleted, bNotStarted, bInProgress, bDeferred, bOnlyFuture, bFilterBySenders, rs, bFilterByCategories, bInclude, rsCateg, bDoNotSendAtt, dtInFuture) = False) Then
+                FTHelper.AskToFilter(objFolder, bResend, iItemType, bFilterByModified, dtChangedFrom, bFilterByStatus, bCompleted, bNotStarted, bInProgress, bDeferred, bOnlyFuture, bFilterBySenders, rs, bFilterByCategories, bInclude, rsCateg, bDoNotSendAtt, False, dtInFuture, True)
             Else
                 bWasAtLeast1Item = True
                 FTWizardProgressBar.NeedToSendFolder = True
             End If
-            If (bIsFilterSet = False) Then '< Newly created user 
+            If (bResend = False) Then '< Newly created user 
                 restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                 restr_SentTime.relop = Redemption.PropsRelop.RELOP_GE
                 restr_SentTime.ulPropTag = 805830720
@@ -1435,7 +1435,7 @@ Err_BlankAppointment:
                     iArrayInAppSubj = GetProperty(99, objFolder, 1)
 
                     restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_OR)
-                    If (bAttachFilter = True) Then
+                    If (bOnlyFuture = True) Then
                         restr_attendee = restr_SentTime.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_attendee.relop = Redemption.PropsRelop.RELOP_GE
                         restr_attendee.ulPropTag = iArraySubj
@@ -1449,33 +1449,33 @@ Err_BlankAppointment:
                         restr_attendee = restr_SentTime.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_attendee.relop = Redemption.PropsRelop.RELOP_GE
                         restr_attendee.ulPropTag = iArraySubj
-                        restr_attendee.lpProp = iFilterMustBeSent.ToUniversalTime()
+                        restr_attendee.lpProp = dtChangedFrom.ToUniversalTime()
                         restr_fin1 = restr_SentTime.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_fin1.relop = Redemption.PropsRelop.RELOP_GE
                         restr_fin1.ulPropTag = iArrayInAppSubj
-                        restr_fin1.lpProp = iFilterMustBeSent.ToUniversalTime()
+                        restr_fin1.lpProp = dtChangedFrom.ToUniversalTime()
                         bRestrictionAdded = True
                     End If
                     If (bRestrictionAdded = True) Then
                         oRestrict.Restrict()
                     End If
                 Case Redemption.rdoItemType.olJournalItem
-                    If (iTimeFilter = True) Then
+                    If (bFilterByModified = True) Then
                         restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_SentTime.relop = Redemption.PropsRelop.RELOP_GE
                         restr_SentTime.ulPropTag = 805830720
-                        restr_SentTime.lpProp = iFilterMustBeSent.ToUniversalTime()
+                        restr_SentTime.lpProp = dtChangedFrom.ToUniversalTime()
                         bRestrictionAdded = True
                     End If
                     If (bRestrictionAdded = True) Then
                         oRestrict.Restrict()
                     End If
                 Case Redemption.rdoItemType.olNoteItem
-                    If (iTimeFilter = True) Then
+                    If (bFilterByModified = True) Then
                         restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_SentTime.relop = Redemption.PropsRelop.RELOP_GE
                         restr_SentTime.ulPropTag = 805830720
-                        restr_SentTime.lpProp = iFilterMustBeSent.ToUniversalTime()
+                        restr_SentTime.lpProp = dtChangedFrom.ToUniversalTime()
                         bRestrictionAdded = True
                     End If
                     If (bRestrictionAdded = True) Then
@@ -1483,35 +1483,35 @@ Err_BlankAppointment:
                     End If
                 Case Redemption.rdoItemType.olTaskItem
                     iArraySubj = GetProperty(3, objFolder, 1)
-                    If (bDeletedIsMy = False) Then
+                    If (bCompleted = False) Then
                         restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_SentTime.relop = Redemption.PropsRelop.RELOP_NE
                         restr_SentTime.ulPropTag = iArraySubj
                         restr_SentTime.lpProp = 2
                         bRestrictionAdded = True
                     End If
-                    If (bSizeFilter = False) Then
+                    If (bNotStarted = False) Then
                         restr_attendee = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_attendee.relop = Redemption.PropsRelop.RELOP_NE
                         restr_attendee.ulPropTag = iArraySubj
                         restr_attendee.lpProp = 0
                         bRestrictionAdded = True
                     End If
-                    If (bSubjectFilter = False) Then
+                    If (bFilterByStatus = False) Then
                         restr_fin1 = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_fin1.relop = Redemption.PropsRelop.RELOP_NE
                         restr_fin1.ulPropTag = iArraySubj
                         restr_fin1.lpProp = 3
                         bRestrictionAdded = True
                     End If
-                    If (bImportanceFilter = False) Then
+                    If (bInProgress = False) Then
                         restr_fin2 = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_fin2.relop = Redemption.PropsRelop.RELOP_NE
                         restr_fin2.ulPropTag = iArraySubj
                         restr_fin2.lpProp = 1
                         bRestrictionAdded = True
                     End If
-                    If (bReceivedIsMy = False) Then
+                    If (bDeferred = False) Then
                         restr_fin3 = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_fin3.relop = Redemption.PropsRelop.RELOP_NE
                         restr_fin3.ulPropTag = iArraySubj
@@ -1522,22 +1522,22 @@ Err_BlankAppointment:
                         oRestrict.Restrict()
                     End If
                 Case Redemption.rdoItemType.olMailItem
-                    If (iTimeFilter = True) Then
+                    If (bFilterByModified = True) Then
                         If objFolder.Name = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail).Name Then
                             restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                             restr_SentTime.relop = Redemption.PropsRelop.RELOP_GE
                             restr_SentTime.ulPropTag = 235274304
-                            restr_SentTime.lpProp = iFilterMustBeSent.ToUniversalTime()
+                            restr_SentTime.lpProp = dtChangedFrom.ToUniversalTime()
                             bRestrictionAdded = True
                         Else
                             restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                             restr_SentTime.relop = Redemption.PropsRelop.RELOP_GE
                             restr_SentTime.ulPropTag = 235274304
-                            restr_SentTime.lpProp = iFilterMustBeSent.ToUniversalTime()
+                            restr_SentTime.lpProp = dtChangedFrom.ToUniversalTime()
                             bRestrictionAdded = True
                         End If
                     End If
-                    If (bJunkIsMy = True) Then
+                    If (bFilterBySenders = True) Then
                         If objFolder.Name = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail).Name Then
                             If rs IsNot Nothing Then
                                 For Each objRecipient In rs
@@ -1563,22 +1563,22 @@ Err_BlankAppointment:
                     If (bRestrictionAdded = True) Then
                         oRestrict.Restrict()
                     End If
-                    If (bResend = True) Then
+                    If (bDoNotSendAtt = True) Then
                         'Write filter parameters to database
-                        FTApplication.Database.CreateFilter(sFilterId, iItemType, iTimeFilter, iFilterMustBeSent, bSubjectFilter, bDeletedIsMy, bSizeFilter, bImportanceFilter, bReceivedIsMy, bAttachFilter, bJunkIsMy, rs, bEMAILSFilter, bCATEGORIESFilter, rsCateg, bResend, filterTime)
+                        FTApplication.Database.CreateFilter(sFilterId, iItemType, bFilterByModified, dtChangedFrom, bFilterByStatus, bCompleted, bNotStarted, bInProgress, bDeferred, bOnlyFuture, bFilterBySenders, rs, bFilterByCategories, bInclude, rsCateg, bDoNotSendAtt, dtInFuture)
                     End If
                 Case Redemption.rdoItemType.olContactItem
-                    If (iTimeFilter = True) Then
+                    If (bFilterByModified = True) Then
                         restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_SentTime.relop = Redemption.PropsRelop.RELOP_GE
                         restr_SentTime.ulPropTag = 805830720
-                        restr_SentTime.lpProp = iFilterMustBeSent.ToUniversalTime()
+                        restr_SentTime.lpProp = dtChangedFrom.ToUniversalTime()
                         bRestrictionAdded = True
                     End If
                     'In contact folder the categories of contact are restricted
-                    If (bEMAILSFilter = True) Then
+                    If (bFilterByCategories = True) Then
                         iArraySubj = GetProperty(2, objFolder, 1)
-                        If (bCATEGORIESFilter = True) Then
+                        If (bInclude = True) Then
                             If Not rsCateg Is Nothing Then
                                 For Each rCategory In rsCateg
                                     restr_fin4 = objRestr.add(Redemption.RestrictionKind.RES_OR)
