@@ -60,12 +60,12 @@ Public Class FTConverter
 	''' Reads the type number of the last segment, e.g. 10 from "...$\$10$/$:EndOfPath:". It returns
 	''' 0 if this cannot be parsed.
 	''' </summary>
-	Private Shared Function GetLastDigit(ByVal tStr As String) As Short
+	Private Shared Function GetLastFolderType(ByVal tStr As String) As Short
 		On Error GoTo L0
 		Dim tPos1, tPos2 As Short
 		tPos1 = InStr(tStr, "$/$:EndOfPath:")
 		tPos2 = InStrRev(tStr, "$\$", tPos1) + 3
-		GetLastDigit = Convert.ToInt32(Mid(tStr, tPos2, tPos1 - tPos2))
+		GetLastFolderType = Convert.ToInt32(Mid(tStr, tPos2, tPos1 - tPos2))
 L0:
 	End Function
 
@@ -74,7 +74,7 @@ L0:
 		Dim FolderPathPos As Short
 		If tStr = "" Then Return ""
 		' ShareContacts accepts only paths whose last folder type is 2 or 10.
-		If FTApplication.Title = "ShareContacts" AndAlso Not (GetLastDigit(tStr) = 2) And Not (GetLastDigit(tStr) = 10) Then Return ""
+		If FTApplication.Title = "ShareContacts" AndAlso Not (GetLastFolderType(tStr) = 2) And Not (GetLastFolderType(tStr) = 10) Then Return ""
 		FolderPathPos = InStr(tStr, vbNewLine) - 1
 		folderID = Left(tStr, FolderPathPos)
 		' The +3 skips the CR LF pair. The result keeps the trailing "$/$".

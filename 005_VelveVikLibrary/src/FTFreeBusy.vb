@@ -473,12 +473,12 @@ Public Class FTFreeBusy
         Dim j As Short
         Dim objContact As Object
 
-        Dim e As String
+        Dim sContactEmail As String
         Dim objFB As FTSendReceiveFB
 
 
         Try
-            e = ""
+            sContactEmail = ""
             objFB = New FTSendReceiveFB
 
             Dim objFolder As Redemption.RDOFolder = Nothing
@@ -523,19 +523,19 @@ Public Class FTFreeBusy
                     For i = 1 To iCount
                         objContact.Item = FTApplication.RDOSession.GetDefaultFolder((Redemption.rdoDefaultFolders.olFolderContacts)).Items.Item(i)
                         If StrComp(objContact.FirstName, List.Item(j).Text, vbTextCompare) = 0 Then
-                            e = objContact.Email1Address
+                            sContactEmail = objContact.Email1Address
                             Exit For
                         End If
                     Next
 
                     iRepEmail = FTApplication.UserInfo.Email
-                    If StrComp(iRepEmail, e, vbTextCompare) = 0 Then
+                    If StrComp(iRepEmail, sContactEmail, vbTextCompare) = 0 Then
                         Continue For
                     End If
-                    If AccountExist(e) = True Then
+                    If AccountExist(sContactEmail) = True Then
                         Continue For
                     End If
-                    AddNewUser(List.Item(j).Text, e, Today(), 0)
+                    AddNewUser(List.Item(j).Text, sContactEmail, Today(), 0)
                 End If
 
             Next

@@ -86,7 +86,7 @@ Public Class FTInfoFile
         Dim iFile As Integer
         Dim sFile As String = ""
         Dim sLine As String
-        Dim dt As String = ""
+        Dim sSendDir As String = ""
 
         sLine = ""
         ' Returns an empty string when the folder is Nothing, has no recipient rows, or any step
@@ -112,7 +112,7 @@ Public Class FTInfoFile
                         ' The timestamp goes down to seconds, so repeated sends of the same folder
                         ' get different names.
                         sFile = "INFO_" & oFolder.Name & "_" & Now.ToString("yyyyMMddHHmmss") & ".txt"
-                        dt = FTApplication.PersonalDir & "Temp\Sending\"
+                        sSendDir = FTApplication.PersonalDir & "Temp\Sending\"
                         Try
                             If IO.File.Exists(sFile) Then
                                 Kill(sFile)
@@ -121,7 +121,7 @@ Public Class FTInfoFile
                         End Try
 
                         iFile = FreeFile()
-                        FileOpen(iFile, dt & sFile, OpenMode.Output)
+                        FileOpen(iFile, sSendDir & sFile, OpenMode.Output)
 
                         ' The line layout is fixed: header, then folderInfo, then sender, then one
                         ' line per recipient. InitFile reads by line position, so keep this order
@@ -162,8 +162,8 @@ Public Class FTInfoFile
 
                         FileClose(iFile)
                         ' The path is returned only if the file is present after closing.
-                        If IO.File.Exists(dt & sFile) Then
-                            Return (dt & sFile)
+                        If IO.File.Exists(sSendDir & sFile) Then
+                            Return (sSendDir & sFile)
                         End If
                     End Using
                 End Using

@@ -13,8 +13,8 @@ Partial Public Class FTLib4Dups
 #End Region
 
 #Region "Class variables"
-    Private q As String
-    Private r As String
+    Private _lastLoggedItemID As String
+    Private _lastLoggedBaseID As String
 #End Region
 
 #Region "Validate contacts for merge"
@@ -89,14 +89,14 @@ Partial Public Class FTLib4Dups
             Using srLogMerge As New IO.StreamWriter(FTApplication.PersonalDir & "Lib4Dups.log", True)
                 ' A header is written only when both EntryIDs differ from the last logged pair.
                 ' Further messages for the same pair go under one header.
-                If oBaseItem.EntryID <> r And oItem.EntryID <> q Then
+                If oBaseItem.EntryID <> _lastLoggedBaseID And oItem.EntryID <> _lastLoggedItemID Then
                     srLogMerge.WriteLine("=======================================================")
                     srLogMerge.WriteLine(Now.ToString)
                     srLogMerge.WriteLine("Base item = " & oBaseItem.Subject & " ID = " & oBaseItem.EntryID)
                     srLogMerge.WriteLine("Temp item = " & oItem.Subject & " ID = " & oItem.EntryID)
                     srLogMerge.WriteLine("-------------------------------------------------------")
-                    r = oBaseItem.EntryID
-                    q = oItem.EntryID
+                    _lastLoggedBaseID = oBaseItem.EntryID
+                    _lastLoggedItemID = oItem.EntryID
                 End If
                 ' An empty message adds nothing after the header.
                 If Len(sMessage) Then

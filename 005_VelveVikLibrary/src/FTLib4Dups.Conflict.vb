@@ -10,14 +10,14 @@ Partial Public Class FTLib4Dups
     ''' </summary>
     Private Function Conflict(ByVal ReceivedItem As RDOMail, ByVal foundItemsList As List(Of RDOMail), Optional ByVal sIdentificator As String = "") As Int16 'short
         Try
-            Dim iduid As Integer
+            Dim iPropTag As Integer
             Dim oBackupConflictFolder As RDOFolder = Nothing
             If ReceivedItem Is Nothing Or foundItemsList.Count = 0 Then Return -100
             oBackupConflictFolder = GetBackupConflictFolder(False, False)
             If oBackupConflictFolder Is Nothing Then Exit Function
             ' Adding 30 (0x1E, the MAPI string type) to the named-property ID gives a string
             ' property tag in the public-strings set.
-            iduid = ReceivedItem.GetIDsFromNames("{00020329-0000-0000-C000-000000000046}", "Lib4Dups_Identification") + 30
+            iPropTag = ReceivedItem.GetIDsFromNames("{00020329-0000-0000-C000-000000000046}", "Lib4Dups_Identification") + 30
             Dim oFolderItems As RDOItems = oBackupConflictFolder.Items
             ' Full-string, case-insensitive match on the identifier selects the conflict copies
             ' left by earlier runs for the same identifier.
@@ -25,7 +25,7 @@ Partial Public Class FTLib4Dups
             Dim oRestrAnd As Object = oFolderFilter.SetKind(RestrictionKind.RES_AND)
             Dim oRestrItem As Object = oRestrAnd.add(RestrictionKind.RES_CONTENT)
             oRestrItem.ulFuzzyLevel = ContentFuzzyLevel.FL_IGNORECASE
-            oRestrItem.ulPropTag = iduid
+            oRestrItem.ulPropTag = iPropTag
             oRestrItem.lpProp = sIdentificator
             oFolderFilter.Restrict()
 
@@ -57,15 +57,15 @@ Partial Public Class FTLib4Dups
             ' The identifier written here lets the filter above find and replace this copy when
             ' the next conflict arrives.
             ReceivedItem.UnRead = True
-            oMAPI.HrSetOneProp(ReceivedItem.MAPIOBJECT, iduid, sIdentificator, True)
+            oMAPI.HrSetOneProp(ReceivedItem.MAPIOBJECT, iPropTag, sIdentificator, True)
             Dim iStep As Integer = 0
             ' Links are numbered from 1 in list order, so two originals give
             ' Lib4Dups_LinkToOriginal_1 and _2.
             For Each oFoundItem As RDOMail In foundItemsList
                 LogMerge(ReceivedItem, ReceivedItem, FTApplication.DebugMode, "Original ID = " & oFoundItem.EntryID)
                 iStep += 1
-                iduid = ReceivedItem.GetIDsFromNames("{00020329-0000-0000-C000-000000000046}", "Lib4Dups_LinkToOriginal_" & iStep) + 30
-                oMAPI.HrSetOneProp(ReceivedItem.MAPIOBJECT, iduid, oFoundItem.EntryID, True)
+                iPropTag = ReceivedItem.GetIDsFromNames("{00020329-0000-0000-C000-000000000046}", "Lib4Dups_LinkToOriginal_" & iStep) + 30
+                oMAPI.HrSetOneProp(ReceivedItem.MAPIOBJECT, iPropTag, oFoundItem.EntryID, True)
             Next
 
             oMAPI.Cleanup()
@@ -150,8 +150,8 @@ Partial Public Class FTLib4Dups
         Try
             Dim oReceivedRP As RDORecurrencePattern = Nothing
             Dim oExistingRP As RDORecurrencePattern = Nothing
-            Dim o1 As rdoRecurrenceType
-            Dim o2 As rdoRecurrenceType
+            Dim receivedType As rdoRecurrenceType
+            Dim existingType As rdoRecurrenceType
             If ReceivedItem Is Nothing Or ExistingItem Is Nothing Then Return False
             ' Message class must match exactly, so any other class, subclasses included, returns
             ' False.
@@ -163,10 +163,10 @@ Partial Public Class FTLib4Dups
                     oExistingRP = oExistingAppt.GetRecurrencePattern
                     Try
                         ' -1 stays in place when reading the recurrence type throws.
-                        o1 = -1
-                        o2 = -1
-                        o1 = oReceivedRP.RecurrenceType
-                        o2 = oExistingRP.RecurrenceType
+                        receivedType = -1
+                        existingType = -1
+                        receivedType = oReceivedRP.RecurrenceType
+                        existingType = oExistingRP.RecurrenceType
                     Catch
                     End Try
                 Case "IPM.Task"
@@ -175,18 +175,18 @@ Partial Public Class FTLib4Dups
                     oReceivedRP = oReceivedTask.GetRecurrencePattern
                     oExistingRP = oExistingTask.GetRecurrencePattern
                     Try
-                        o1 = -1
-                        o2 = -1
-                        o1 = oReceivedRP.RecurrenceType
-                        o2 = oExistingRP.RecurrenceType
+                        receivedType = -1
+                        existingType = -1
+                        receivedType = oReceivedRP.RecurrenceType
+                        existingType = oExistingRP.RecurrenceType
                     Catch
                     End Try
                 Case Else
                     Return False
             End Select
             ' If either type could not be read, the items match only when neither could.
-            If o1 = -1 Or o2 = -1 Then
-                If o1 <> o2 Then Return False Else Return True
+            If receivedType = -1 Or existingType = -1 Then
+                If receivedType <> existingType Then Return False Else Return True
             End If
             If oReceivedRP.RecurrenceType = oExistingRP.RecurrenceType Then
                 ' Exceptions are compared by count only, and Description ignores case.

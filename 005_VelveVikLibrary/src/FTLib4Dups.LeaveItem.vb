@@ -150,7 +150,7 @@ ErrHandler:
     Private Function LeaveItem(ByVal ReceivedItem As RDOMail, ByVal foundItemsList As List(Of RDOMail), Optional ByVal bLeaveExisting As Boolean = False, Optional ByVal sIdentificator As String = "") As Short
         Try
             Dim sEntryID As String
-            Dim newFolderId As String = ""
+            Dim sShareLiteItemID As String = ""
 
             If ReceivedItem Is Nothing Or foundItemsList.Count = 0 Then Exit Function
 
@@ -158,17 +158,17 @@ ErrHandler:
                 For Each Item As RDOMail In foundItemsList
                     Try
                         Try
-                            newFolderId = FTApplication.ShareLiteSession.GetItemFromID(, Item.EntryID, Item.Parent.StoreID).ID
+                            sShareLiteItemID = FTApplication.ShareLiteSession.GetItemFromID(, Item.EntryID, Item.Parent.StoreID).ID
                         Catch
                         End Try
 
-                        If newFolderId.Length <> 0 Then FTApplication.ShareLiteSession.DeleteItem(newFolderId)
+                        If sShareLiteItemID.Length <> 0 Then FTApplication.ShareLiteSession.DeleteItem(sShareLiteItemID)
 
-                        ' If this lookup fails, newFolderId keeps the found item's ID from above,
+                        ' If this lookup fails, sShareLiteItemID keeps the found item's ID from above,
                         ' or "" if that lookup failed too.
                         Try
-                            newFolderId = FTApplication.ShareLiteSession.GetItemFromID(, ReceivedItem.EntryID, ReceivedItem.Parent.StoreID).ID
-                            FTApplication.ShareLiteSession.DeleteItem(newFolderId)
+                            sShareLiteItemID = FTApplication.ShareLiteSession.GetItemFromID(, ReceivedItem.EntryID, ReceivedItem.Parent.StoreID).ID
+                            FTApplication.ShareLiteSession.DeleteItem(sShareLiteItemID)
                         Catch
                         End Try
 
@@ -176,10 +176,10 @@ ErrHandler:
 
                         ' The import ID is the received item's ID, else the found item's ID, else
                         ' a new GUID.
-                        If newFolderId.Length = 0 Then
-                            newFolderId = FTHelper.CreateGUID()
+                        If sShareLiteItemID.Length = 0 Then
+                            sShareLiteItemID = FTHelper.CreateGUID()
                         End If
-                        FTApplication.ShareLiteSession.ImportItem(newFolderId, Item.EntryID, Item.Parent.StoreID)
+                        FTApplication.ShareLiteSession.ImportItem(sShareLiteItemID, Item.EntryID, Item.Parent.StoreID)
 
                         LeaveItem = 3
 
@@ -193,17 +193,17 @@ ErrHandler:
                 For Each Item As RDOMail In foundItemsList
                     ' The ID is read before Item.Delete so the received item can be imported under
                     ' it.
-                    newFolderId = FTApplication.ShareLiteSession.GetItemFromID(, Item.EntryID, Item.Parent.StoreID).ID
+                    sShareLiteItemID = FTApplication.ShareLiteSession.GetItemFromID(, Item.EntryID, Item.Parent.StoreID).ID
                     sEntryID = Item.EntryID
 
                     FTApplication.ShareLiteSession.LockItem(Item.EntryID, Item.Parent.StoreID, True)
 
                     Item.Delete()
 
-                    FTApplication.ShareLiteSession.DeleteItem(newFolderId)
+                    FTApplication.ShareLiteSession.DeleteItem(sShareLiteItemID)
                     FTApplication.ShareLiteSession.DeleteItem(FTApplication.ShareLiteSession.GetItemFromID(, ReceivedItem.EntryID, ReceivedItem.Parent.StoreID).ID)
 
-                    FTApplication.ShareLiteSession.ImportItem(newFolderId, ReceivedItem.EntryID, ReceivedItem.Parent.StoreID)
+                    FTApplication.ShareLiteSession.ImportItem(sShareLiteItemID, ReceivedItem.EntryID, ReceivedItem.Parent.StoreID)
 
                     FTApplication.ShareLiteSession.UnlockItem(ReceivedItem.EntryID, ReceivedItem.Parent.StoreID)
 

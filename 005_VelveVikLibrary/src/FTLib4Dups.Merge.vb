@@ -20,10 +20,10 @@ Partial Public Class FTLib4Dups
         Dim itemConflict As Boolean
         Dim conflictFound As Boolean
         Dim goodMerge As Boolean = False
-        Dim NewerIsOlder As Boolean
+        Dim bKeepFoundItem As Boolean
         Dim email As String = ""
         Dim ActionJournalID As String
-        Dim CurrentItemID As String = ""
+        Dim ReceivedShareLiteID As String = ""
         Dim BusinessName As String = ""
         Dim BusinessJobTitle As String = ""
         Try
@@ -45,7 +45,7 @@ Partial Public Class FTLib4Dups
                         If ReceivedItem.LastModificationTime > FoundItem.LastModificationTime Then ' is ReceivedItem newer? '
                             CurrentItem = ReceivedItem
                             OldItem = FoundItem
-                            NewerIsOlder = False
+                            bKeepFoundItem = False
                         Else
                             CurrentItem = FoundItem
                             OldItem = ReceivedItem
@@ -54,11 +54,11 @@ Partial Public Class FTLib4Dups
                                 ' sharing record ID is read now, while it still exists. If the
                                 ' lookup fails, the ID stays empty and the record delete after
                                 ' the merge is skipped.
-                                CurrentItemID = FTApplication.ShareLiteSession.GetItemFromID(, ReceivedItem.EntryID, ReceivedItem.Parent.StoreID).ID
+                                ReceivedShareLiteID = FTApplication.ShareLiteSession.GetItemFromID(, ReceivedItem.EntryID, ReceivedItem.Parent.StoreID).ID
                             Catch
                             End Try
                             ActionJournalID = ReceivedItem.EntryID
-                            NewerIsOlder = True
+                            bKeepFoundItem = True
                         End If
 
                         ' This is an exact string match, so a derived class such as
@@ -69,170 +69,167 @@ Partial Public Class FTLib4Dups
 
                             Case "IPM.Appointment"
                                 ' make calendar merge '
-                                Dim ReceivedCalendarItem As Redemption.RDOAppointmentItem = CType(OldItem, Redemption.RDOAppointmentItem)
-                                ' Despite the names, ReceivedCalendarItem holds the older
-                                ' copy, which is deleted, and FoundCalendarItem holds the
-                                ' newer copy, which is kept.
-                                Dim FoundCalendarItem As Redemption.RDOAppointmentItem = CType(CurrentItem, Redemption.RDOAppointmentItem)
+                                Dim OldCalendarItem As Redemption.RDOAppointmentItem = CType(OldItem, Redemption.RDOAppointmentItem)
+                                Dim KeptCalendarItem As Redemption.RDOAppointmentItem = CType(CurrentItem, Redemption.RDOAppointmentItem)
                                 ' "And" does not short-circuit, so categories are merged even
                                 ' when attachments fail. If either fails, nothing is saved or
                                 ' deleted and no conflict is flagged, so the loop moves on to
                                 ' the next found item.
-                                If MergeAttachments(ReceivedCalendarItem, FoundCalendarItem, False) And MergeCategories(ReceivedCalendarItem, FoundCalendarItem) Then
+                                If MergeAttachments(OldCalendarItem, KeptCalendarItem, False) And MergeCategories(OldCalendarItem, KeptCalendarItem) Then
                                     ' Backup always receives FoundItem, whether it is the copy
                                     ' being kept or the one being deleted.
                                     Backup(FoundItem)
                                     ' The higher numeric Sensitivity wins, so the kept copy is
                                     ' never less private than either input.
-                                    If ReceivedCalendarItem.Sensitivity > FoundCalendarItem.Sensitivity Then
-                                        FoundCalendarItem.Sensitivity = ReceivedCalendarItem.Sensitivity
-                                        LogMerge(FoundCalendarItem, ReceivedCalendarItem, FTApplication.DebugMode, "Merged Sensitivity")
+                                    If OldCalendarItem.Sensitivity > KeptCalendarItem.Sensitivity Then
+                                        KeptCalendarItem.Sensitivity = OldCalendarItem.Sensitivity
+                                        LogMerge(KeptCalendarItem, OldCalendarItem, FTApplication.DebugMode, "Merged Sensitivity")
                                     End If
-                                    If ReceivedCalendarItem.Importance > FoundCalendarItem.Importance Then
-                                        FoundCalendarItem.Importance = ReceivedCalendarItem.Importance
-                                        LogMerge(FoundCalendarItem, ReceivedCalendarItem, FTApplication.DebugMode, "Merged Importance")
+                                    If OldCalendarItem.Importance > KeptCalendarItem.Importance Then
+                                        KeptCalendarItem.Importance = OldCalendarItem.Importance
+                                        LogMerge(KeptCalendarItem, OldCalendarItem, FTApplication.DebugMode, "Merged Importance")
                                     End If
                                     ' A body counts as empty when only spaces, CR and LF
                                     ' remain; tabs are not stripped. For example, vbCrLf & "
                                     ' " is empty. BodyFormat is copied with the text so the
                                     ' two stay consistent.
-                                    If Len(Replace(Replace(Replace(FoundCalendarItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 Then
-                                        FoundCalendarItem.Body = ReceivedCalendarItem.Body
-                                        FoundCalendarItem.BodyFormat = ReceivedCalendarItem.BodyFormat
-                                        LogMerge(FoundCalendarItem, ReceivedCalendarItem, FTApplication.DebugMode, "Merged Notes")
+                                    If Len(Replace(Replace(Replace(KeptCalendarItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 Then
+                                        KeptCalendarItem.Body = OldCalendarItem.Body
+                                        KeptCalendarItem.BodyFormat = OldCalendarItem.BodyFormat
+                                        LogMerge(KeptCalendarItem, OldCalendarItem, FTApplication.DebugMode, "Merged Notes")
                                     End If
                                     ' The last LockItem argument depends on which copy
                                     ' survives. Only when the found copy survives is it marked
                                     ' unread.
-                                    If NewerIsOlder Then
-                                        FTApplication.ShareLiteSession.LockItem(FoundCalendarItem.EntryID, FoundCalendarItem.Parent.StoreID, False)
-                                        FoundCalendarItem.UnRead = True
+                                    If bKeepFoundItem Then
+                                        FTApplication.ShareLiteSession.LockItem(KeptCalendarItem.EntryID, KeptCalendarItem.Parent.StoreID, False)
+                                        KeptCalendarItem.UnRead = True
                                     Else
-                                        FTApplication.ShareLiteSession.LockItem(FoundCalendarItem.EntryID, FoundCalendarItem.Parent.StoreID, True)
+                                        FTApplication.ShareLiteSession.LockItem(KeptCalendarItem.EntryID, KeptCalendarItem.Parent.StoreID, True)
                                     End If
                                     ' The survivor is saved before the other copy is deleted.
                                     ' If Save throws, both copies remain and the outer Catch
                                     ' logs the error.
-                                    FoundCalendarItem.Save()
-                                    FTApplication.ShareLiteSession.LockItem(ReceivedCalendarItem.EntryID, ReceivedCalendarItem.Parent.StoreID, False)
-                                    ReceivedCalendarItem.Delete()
+                                    KeptCalendarItem.Save()
+                                    FTApplication.ShareLiteSession.LockItem(OldCalendarItem.EntryID, OldCalendarItem.Parent.StoreID, False)
+                                    OldCalendarItem.Delete()
                                     goodMerge = True
                                 End If
                             Case "IPM.Contact"
                                 'make contact merge'
 
-                                Dim FoundContactItem As Redemption.RDOContactItem = CType(CurrentItem, Redemption.RDOContactItem)
-                                Dim ReceivedContactItem As Redemption.RDOContactItem = CType(OldItem, Redemption.RDOContactItem)
+                                Dim KeptContactItem As Redemption.RDOContactItem = CType(CurrentItem, Redemption.RDOContactItem)
+                                Dim OldContactItem As Redemption.RDOContactItem = CType(OldItem, Redemption.RDOContactItem)
 
                                 ' BusinessJobTitle and BusinessName start empty and are
                                 ' changed by nothing else in this method. They are declared
                                 ' outside the loop, so values persist between found items.
-                                If CheckContactsForMerge(FoundContactItem, ReceivedContactItem, BusinessJobTitle, BusinessName) Then
+                                If CheckContactsForMerge(KeptContactItem, OldContactItem, BusinessJobTitle, BusinessName) Then
                                     Backup(FoundItem)
                                     ' The company name is taken only when the job title is
                                     ' blank (spaces only) and the name is not.
                                     If (Len(Replace(BusinessJobTitle, " ", "")) = 0) And (Len(Replace(BusinessName, " ", "")) <> 0) Then
-                                        FoundContactItem.CompanyName = BusinessName
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Company Name")
+                                        KeptContactItem.CompanyName = BusinessName
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Company Name")
                                     End If
 
                                     ' This rule applies to each text field below: it is copied
                                     ' only when blank (spaces only) on the kept copy and
                                     ' non-blank on the other. Existing values are never
                                     ' overwritten.
-                                    If Len(Replace(FoundContactItem.JobTitle, " ", "")) = 0 And Len(Replace(ReceivedContactItem.JobTitle, " ", "")) <> 0 Then
-                                        FoundContactItem.JobTitle = ReceivedContactItem.JobTitle
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Job Title")
+                                    If Len(Replace(KeptContactItem.JobTitle, " ", "")) = 0 And Len(Replace(OldContactItem.JobTitle, " ", "")) <> 0 Then
+                                        KeptContactItem.JobTitle = OldContactItem.JobTitle
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Job Title")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.WebPage, " ", "")) = 0 And Len(Replace(ReceivedContactItem.WebPage, " ", "")) <> 0 Then
-                                        FoundContactItem.WebPage = ReceivedContactItem.WebPage
+                                    If Len(Replace(KeptContactItem.WebPage, " ", "")) = 0 And Len(Replace(OldContactItem.WebPage, " ", "")) <> 0 Then
+                                        KeptContactItem.WebPage = OldContactItem.WebPage
                                         ' Besides WebPage, the value is also written straight
                                         ' to the MAPI property with the tag shown. The helper
                                         ' is cleaned up and released right away.
-                                        Dim obBusiUrl As Redemption.MAPIUtils
-                                        obBusiUrl = New Redemption.MAPIUtils
-                                        obBusiUrl.HrSetOneProp(FoundContactItem.MAPIOBJECT, &H3A51001E, ReceivedContactItem.WebPage, True)
-                                        obBusiUrl.Cleanup()
-                                        FTHelper.ReleaseComObject(obBusiUrl)
-                                        obBusiUrl = Nothing
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Web Page")
+                                        Dim oMAPIUtils As Redemption.MAPIUtils
+                                        oMAPIUtils = New Redemption.MAPIUtils
+                                        oMAPIUtils.HrSetOneProp(KeptContactItem.MAPIOBJECT, &H3A51001E, OldContactItem.WebPage, True)
+                                        oMAPIUtils.Cleanup()
+                                        FTHelper.ReleaseComObject(oMAPIUtils)
+                                        oMAPIUtils = Nothing
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Web Page")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.IMAddress, " ", "")) = 0 And Len(Replace(ReceivedContactItem.IMAddress, " ", "")) <> 0 Then
-                                        FoundContactItem.IMAddress = ReceivedContactItem.IMAddress
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged IMAddress")
+                                    If Len(Replace(KeptContactItem.IMAddress, " ", "")) = 0 And Len(Replace(OldContactItem.IMAddress, " ", "")) <> 0 Then
+                                        KeptContactItem.IMAddress = OldContactItem.IMAddress
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged IMAddress")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.Department, " ", "")) = 0 And Len(Replace(ReceivedContactItem.Department, " ", "")) <> 0 Then
-                                        FoundContactItem.Department = ReceivedContactItem.Department
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Department")
+                                    If Len(Replace(KeptContactItem.Department, " ", "")) = 0 And Len(Replace(OldContactItem.Department, " ", "")) <> 0 Then
+                                        KeptContactItem.Department = OldContactItem.Department
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Department")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.OfficeLocation, " ", "")) = 0 And Len(Replace(ReceivedContactItem.OfficeLocation, " ", "")) <> 0 Then
-                                        FoundContactItem.OfficeLocation = ReceivedContactItem.OfficeLocation
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Office Loacation")
+                                    If Len(Replace(KeptContactItem.OfficeLocation, " ", "")) = 0 And Len(Replace(OldContactItem.OfficeLocation, " ", "")) <> 0 Then
+                                        KeptContactItem.OfficeLocation = OldContactItem.OfficeLocation
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Office Loacation")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.Profession, " ", "")) = 0 And Len(Replace(ReceivedContactItem.Profession, " ", "")) <> 0 Then
-                                        FoundContactItem.Profession = ReceivedContactItem.Profession
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Profession")
+                                    If Len(Replace(KeptContactItem.Profession, " ", "")) = 0 And Len(Replace(OldContactItem.Profession, " ", "")) <> 0 Then
+                                        KeptContactItem.Profession = OldContactItem.Profession
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Profession")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.ManagerName, " ", "")) = 0 And Len(Replace(ReceivedContactItem.ManagerName, " ", "")) <> 0 Then
-                                        FoundContactItem.ManagerName = ReceivedContactItem.ManagerName
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Manager Name")
+                                    If Len(Replace(KeptContactItem.ManagerName, " ", "")) = 0 And Len(Replace(OldContactItem.ManagerName, " ", "")) <> 0 Then
+                                        KeptContactItem.ManagerName = OldContactItem.ManagerName
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Manager Name")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.AssistantName, " ", "")) = 0 And Len(Replace(ReceivedContactItem.AssistantName, " ", "")) <> 0 Then
-                                        FoundContactItem.AssistantName = ReceivedContactItem.AssistantName
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Assistant Name")
+                                    If Len(Replace(KeptContactItem.AssistantName, " ", "")) = 0 And Len(Replace(OldContactItem.AssistantName, " ", "")) <> 0 Then
+                                        KeptContactItem.AssistantName = OldContactItem.AssistantName
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Assistant Name")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.NickName, " ", "")) = 0 And Len(Replace(ReceivedContactItem.NickName, " ", "")) <> 0 Then
-                                        FoundContactItem.NickName = ReceivedContactItem.NickName
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Nick Name")
+                                    If Len(Replace(KeptContactItem.NickName, " ", "")) = 0 And Len(Replace(OldContactItem.NickName, " ", "")) <> 0 Then
+                                        KeptContactItem.NickName = OldContactItem.NickName
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Nick Name")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.Title, " ", "")) = 0 And Len(Replace(ReceivedContactItem.Title, " ", "")) <> 0 Then
-                                        FoundContactItem.Title = ReceivedContactItem.Title
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Title")
+                                    If Len(Replace(KeptContactItem.Title, " ", "")) = 0 And Len(Replace(OldContactItem.Title, " ", "")) <> 0 Then
+                                        KeptContactItem.Title = OldContactItem.Title
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Title")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.Suffix, " ", "")) = 0 And Len(Replace(ReceivedContactItem.Suffix, " ", "")) <> 0 Then
-                                        FoundContactItem.Suffix = ReceivedContactItem.Suffix
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Suffix")
+                                    If Len(Replace(KeptContactItem.Suffix, " ", "")) = 0 And Len(Replace(OldContactItem.Suffix, " ", "")) <> 0 Then
+                                        KeptContactItem.Suffix = OldContactItem.Suffix
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Suffix")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.Spouse, " ", "")) = 0 And Len(Replace(ReceivedContactItem.Spouse, " ", "")) <> 0 Then
-                                        FoundContactItem.Spouse = ReceivedContactItem.Spouse
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Spouse")
+                                    If Len(Replace(KeptContactItem.Spouse, " ", "")) = 0 And Len(Replace(OldContactItem.Spouse, " ", "")) <> 0 Then
+                                        KeptContactItem.Spouse = OldContactItem.Spouse
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Spouse")
                                     End If
 
-                                    If Len(Replace(FoundContactItem.InternetFreeBusyAddress, " ", "")) = 0 And Len(Replace(ReceivedContactItem.InternetFreeBusyAddress, " ", "")) <> 0 Then
-                                        FoundContactItem.InternetFreeBusyAddress = ReceivedContactItem.InternetFreeBusyAddress
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Internet Free Busy Address")
+                                    If Len(Replace(KeptContactItem.InternetFreeBusyAddress, " ", "")) = 0 And Len(Replace(OldContactItem.InternetFreeBusyAddress, " ", "")) <> 0 Then
+                                        KeptContactItem.InternetFreeBusyAddress = OldContactItem.InternetFreeBusyAddress
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Internet Free Busy Address")
                                     End If
 
                                     ' The kept body ignores spaces, CR and LF, but the other
                                     ' body ignores only CR and LF. So a body of "  " still
                                     ' replaces an empty one.
-                                    If Len(Replace(Replace(Replace(FoundContactItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 And Len(Replace(Replace(ReceivedContactItem.Body, Chr(10), ""), Chr(13), "")) <> 0 Then
-                                        FoundContactItem.Body = ReceivedContactItem.Body
-                                        FoundContactItem.BodyFormat = ReceivedContactItem.BodyFormat
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Notes")
+                                    If Len(Replace(Replace(Replace(KeptContactItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 And Len(Replace(Replace(OldContactItem.Body, Chr(10), ""), Chr(13), "")) <> 0 Then
+                                        KeptContactItem.Body = OldContactItem.Body
+                                        KeptContactItem.BodyFormat = OldContactItem.BodyFormat
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Notes")
                                     End If
 
                                     ' A date is replaced only while it still equals
                                     ' DateSerial(4501, 1, 1), and never with that same value.
-                                    If FoundContactItem.Birthday = DateSerial(4501, 1, 1) And ReceivedContactItem.Birthday <> DateSerial(4501, 1, 1) Then
-                                        FoundContactItem.Birthday = ReceivedContactItem.Birthday
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Birthday")
+                                    If KeptContactItem.Birthday = DateSerial(4501, 1, 1) And OldContactItem.Birthday <> DateSerial(4501, 1, 1) Then
+                                        KeptContactItem.Birthday = OldContactItem.Birthday
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Birthday")
                                     End If
 
-                                    If FoundContactItem.Anniversary = DateSerial(4501, 1, 1) And ReceivedContactItem.Anniversary <> DateSerial(4501, 1, 1) Then
-                                        FoundContactItem.Anniversary = ReceivedContactItem.Anniversary
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Anniversary")
+                                    If KeptContactItem.Anniversary = DateSerial(4501, 1, 1) And OldContactItem.Anniversary <> DateSerial(4501, 1, 1) Then
+                                        KeptContactItem.Anniversary = OldContactItem.Anniversary
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Anniversary")
                                     End If
 
                                     ' Each non-empty address from the other copy is compared
@@ -244,27 +241,27 @@ Partial Public Class FTLib4Dups
                                     For i As Integer = 1 To 3
                                         Select Case i
                                             Case 1
-                                                email = ReceivedContactItem.Email1Address
+                                                email = OldContactItem.Email1Address
                                             Case 2
-                                                email = ReceivedContactItem.Email2Address
+                                                email = OldContactItem.Email2Address
                                             Case 3
-                                                email = ReceivedContactItem.Email3Address
+                                                email = OldContactItem.Email3Address
                                         End Select
                                         If Len(email) <> 0 Then
-                                            If (StrComp(email, FoundContactItem.Email1Address, CompareMethod.Text) <> 0) And (StrComp(email, FoundContactItem.Email2Address, CompareMethod.Text) <> 0) And (StrComp(email, FoundContactItem.Email3Address, CompareMethod.Text) <> 0) Then
-                                                If Len(Replace(FoundContactItem.Email1Address, " ", "")) = 0 Then
-                                                    FoundContactItem.Email1Address = email
-                                                    LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Email " & CStr(i) & " -> Email 1")
-                                                ElseIf Len(Replace(FoundContactItem.Email2Address, " ", "")) = 0 Then
-                                                    FoundContactItem.Email2Address = email
-                                                    LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Email " & CStr(i) & " -> Email 2")
-                                                ElseIf Len(Replace(FoundContactItem.Email3Address, " ", "")) = 0 Then
-                                                    FoundContactItem.Email3Address = email
-                                                    LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Email " & CStr(i) & " -> Email 3")
+                                            If (StrComp(email, KeptContactItem.Email1Address, CompareMethod.Text) <> 0) And (StrComp(email, KeptContactItem.Email2Address, CompareMethod.Text) <> 0) And (StrComp(email, KeptContactItem.Email3Address, CompareMethod.Text) <> 0) Then
+                                                If Len(Replace(KeptContactItem.Email1Address, " ", "")) = 0 Then
+                                                    KeptContactItem.Email1Address = email
+                                                    LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Email " & CStr(i) & " -> Email 1")
+                                                ElseIf Len(Replace(KeptContactItem.Email2Address, " ", "")) = 0 Then
+                                                    KeptContactItem.Email2Address = email
+                                                    LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Email " & CStr(i) & " -> Email 2")
+                                                ElseIf Len(Replace(KeptContactItem.Email3Address, " ", "")) = 0 Then
+                                                    KeptContactItem.Email3Address = email
+                                                    LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Email " & CStr(i) & " -> Email 3")
                                                 Else
                                                     'conflict'
                                                     itemConflict = True
-                                                    LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Conflict on email " & CStr(i))
+                                                    LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Conflict on email " & CStr(i))
                                                     conflictFound = True
                                                 End If
                                             End If
@@ -273,7 +270,7 @@ Partial Public Class FTLib4Dups
 
                                     ' A False result from MergePhones means a conflict; the
                                     ' save and delete below are then skipped.
-                                    If Not MergePhones(ReceivedContactItem, FoundContactItem) Then
+                                    If Not MergePhones(OldContactItem, KeptContactItem) Then
                                         ' we found conflicts 
                                         itemConflict = True
                                         conflictFound = True
@@ -281,18 +278,18 @@ Partial Public Class FTLib4Dups
                                     ' An address already held as the kept Business or Other
                                     ' address is ignored. Otherwise it fills Business, then
                                     ' Other, and conflicts if both are taken.
-                                    If Len(ReceivedContactItem.BusinessAddress) <> 0 Then
-                                        If (StrComp(FoundContactItem.BusinessAddress, ReceivedContactItem.BusinessAddress, CompareMethod.Text) <> 0) And (StrComp(FoundContactItem.OtherAddress, ReceivedContactItem.BusinessAddress, CompareMethod.Text) <> 0) Then
-                                            If Len(FoundContactItem.BusinessAddress) = 0 Then
-                                                FoundContactItem.BusinessAddress = ReceivedContactItem.BusinessAddress
-                                                LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Business address")
-                                            ElseIf Len(FoundContactItem.OtherAddress) = 0 Then
-                                                FoundContactItem.OtherAddress = ReceivedContactItem.BusinessAddress
-                                                LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Business address -> Other address")
+                                    If Len(OldContactItem.BusinessAddress) <> 0 Then
+                                        If (StrComp(KeptContactItem.BusinessAddress, OldContactItem.BusinessAddress, CompareMethod.Text) <> 0) And (StrComp(KeptContactItem.OtherAddress, OldContactItem.BusinessAddress, CompareMethod.Text) <> 0) Then
+                                            If Len(KeptContactItem.BusinessAddress) = 0 Then
+                                                KeptContactItem.BusinessAddress = OldContactItem.BusinessAddress
+                                                LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Business address")
+                                            ElseIf Len(KeptContactItem.OtherAddress) = 0 Then
+                                                KeptContactItem.OtherAddress = OldContactItem.BusinessAddress
+                                                LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Business address -> Other address")
                                             Else
                                                 'conflict
                                                 itemConflict = True
-                                                LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Conflict on Business address")
+                                                LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Conflict on Business address")
                                                 conflictFound = True
                                             End If
                                         End If
@@ -300,59 +297,59 @@ Partial Public Class FTLib4Dups
                                     ' Home and business addresses share the one Other slot.
                                     ' The business address is handled first, so it claims
                                     ' Other before the home address.
-                                    If Len(ReceivedContactItem.HomeAddress) <> 0 Then
-                                        If (StrComp(FoundContactItem.HomeAddress, ReceivedContactItem.HomeAddress, CompareMethod.Text) <> 0) And (StrComp(FoundContactItem.OtherAddress, ReceivedContactItem.HomeAddress, CompareMethod.Text) <> 0) Then
-                                            If Len(FoundContactItem.HomeAddress) = 0 Then
-                                                FoundContactItem.HomeAddress = ReceivedContactItem.HomeAddress
-                                                LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Home address")
-                                            ElseIf Len(FoundContactItem.OtherAddress) = 0 Then
-                                                FoundContactItem.OtherAddress = ReceivedContactItem.HomeAddress
-                                                LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Home address -> Other address")
+                                    If Len(OldContactItem.HomeAddress) <> 0 Then
+                                        If (StrComp(KeptContactItem.HomeAddress, OldContactItem.HomeAddress, CompareMethod.Text) <> 0) And (StrComp(KeptContactItem.OtherAddress, OldContactItem.HomeAddress, CompareMethod.Text) <> 0) Then
+                                            If Len(KeptContactItem.HomeAddress) = 0 Then
+                                                KeptContactItem.HomeAddress = OldContactItem.HomeAddress
+                                                LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Home address")
+                                            ElseIf Len(KeptContactItem.OtherAddress) = 0 Then
+                                                KeptContactItem.OtherAddress = OldContactItem.HomeAddress
+                                                LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Home address -> Other address")
                                             Else
                                                 'conflict
                                                 itemConflict = True
-                                                LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Conflict on Home address")
+                                                LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Conflict on Home address")
                                                 conflictFound = True
                                             End If
                                         End If
                                     End If
                                     ' This runs after the business and home steps, so it fills
                                     ' Other only if neither of them used it.
-                                    If Len(Replace(FoundContactItem.OtherAddress, " ", "")) = 0 And Len(Replace(ReceivedContactItem.OtherAddress, " ", "")) <> 0 Then
-                                        FoundContactItem.OtherAddress = ReceivedContactItem.OtherAddress
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Other address")
+                                    If Len(Replace(KeptContactItem.OtherAddress, " ", "")) = 0 And Len(Replace(OldContactItem.OtherAddress, " ", "")) <> 0 Then
+                                        KeptContactItem.OtherAddress = OldContactItem.OtherAddress
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Other address")
                                     End If
-                                    If ReceivedContactItem.Sensitivity > FoundContactItem.Sensitivity Then
-                                        FoundContactItem.Sensitivity = ReceivedContactItem.Sensitivity
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Merged Sensitivity")
+                                    If OldContactItem.Sensitivity > KeptContactItem.Sensitivity Then
+                                        KeptContactItem.Sensitivity = OldContactItem.Sensitivity
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Merged Sensitivity")
                                     End If
 
-                                    If Not MergeCategories(ReceivedContactItem, FoundContactItem) Then
+                                    If Not MergeCategories(OldContactItem, KeptContactItem) Then
                                         'cats conflict
                                         itemConflict = True
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Conflict on Categories")
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Conflict on Categories")
                                         conflictFound = True
                                     End If
-                                    If Not MergeAttachments(ReceivedContactItem, FoundContactItem, False) Then
+                                    If Not MergeAttachments(OldContactItem, KeptContactItem, False) Then
                                         itemConflict = True
-                                        LogMerge(FoundContactItem, ReceivedContactItem, FTApplication.DebugMode, "Conflict on Attachments")
+                                        LogMerge(KeptContactItem, OldContactItem, FTApplication.DebugMode, "Conflict on Attachments")
                                         conflictFound = True
                                     End If
                                     ' Any conflict in the steps above leaves the kept contact
                                     ' unsaved and the other copy in place.
                                     If Not itemConflict Then
-                                        If NewerIsOlder Then
-                                            FTApplication.ShareLiteSession.LockItem(FoundContactItem.EntryID, FoundContactItem.Parent.StoreID, False)
-                                            FoundContactItem.UnRead = True
+                                        If bKeepFoundItem Then
+                                            FTApplication.ShareLiteSession.LockItem(KeptContactItem.EntryID, KeptContactItem.Parent.StoreID, False)
+                                            KeptContactItem.UnRead = True
                                         Else
-                                            FTApplication.ShareLiteSession.LockItem(FoundContactItem.EntryID, FoundContactItem.Parent.StoreID, True)
+                                            FTApplication.ShareLiteSession.LockItem(KeptContactItem.EntryID, KeptContactItem.Parent.StoreID, True)
                                         End If
-                                        FoundContactItem.Save()
+                                        KeptContactItem.Save()
                                         ' A failing lock or delete of the older contact is
                                         ' ignored, and the merge still counts as good.
                                         Try
-                                            FTApplication.ShareLiteSession.LockItem(ReceivedContactItem.EntryID, ReceivedContactItem.Parent.StoreID, False)
-                                            ReceivedContactItem.Delete()
+                                            FTApplication.ShareLiteSession.LockItem(OldContactItem.EntryID, OldContactItem.Parent.StoreID, False)
+                                            OldContactItem.Delete()
                                         Catch
                                         End Try
 
@@ -391,7 +388,7 @@ Partial Public Class FTLib4Dups
                                 End If
 
                                 If Not itemConflict Then
-                                    If NewerIsOlder Then
+                                    If bKeepFoundItem Then
                                         FTApplication.ShareLiteSession.LockItem(CurrentItem.EntryID, CurrentItem.Parent.StoreID, False)
                                         CurrentItem.UnRead = True
                                     Else
@@ -407,110 +404,110 @@ Partial Public Class FTLib4Dups
                             ' Journal items merge attachments, sensitivity, categories and
                             ' body. Failures only skip the save and delete, as for mail.
                             Case "IPM.Activity"
-                                Dim ReceivedJournalItem As Redemption.RDOJournalItem
-                                Dim FoundJournalItem As Redemption.RDOJournalItem
-                                ReceivedJournalItem = CType(OldItem, Redemption.RDOJournalItem)
-                                FoundJournalItem = CType(CurrentItem, Redemption.RDOJournalItem)
+                                Dim OldJournalItem As Redemption.RDOJournalItem
+                                Dim KeptJournalItem As Redemption.RDOJournalItem
+                                OldJournalItem = CType(OldItem, Redemption.RDOJournalItem)
+                                KeptJournalItem = CType(CurrentItem, Redemption.RDOJournalItem)
                                 Backup(FoundItem)
-                                If Not MergeAttachments(ReceivedJournalItem, FoundJournalItem, False) Then
+                                If Not MergeAttachments(OldJournalItem, KeptJournalItem, False) Then
                                     itemConflict = True
                                 End If
-                                If ReceivedJournalItem.Sensitivity > FoundJournalItem.Sensitivity Then
-                                    FoundJournalItem.Sensitivity = ReceivedJournalItem.Sensitivity
-                                    LogMerge(FoundJournalItem, ReceivedJournalItem, FTApplication.DebugMode, "Merged Sensitivity")
+                                If OldJournalItem.Sensitivity > KeptJournalItem.Sensitivity Then
+                                    KeptJournalItem.Sensitivity = OldJournalItem.Sensitivity
+                                    LogMerge(KeptJournalItem, OldJournalItem, FTApplication.DebugMode, "Merged Sensitivity")
                                 End If
-                                If Not MergeCategories(ReceivedJournalItem, FoundJournalItem) Then
+                                If Not MergeCategories(OldJournalItem, KeptJournalItem) Then
                                     itemConflict = True
                                 End If
 
-                                If Len(Replace(Replace(Replace(FoundJournalItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 Then
-                                    FoundJournalItem.Body = ReceivedJournalItem.Body
-                                    FoundJournalItem.BodyFormat = ReceivedJournalItem.BodyFormat
-                                    LogMerge(FoundJournalItem, ReceivedJournalItem, FTApplication.DebugMode, "Merged Notes")
+                                If Len(Replace(Replace(Replace(KeptJournalItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 Then
+                                    KeptJournalItem.Body = OldJournalItem.Body
+                                    KeptJournalItem.BodyFormat = OldJournalItem.BodyFormat
+                                    LogMerge(KeptJournalItem, OldJournalItem, FTApplication.DebugMode, "Merged Notes")
                                 End If
 
                                 If Not itemConflict Then
-                                    If NewerIsOlder Then
-                                        FTApplication.ShareLiteSession.LockItem(FoundJournalItem.EntryID, FoundJournalItem.Parent.StoreID, False)
-                                        FoundJournalItem.UnRead = True
+                                    If bKeepFoundItem Then
+                                        FTApplication.ShareLiteSession.LockItem(KeptJournalItem.EntryID, KeptJournalItem.Parent.StoreID, False)
+                                        KeptJournalItem.UnRead = True
                                     Else
-                                        FTApplication.ShareLiteSession.LockItem(FoundJournalItem.EntryID, FoundJournalItem.Parent.StoreID, True)
+                                        FTApplication.ShareLiteSession.LockItem(KeptJournalItem.EntryID, KeptJournalItem.Parent.StoreID, True)
                                     End If
-                                    FoundJournalItem.Save()
-                                    FTApplication.ShareLiteSession.LockItem(ReceivedJournalItem.EntryID, ReceivedJournalItem.Parent.StoreID, False)
-                                    ReceivedJournalItem.Delete()
+                                    KeptJournalItem.Save()
+                                    FTApplication.ShareLiteSession.LockItem(OldJournalItem.EntryID, OldJournalItem.Parent.StoreID, False)
+                                    OldJournalItem.Delete()
                                     goodMerge = True
                                 End If
 
                             ' Post items merge only attachments, importance and categories,
                             ' and the kept copy is never marked unread.
                             Case "IPM.Post"
-                                Dim ReceivedPostItem As Redemption.RDOPostItem
-                                Dim FoundPostItem As Redemption.RDOPostItem
-                                ReceivedPostItem = CType(OldItem, Redemption.RDOPostItem)
-                                FoundPostItem = CType(CurrentItem, Redemption.RDOPostItem)
+                                Dim OldPostItem As Redemption.RDOPostItem
+                                Dim KeptPostItem As Redemption.RDOPostItem
+                                OldPostItem = CType(OldItem, Redemption.RDOPostItem)
+                                KeptPostItem = CType(CurrentItem, Redemption.RDOPostItem)
                                 Backup(FoundItem)
-                                If Not MergeAttachments(ReceivedPostItem, FoundPostItem, False) Then
+                                If Not MergeAttachments(OldPostItem, KeptPostItem, False) Then
                                     itemConflict = True
                                 End If
-                                If ReceivedPostItem.Importance > FoundPostItem.Importance Then
-                                    FoundPostItem.Importance = ReceivedPostItem.Importance
-                                    LogMerge(FoundPostItem, ReceivedPostItem, FTApplication.DebugMode, "Merged Importance")
+                                If OldPostItem.Importance > KeptPostItem.Importance Then
+                                    KeptPostItem.Importance = OldPostItem.Importance
+                                    LogMerge(KeptPostItem, OldPostItem, FTApplication.DebugMode, "Merged Importance")
                                 End If
-                                If Not MergeCategories(ReceivedPostItem, FoundPostItem) Then
+                                If Not MergeCategories(OldPostItem, KeptPostItem) Then
                                     itemConflict = True
                                 End If
                                 If Not itemConflict Then
-                                    If NewerIsOlder Then
-                                        FTApplication.ShareLiteSession.LockItem(FoundPostItem.EntryID, FoundPostItem.Parent.StoreID, False)
+                                    If bKeepFoundItem Then
+                                        FTApplication.ShareLiteSession.LockItem(KeptPostItem.EntryID, KeptPostItem.Parent.StoreID, False)
                                     Else
-                                        FTApplication.ShareLiteSession.LockItem(FoundPostItem.EntryID, FoundPostItem.Parent.StoreID, True)
+                                        FTApplication.ShareLiteSession.LockItem(KeptPostItem.EntryID, KeptPostItem.Parent.StoreID, True)
                                     End If
-                                    FoundPostItem.Save()
-                                    FTApplication.ShareLiteSession.LockItem(ReceivedPostItem.EntryID, ReceivedPostItem.Parent.StoreID, False)
-                                    ReceivedPostItem.Delete()
+                                    KeptPostItem.Save()
+                                    FTApplication.ShareLiteSession.LockItem(OldPostItem.EntryID, OldPostItem.Parent.StoreID, False)
+                                    OldPostItem.Delete()
                                     goodMerge = True
                                 End If
 
                             Case "IPM.Task"
-                                Dim ReceivedTaskItem As Redemption.RDOTaskItem
-                                Dim FoundTaskItem As Redemption.RDOTaskItem
-                                ReceivedTaskItem = CType(OldItem, Redemption.RDOTaskItem)
-                                FoundTaskItem = CType(CurrentItem, Redemption.RDOTaskItem)
+                                Dim OldTaskItem As Redemption.RDOTaskItem
+                                Dim KeptTaskItem As Redemption.RDOTaskItem
+                                OldTaskItem = CType(OldItem, Redemption.RDOTaskItem)
+                                KeptTaskItem = CType(CurrentItem, Redemption.RDOTaskItem)
                                 Backup(FoundItem)
 
-                                If ReceivedTaskItem.Importance > FoundTaskItem.Importance Then
-                                    FoundTaskItem.Importance = ReceivedTaskItem.Importance
-                                    LogMerge(FoundTaskItem, ReceivedTaskItem, FTApplication.DebugMode, "Merged Importance")
+                                If OldTaskItem.Importance > KeptTaskItem.Importance Then
+                                    KeptTaskItem.Importance = OldTaskItem.Importance
+                                    LogMerge(KeptTaskItem, OldTaskItem, FTApplication.DebugMode, "Merged Importance")
                                 End If
-                                If ReceivedTaskItem.Sensitivity > FoundTaskItem.Sensitivity Then
-                                    FoundTaskItem.Sensitivity = ReceivedTaskItem.Sensitivity
-                                    LogMerge(FoundTaskItem, ReceivedTaskItem, FTApplication.DebugMode, "Merged Sensitivity")
+                                If OldTaskItem.Sensitivity > KeptTaskItem.Sensitivity Then
+                                    KeptTaskItem.Sensitivity = OldTaskItem.Sensitivity
+                                    LogMerge(KeptTaskItem, OldTaskItem, FTApplication.DebugMode, "Merged Sensitivity")
                                 End If
-                                If Not MergeCategories(ReceivedTaskItem, FoundTaskItem) Then
+                                If Not MergeCategories(OldTaskItem, KeptTaskItem) Then
                                     itemConflict = True
                                 End If
-                                If Not MergeAttachments(ReceivedTaskItem, FoundTaskItem, False) Then
+                                If Not MergeAttachments(OldTaskItem, KeptTaskItem, False) Then
                                     itemConflict = True
                                 End If
 
                                 ' Unlike the appointment, journal and mail branches, the task
                                 ' body is copied only when the other body is also non-blank.
-                                If Len(Replace(Replace(Replace(FoundTaskItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 And Len(Replace(Replace(Replace(ReceivedTaskItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) <> 0 Then
-                                    FoundTaskItem.Body = ReceivedTaskItem.Body
-                                    FoundTaskItem.BodyFormat = ReceivedTaskItem.BodyFormat
-                                    LogMerge(FoundTaskItem, ReceivedTaskItem, FTApplication.DebugMode, "Merged Notes")
+                                If Len(Replace(Replace(Replace(KeptTaskItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) = 0 And Len(Replace(Replace(Replace(OldTaskItem.Body, Chr(10), ""), Chr(13), ""), " ", "")) <> 0 Then
+                                    KeptTaskItem.Body = OldTaskItem.Body
+                                    KeptTaskItem.BodyFormat = OldTaskItem.BodyFormat
+                                    LogMerge(KeptTaskItem, OldTaskItem, FTApplication.DebugMode, "Merged Notes")
                                 End If
                                 If Not itemConflict Then
-                                    If NewerIsOlder Then
-                                        FTApplication.ShareLiteSession.LockItem(FoundTaskItem.EntryID, FoundTaskItem.Parent.StoreID, False)
-                                        FoundTaskItem.UnRead = True
+                                    If bKeepFoundItem Then
+                                        FTApplication.ShareLiteSession.LockItem(KeptTaskItem.EntryID, KeptTaskItem.Parent.StoreID, False)
+                                        KeptTaskItem.UnRead = True
                                     Else
-                                        FTApplication.ShareLiteSession.LockItem(FoundTaskItem.EntryID, FoundTaskItem.Parent.StoreID, True)
+                                        FTApplication.ShareLiteSession.LockItem(KeptTaskItem.EntryID, KeptTaskItem.Parent.StoreID, True)
                                     End If
-                                    FoundTaskItem.Save()
-                                    FTApplication.ShareLiteSession.LockItem(ReceivedTaskItem.EntryID, ReceivedTaskItem.Parent.StoreID, False)
-                                    ReceivedTaskItem.Delete()
+                                    KeptTaskItem.Save()
+                                    FTApplication.ShareLiteSession.LockItem(OldTaskItem.EntryID, OldTaskItem.Parent.StoreID, False)
+                                    OldTaskItem.Delete()
                                     goodMerge = True
                                 End If
                             ' Any other class, including custom subclasses, cannot be merged
@@ -525,12 +522,12 @@ Partial Public Class FTLib4Dups
                     If goodMerge Then
                         ' Sharing records change only when the found copy survived. When the
                         ' received copy survived, no records are touched here.
-                        If NewerIsOlder Then
+                        If bKeepFoundItem Then
                             Try
                                 ' This removes the sharing record of the deleted received
                                 ' copy, using the ID read before it was deleted.
-                                If Len(CurrentItemID) <> 0 Then
-                                    FTApplication.ShareLiteSession.DeleteItem(CurrentItemID)
+                                If Len(ReceivedShareLiteID) <> 0 Then
+                                    FTApplication.ShareLiteSession.DeleteItem(ReceivedShareLiteID)
                                 End If
                                 ' The kept copy is unlocked, its own record is dropped, and it
                                 ' is imported again under the deleted copy's record ID. Any
@@ -538,7 +535,7 @@ Partial Public Class FTLib4Dups
                                 ' returned.
                                 FTApplication.ShareLiteSession.UnlockItem(CurrentItem.EntryID, CurrentItem.Parent.StoreID)
                                 FTApplication.ShareLiteSession.DeleteItem(FTApplication.ShareLiteSession.GetItemFromID(, CurrentItem.EntryID, CurrentItem.Parent.StoreID).ID)
-                                FTApplication.ShareLiteSession.ImportItem(CurrentItemID, CurrentItem.EntryID, CurrentItem.Parent.StoreID)
+                                FTApplication.ShareLiteSession.ImportItem(ReceivedShareLiteID, CurrentItem.EntryID, CurrentItem.Parent.StoreID)
                             Catch
                             End Try
                         End If

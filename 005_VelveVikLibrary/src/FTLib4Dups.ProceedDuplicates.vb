@@ -12,7 +12,7 @@ Partial Public Class FTLib4Dups
                               ByVal oBaseItem As Redemption.RDOMail) As Boolean
         Try
 
-            Dim sBaseCrtgs() As String
+            Dim sOldCategories() As String
             Dim sListSep As String
             Dim lCount As Short
             Dim bMerged As Boolean
@@ -24,21 +24,21 @@ Partial Public Class FTLib4Dups
             'Merge Categories
             If Len(oOldItem.Categories) Then
 
-                sBaseCrtgs = Split(oOldItem.Categories, sListSep)
+                sOldCategories = Split(oOldItem.Categories, sListSep)
                 ' A single category gives an upper bound of 0 and goes to the Else branch, where
                 ' lCount is still 0 from its declaration.
-                If UBound(sBaseCrtgs) > 0 Then
-                    For lCount = 0 To UBound(sBaseCrtgs)
+                If UBound(sOldCategories) > 0 Then
+                    For lCount = 0 To UBound(sOldCategories)
                         ' A category counts as present when its text occurs anywhere in
                         ' oBaseItem.Categories.
-                        If InStr(oBaseItem.Categories, sBaseCrtgs(lCount)) = 0 Then
-                            oBaseItem.Categories = oBaseItem.Categories & sListSep & sBaseCrtgs(lCount)
+                        If InStr(oBaseItem.Categories, sOldCategories(lCount)) = 0 Then
+                            oBaseItem.Categories = oBaseItem.Categories & sListSep & sOldCategories(lCount)
                             bMerged = True
                         End If
                     Next lCount
                 Else
-                    If InStr(oBaseItem.Categories, sBaseCrtgs(lCount)) = 0 Then
-                        oBaseItem.Categories = oBaseItem.Categories & sListSep & sBaseCrtgs(lCount)
+                    If InStr(oBaseItem.Categories, sOldCategories(lCount)) = 0 Then
+                        oBaseItem.Categories = oBaseItem.Categories & sListSep & sOldCategories(lCount)
                         bMerged = True
                     End If
                 End If

@@ -260,8 +260,8 @@ err_:
                     FTApplication.ShareLiteSession.LockItem(item.OldItemID, oldFolder.StoreID, False)
                 End If
 
-                Dim oldMsg As Redemption.RDOMail = FTApplication.RDOSession.GetMessageFromID(item.NewItemID, item.StoreID)
-                oldMsg.Delete()
+                Dim copiedMsg As Redemption.RDOMail = FTApplication.RDOSession.GetMessageFromID(item.NewItemID, item.StoreID)
+                copiedMsg.Delete()
                 frm.ProgressBar.PerformStep()
             Next
             frm.Close()

@@ -31,7 +31,7 @@ Public Class FTReceiveMail
         Dim sFileName As String
         Dim FilesList As List(Of String)
         Dim i As Int16
-        Dim cmbID As Int16
+        Dim iAttachCount As Int16
         Dim sOriginalSender As String = ""
         Dim oSafeMail As SafeMailItem
 
@@ -48,8 +48,8 @@ Public Class FTReceiveMail
                 Exit Sub
             End If
 
-            cmbID = eMail.Attachments.Count
-            For i = 1 To cmbID
+            iAttachCount = eMail.Attachments.Count
+            For i = 1 To iAttachCount
                 If FTApplication.Registry.GetValue(FTApplication.RegistryPathDefault, "CheckAttachments", "1") = "1" Then
                     If StrComp(Left$(eMail.Attachments.Item(i).FileName, 3), "SHL", vbTextCompare) = 0 Then
                         AttachExist = True
@@ -312,7 +312,7 @@ Public Class FTReceiveMail
                 sMailAccount = Get1Mail(tRemoved)
             End While
 
-            Dim bNotAllRemoved As Boolean = False
+            Dim bAllRemoved As Boolean = False
             Using fetchRemoved = New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                 fetchRemoved.CommandText = "SELECT COUNT(*) FROM Recipients WHERE bool = 1 AND folderID = @folderID"
                 fetchRemoved.Parameters.Add("@folderID", DbType.String).Value = sFolderID
@@ -321,13 +321,13 @@ Public Class FTReceiveMail
                     If result.HasRows Then
                         result.Read()
                         If Convert.ToInt32(result.Item(0)) = 0 Then
-                            bNotAllRemoved = True
+                            bAllRemoved = True
                         End If
                     End If
                 End Using
             End Using
 
-            If bNotAllRemoved = True Then
+            If bAllRemoved = True Then
                 RemoveMyself(sFolderID, cleanScenario)
             End If
 
@@ -499,29 +499,29 @@ Public Class FTReceiveMail
 
                         Dim i As Int16
                         Dim rights As CRecipient.eRights
-                        Dim sPath As String = ""
+                        Dim sEmail As String = ""
                         Dim sFName As String = ""
 
                         For i = LBound(sArray) To UBound(sArray)
-                            sPath = ""
+                            sEmail = ""
                             sFName = ""
                             Try
                                 rights = CType(Convert.ToInt32(Left$(sArray(i), 1)), CRecipient.eRights)
-                                sPath = Mid$(sArray(i), 2, InStr(sArray(i), "|") - 2)
+                                sEmail = Mid$(sArray(i), 2, InStr(sArray(i), "|") - 2)
                                 sFName = Mid$(sArray(i), InStr(sArray(i), "|") + 1)
                             Catch
                             End Try
 
-                            If sPath <> "" And sFName <> "" Then
+                            If sEmail <> "" And sFName <> "" Then
 
-                                If Not FTHelper.Email_is_ours(sPath) Then
+                                If Not FTHelper.Email_is_ours(sEmail) Then
 
                                     'Add this user to this folder
                                     Using command1 As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
 
                                         command1.CommandText = "INSERT INTO Recipients (fullname, email, bool, status, lastupdated, lastreceived, folderID, StatusChanged) VALUES (@sName, @sEmail, 1, @eStatus, @timeNow, @unifyTime, @folderID, @timeNow)"
                                         command1.Parameters.Add("@sName", DbType.String).Value = FTHelper.DoubleApostrophe(sFName, False)
-                                        command1.Parameters.Add("@sEmail", DbType.String).Value = FTHelper.DoubleApostrophe(sPath, True)
+                                        command1.Parameters.Add("@sEmail", DbType.String).Value = FTHelper.DoubleApostrophe(sEmail, True)
                                         command1.Parameters.Add("@eStatus", DbType.Int32).Value = Convert.ToInt32(rights)
                                         command1.Parameters.Add("@timeNow", DbType.String).Value = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                                         command1.Parameters.Add("@unifyTime", DbType.String).Value = DateSerial(1990, 1, 1).ToString("yyyy-MM-dd HH:mm:ss")
@@ -547,7 +547,7 @@ Public Class FTReceiveMail
                 End Try
             End Using
 
-            Dim sTempFolder As String = FolderR.EntryID
+            Dim sFolderEntryID As String = FolderR.EntryID
             Dim sStoreID As String = FolderR.StoreID
             FolderR = Nothing
 
@@ -555,12 +555,12 @@ Public Class FTReceiveMail
                 FolderR = FTApplication.ShareLiteSession.Folders.Find(sID1)
                 FTApplication.ShareLiteSession.Folders.Remove(FolderR.EntryID)
                 FolderR = Nothing
-                FTApplication.ShareLiteSession.Folders.Remove(sTempFolder)
+                FTApplication.ShareLiteSession.Folders.Remove(sFolderEntryID)
             Catch
             End Try
 
-            FTApplication.ShareLiteSession.Folders.Add(sTempFolder, sStoreID, sID1)
-            FTApplication.ShareLiteSession.Folders.Find(, sTempFolder, sStoreID).IgnoreEvents = True
+            FTApplication.ShareLiteSession.Folders.Add(sFolderEntryID, sStoreID, sID1)
+            FTApplication.ShareLiteSession.Folders.Find(, sFolderEntryID, sStoreID).IgnoreEvents = True
 
             Exit Function
 
@@ -862,7 +862,7 @@ L0:
         Dim sRecipst As String
         Dim st As String
         Dim i As Integer
-        Dim EndC As Integer
+        Dim iRecStart As Integer
 
         Try
 
@@ -870,16 +870,16 @@ L0:
                 coll.Add("0" & pEMail)
             End If
 
-            EndC = InStr(1, tStr, ":StartOfRecipients:") + 19
+            iRecStart = InStr(1, tStr, ":StartOfRecipients:") + 19
             i = InStr(1, tStr, ":EndOfRecipients:")
-            sRecipst = Mid(tStr, EndC, i - EndC)
-            EndC = InStr(sRecipst, ":StartOfRec:") + 12
-            Do While EndC > 12
-                i = InStr(EndC, sRecipst, ":MidOfRec:")
-                If i > EndC Then
-                    st = Mid(sRecipst, EndC, i - EndC)
+            sRecipst = Mid(tStr, iRecStart, i - iRecStart)
+            iRecStart = InStr(sRecipst, ":StartOfRec:") + 12
+            Do While iRecStart > 12
+                i = InStr(iRecStart, sRecipst, ":MidOfRec:")
+                If i > iRecStart Then
+                    st = Mid(sRecipst, iRecStart, i - iRecStart)
                 Else
-                    st = Mid(sRecipst, EndC)
+                    st = Mid(sRecipst, iRecStart)
                 End If
 
                 If FTHelper.Email_is_ours(Mid(st, 2)) = False Then
@@ -889,7 +889,7 @@ L0:
                         End If
                     End If
                 End If
-                EndC = InStr(EndC + 1, sRecipst, ":StartOfRec:") + 12
+                iRecStart = InStr(iRecStart + 1, sRecipst, ":StartOfRec:") + 12
             Loop
 
 
@@ -944,9 +944,9 @@ L0:
                     If UCase(Mid(coll(i), 2)) = UCase(pEMail) Then
                         sNewName = pName
                     Else
-                        EndC = InStr(1, sRecipst, coll(i))
-                        sNewName = Mid$(sRecipst, InStr(EndC, sRecipst, ":MidOfRec:") + 10, _
-                        InStr(EndC, sRecipst, ":EndOfRec:") - InStr(EndC, sRecipst, ":MidOfRec:") - 10)
+                        iRecStart = InStr(1, sRecipst, coll(i))
+                        sNewName = Mid$(sRecipst, InStr(iRecStart, sRecipst, ":MidOfRec:") + 10, _
+                        InStr(iRecStart, sRecipst, ":EndOfRec:") - InStr(iRecStart, sRecipst, ":MidOfRec:") - 10)
                     End If
 
                     Using command As New SQLite.SQLiteCommand(FTApplication.Database.Connection)

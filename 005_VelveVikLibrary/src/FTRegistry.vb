@@ -249,18 +249,18 @@ Public Class FTRegistry
             Init(RegistryLocation.LocalMachine)
             ' Any nonzero number becomes True and is stored as "1", so a stored "2" is written
             ' back as "1". A missing value defaults to "1".
-            Dim tmpPopup As Boolean = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "AltTab", "1"))
+            Dim tmpAltTab As Boolean = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "AltTab", "1"))
 
             Init(RegistryLocation.CurrentUser)
-            SetValue(FTApplication.RegistryPathDefault, "AltTab", IIf(tmpPopup = True, "1", "0"))
+            SetValue(FTApplication.RegistryPathDefault, "AltTab", IIf(tmpAltTab = True, "1", "0"))
         End If
 
         If GetValue(FTApplication.RegistryPathDefault, "WaitOnShutDown", "") = "" Then
             Init(RegistryLocation.LocalMachine)
-            Dim tmpPopup As Short = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "WaitOnShutDown", "1"))
+            Dim tmpWaitOnShutDown As Short = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "WaitOnShutDown", "1"))
 
             Init(RegistryLocation.CurrentUser)
-            SetValue(FTApplication.RegistryPathDefault, "WaitOnShutDown", tmpPopup.ToString)
+            SetValue(FTApplication.RegistryPathDefault, "WaitOnShutDown", tmpWaitOnShutDown.ToString)
         End If
 
         ' "?" marks a missing value here, so a stored empty string counts as set and is kept.
@@ -273,11 +273,11 @@ Public Class FTRegistry
         ' user as text.
         If GetValue(FTApplication.RegistryPathDefault, "BackupDuringMerge", "-1") = "-1" Then
             Init(RegistryLocation.LocalMachine)
-            Dim a As Short = 0
-            a = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "BackupDuringMerge", "1"))
+            Dim tmpBackup As Short = 0
+            tmpBackup = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "BackupDuringMerge", "1"))
 
             Init(RegistryLocation.CurrentUser)
-            SetValue(FTApplication.RegistryPathDefault, "BackupDuringMerge", a.ToString)
+            SetValue(FTApplication.RegistryPathDefault, "BackupDuringMerge", tmpBackup.ToString)
         End If
 
 
@@ -285,11 +285,11 @@ Public Class FTRegistry
         ' SetValue's default kind is String.
         If GetValue(FTApplication.RegistryPathDefault, "SafeMergeLimit", "-1") = "-1" Then
             Init(RegistryLocation.LocalMachine)
-            Dim a As Short = 0
-            a = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "SafeMergeLimit", "15"))
+            Dim tmpLimit As Short = 0
+            tmpLimit = Convert.ToInt32(GetValue(FTApplication.RegistryPathDefault, "SafeMergeLimit", "15"))
 
             Init(RegistryLocation.CurrentUser)
-            SetValue(FTApplication.RegistryPathDefault, "SafeMergeLimit", a)
+            SetValue(FTApplication.RegistryPathDefault, "SafeMergeLimit", tmpLimit)
         End If
 
 

@@ -1,10 +1,10 @@
 Imports Redemption
 Public Class FTSendReceiveFB
     ''' <summary>
-    ''' Creates the mail in Drafts with the address in BCC and attaches the file at tempDir. The
+    ''' Creates the mail in Drafts with the address in BCC and attaches the file at sFilePath. The
     ''' mail is saved before it is passed to SafeSend.
     ''' </summary>
-    Private Sub CreateDraft(ByVal eMail As String, ByVal tempDir As String)
+    Private Sub CreateDraft(ByVal eMail As String, ByVal sFilePath As String)
         Try
             Dim oRDOMail As RDOMail
             Dim msgSub As String
@@ -20,7 +20,7 @@ Public Class FTSendReceiveFB
                 .BCC = eMail
                 .Subject = msgSub
                 .Body = FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodya") & " " & FTApplication.Title & " " & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyb") & vbCr & vbLf & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyc") & vbCr & vbLf & vbCr & vbLf & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyd") & vbCr & vbLf & FTApplication.Title & " " & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodye") & vbCr & vbLf & vbCr & vbLf & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyf") & " " & FTApplication.Title & " " & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyg") & vbCr & vbLf & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyh") & FTApplication.Title & ".vendorsite.example/" & IIf(FTApplication.Title = "ShareO", "try", "trytrial") & "_" & FTApplication.Title & ".asp" & vbCr & vbLf & vbCr & vbLf & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyi") & vbCr & vbLf & msgSub & " " & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyj") & vbCr & vbLf & vbCr & vbLf & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyk") & FTApplication.Title & ".vendorsite.example " & FTApplication.GetLocalizedText("clsSendReceiveFB", "redm.bodyl")
-                .Attachments.Add(tempDir)
+                .Attachments.Add(sFilePath)
                 .Save()
                 FTApplication.CurrentApplication.SafeSend(oRDOMail, False)
                 oRDOMail = Nothing
@@ -70,14 +70,14 @@ Public Class FTSendReceiveFB
     ''' </summary>
     Public Function Receive(ByVal tempDir As String, ByVal eMail As Redemption.RDOMail) As Boolean
         Try
-            Dim x() As String
+            Dim sNameParts() As String
             Dim userEmail As String = ""
             Dim mail() As String
             Dim MyFB As FTFreeBusy
             ' The extension is whatever follows the last dot and is compared case-insensitively.
             ' For example, "team.update.VFB" yields "VFB", which matches.
-            x = Split(tempDir, ".")
-            If StrComp(x(UBound(x)), "vfb", vbTextCompare) <> 0 Then Exit Function
+            sNameParts = Split(tempDir, ".")
+            If StrComp(sNameParts(UBound(sNameParts)), "vfb", vbTextCompare) <> 0 Then Exit Function
             ' Reports success without importing anything.
             If FTApplication.Title = "ShareContacts" Then Return True
             userEmail = eMail.Sender.SMTPAddress

@@ -22,14 +22,14 @@ Public Class FTUpdateMail
     Try
       Dim vOutput(4) As String
       Dim tMail2Create As Collection = New Collection
-      Dim test As FTInfoFile
+      Dim oInfoFile As FTInfoFile
       Dim strFilePath, strFileName, strEncryptedFilePath, strZipFileName As String
       Dim strPassword As String
       Dim errorCode As VelveVik.SecurityEdition.eErrors
       Dim vFiles2Zip As List(Of String) = Nothing
       Dim intPointer As Short
       Dim intStrLen As Short
-      Dim intMailLen As Short
+      Dim intNameLen As Short
       Dim oStorageFiles As StorageFiles = Nothing
       Dim oStorageFile As StorageFile = Nothing
       Dim oStorageFolder As Folder = Nothing
@@ -76,14 +76,14 @@ Public Class FTUpdateMail
         FTErrorLogger.Log(Err, oFolder.FolderPath & " folder not found in shareLite collection", "CUpdateMail_CreateUpdateMails()", "")
         Exit Sub
       End If
-      Dim xID As String = oStorageFolder.ID
-      If Len(xID) = 0 Then
+      Dim sUniversalID As String = oStorageFolder.ID
+      If Len(sUniversalID) = 0 Then
         FTErrorLogger.Log(Err, oFolder.FolderPath & " folder, no universal ID", "CUpdateMail_CreateUpdateMails()", "")
         Exit Sub
       End If
 
-      vOutput(0) = FTConverter.FolderPathEncode(oFolder, xID) & vbNewLine & m_RecStr
-      vOutput(1) = xID
+      vOutput(0) = FTConverter.FolderPathEncode(oFolder, sUniversalID) & vbNewLine & m_RecStr
+      vOutput(1) = sUniversalID
       vOutput(2) = FTApplication.UserInfo.FullName
       vOutput(3) = FTApplication.UserInfo.Email
       vOutput(4) = FTApplication.Database.GetMyGUID
@@ -134,14 +134,14 @@ Public Class FTUpdateMail
 
       ' The name is taken from the "SHL" found in the last 11 characters, minus a 4-character
       ' extension. For example, "C:\t\SHL123.tmp" (length 15) gives intPointer 6, intStrLen 11 and
-      ' intMailLen 6, so the result is "SHL123". If "SHL" is absent, Mid gets a start of 0 and
+      ' intNameLen 6, so the result is "SHL123". If "SHL" is absent, Mid gets a start of 0 and
       ' throws, which ends in the outer Catch.
       intStrLen = Len(strFilePath) - 4
-      intMailLen = intStrLen - intPointer + 1
+      intNameLen = intStrLen - intPointer + 1
 
       Dim strFileNameWithOutExtension As String
 
-      strFileNameWithOutExtension = Mid(strFilePath, intPointer, intMailLen)
+      strFileNameWithOutExtension = Mid(strFilePath, intPointer, intNameLen)
       strFileName = strFileNameWithOutExtension + "." + sExtension
 
       If Not CInt(FTApplication.Zip.ActivationState) = -100 And FTApplication.Database.IsEncrypted(oFolder.EntryID, "") Then
@@ -178,12 +178,12 @@ Public Class FTUpdateMail
 
       '****************************************************************************
       'Put the mail information in the info file
-      test = New FTInfoFile
+      oInfoFile = New FTInfoFile
       vFiles2Zip = New List(Of String)
       vFiles2Zip.Add(strFilePath)
       ' The archive holds the data file and an info file built from vOutput(0). It is named after
       ' the storage file with the Extension setting, for example "SHL123.txt".
-      vFiles2Zip.Add(test.GetFile(oFolder, vOutput(0)))
+      vFiles2Zip.Add(oInfoFile.GetFile(oFolder, vOutput(0)))
       errorCode = FTApplication.Zip.Zip(tempPath & strFileName, vFiles2Zip, "", 0)
 
       If errorCode = VelveVik.SecurityEdition.eErrors.NO_ERROR Then
@@ -215,7 +215,7 @@ Public Class FTUpdateMail
       oStorageFile = Nothing
       oStorageFolder = Nothing
 
-      test = Nothing
+      oInfoFile = Nothing
 
       tMail2Create = Nothing
       slRec = Nothing
