@@ -672,12 +672,12 @@ Partial Public Class frmManagement
     Private Sub ApplyChanges()
         Try
 
-            Dim bChildNodeRights, bListChanged As Boolean
+            Dim bResent, bListChanged As Boolean
             Dim result As STRUCT_REMOVEDMAIL
 
-            bChildNodeRights = False
+            bResent = False
             ' The result of SaveListChanges is passed on to CopySettingsToSubFolders.
-            result = SaveListChanges(OldNode, bChildNodeRights)
+            result = SaveListChanges(OldNode, bResent)
 
             If FTApplication.Database.GetFlag(OldNode.Name, 1) Then
                 CopySettingsToSubFolders(OldNode, OldNode.NodeFont.Bold, result, bListChanged)

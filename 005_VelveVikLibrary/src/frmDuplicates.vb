@@ -6,7 +6,7 @@ Public Class frmDuplicates
 
     Dim oFolder As Redemption.RDOFolder = Nothing
     Dim txtFileName As String
-    Dim NewItemExist As Short
+    Dim nUserChoice As Short
     Dim OldItem As Object
     Dim NewItem As Object
 
@@ -24,18 +24,18 @@ Public Class frmDuplicates
             End If
             ' The new item is deleted only after its file has replaced the old attachment.
             Delete_Item(NewItem)
-            NewItemExist = 1
+            nUserChoice = 1
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         ElseIf optDuplicate.Checked Then
             ' The localized prefix gives the copy a subject that differs from the existing one.
             NewItem.Subject = FTApplication.GetLocalizedText(Me.Name, "NewItem.Subject") & " " & NewItem.Subject
             NewItem.Save()
             NewItem.UnRead = True
-            NewItemExist = 2
+            nUserChoice = 2
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         ElseIf optCancel.Checked Then
             Delete_Item(NewItem)
-            NewItemExist = 3
+            nUserChoice = 3
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
         Exit Sub
@@ -88,7 +88,7 @@ L0:
         Dim i As Short
         ' -1 means no choice yet. FoundDuplicate returns 0 unless OK sets this to 1 (overwrite), 2
         ' (duplicate) or 3 (cancel).
-        NewItemExist = -1
+        nUserChoice = -1
         For i = 1 To nCount
             oFldItem = oFolder.Items.Item(i)
             ' The EntryID test stops the new item matching itself. Both items need an attachment,
@@ -119,13 +119,13 @@ L0:
         ' displaying Dialog Box 
         Me.ShowDialog()
 
-        If NewItemExist = 1 Then
+        If nUserChoice = 1 Then
             FoundDuplicate = 1
         End If
-        If NewItemExist = 2 Then
+        If nUserChoice = 2 Then
             FoundDuplicate = 2
         End If
-        If NewItemExist = 3 Then
+        If nUserChoice = 3 Then
             FoundDuplicate = 3
         End If
         Me.Close()

@@ -176,11 +176,11 @@ Err_Renamed:
         FTErrorLogger.Log(Err, Err.Description, "frmEncryptionWarning_Init()", "Line = " & Erl())
     End Function
     ''' <summary>
-    ''' Returns how many extra lines a label needs beyond its designed height. lLines is the number
-    ''' of characters that already fit, and lDefault is the characters per line. Returns 0 when the
+    ''' Returns how many extra lines a label needs beyond its designed height. lFitChars is the number
+    ''' of characters that already fit, and lCharsPerLine is the characters per line. Returns 0 when the
     ''' text fits or an error is logged.
     ''' </summary>
-    Private Function GetLinesToExtend(ByRef ctrl As System.Windows.Forms.Control, ByRef lLines As Object, Optional ByRef lDefault As Integer = 92) As Integer
+    Private Function GetLinesToExtend(ByRef ctrl As System.Windows.Forms.Control, ByRef lFitChars As Object, Optional ByRef lCharsPerLine As Integer = 92) As Integer
         '********************************************************************************
         'Purpose : Retrieve Zeilen to extends control
         'Returns : Lines to extend
@@ -190,21 +190,21 @@ Err_Renamed:
         Dim lLines_extended As Integer
 
 
-        ' lLines is an Object, so this comparison is late-bound. Text no longer than lLines needs
+        ' lFitChars is an Object, so this comparison is late-bound. Text no longer than lFitChars needs
         ' no extra lines.
-        If Len(ctrl.Text) > lLines Then
+        If Len(ctrl.Text) > lFitChars Then
             ' Converting to Integer rounds to the nearest value. For example, 100 / 92 = 1.09
             ' becomes 1, and 150 / 92 = 1.63 becomes 2.
-            lLines_extended = Len(ctrl.Text) / lDefault
+            lLines_extended = Len(ctrl.Text) / lCharsPerLine
 
             ' This turns the rounded value into a ceiling. 100 characters gives 2 lines; 150
             ' characters stays at 2.
-            If (Len(ctrl.Text) / lDefault) > lLines_extended Then lLines_extended = lLines_extended + 1
+            If (Len(ctrl.Text) / lCharsPerLine) > lLines_extended Then lLines_extended = lLines_extended + 1
 
-            ' Removes the lines the label already has: one when lLines is below two lines' worth,
+            ' Removes the lines the label already has: one when lFitChars is below two lines' worth,
             ' otherwise two. For Label5 (164, 92), 164 < 184, so a 200-character text needs 3 - 1
             ' = 2 extra lines.
-            If lLines < (lDefault * 2) Then
+            If lFitChars < (lCharsPerLine * 2) Then
                 lLines_extended = lLines_extended - 1
             Else
                 lLines_extended = lLines_extended - 2

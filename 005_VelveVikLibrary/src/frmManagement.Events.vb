@@ -449,11 +449,11 @@ Partial Public Class frmManagement
 
 	Private Sub lvRecipients_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvRecipients.DoubleClick
 		Dim s_Right As String
-		Dim tFolderisOnMailbox As Boolean
+		Dim bSharedAsSubfolder As Boolean
 		Try
 			' Rights of folders shared as a subfolder cannot be edited here.
-			tFolderisOnMailbox = FTHelper.GetIfSharedAsSubfolder(FolderTree.SelectedNode.Name)
-			If tFolderisOnMailbox = False Then
+			bSharedAsSubfolder = FTHelper.GetIfSharedAsSubfolder(FolderTree.SelectedNode.Name)
+			If bSharedAsSubfolder = False Then
 				s_Right = lvRecipients.SelectedItems(0).SubItems(3).Text
 				' Rights cycle Full → FullNoDelete → View → Full, matched on localized text. Any
 				' other text stays unchanged, but WasChanges is still set.
@@ -474,11 +474,11 @@ Partial Public Class frmManagement
 	Private Sub lvRecipients_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lvRecipients.ItemCheck
 		Try
 			Dim aItem As ListViewItem
-			Dim tFolderisOnMailbox As Boolean
+			Dim bSharedAsSubfolder As Boolean
 			' For folders shared as a subfolder the check state is not left to the user.
 			aItem = lvRecipients.Items.Item(e.Index)
-			tFolderisOnMailbox = FTHelper.GetIfSharedAsSubfolder(FolderTree.SelectedNode.Name)
-			If tFolderisOnMailbox Then
+			bSharedAsSubfolder = FTHelper.GetIfSharedAsSubfolder(FolderTree.SelectedNode.Name)
+			If bSharedAsSubfolder Then
 				If aItem.Checked Then
 					aItem.Checked = False
 				Else

@@ -70,9 +70,9 @@ Partial Public Class frmManagement
         Try
             Dim ii As Short
             Dim tNode As TreeNode = Nothing
-            Dim tFolder, tSubFld, inbox As RDOFolder
+            Dim tFolder, tSubFld, ipmRoot As RDOFolder
             tFolder = Nothing
-            inbox = Nothing
+            ipmRoot = Nothing
             tSubFld = Nothing
 
             If oFolder Is Nothing Then
@@ -92,11 +92,10 @@ Partial Public Class frmManagement
             fldParts = Split(Replace(CObj(oFolder).FolderPath, "%2F", "/"), "\")
             path = "\\" & fldParts(LBound(fldParts) + 2) & "\" & fldParts(LBound(fldParts) + 3)
 
-            ' Despite its name, this holds the store's IPM root folder. The walk down the path
-            ' starts here.
-            inbox = FTApplication.RDOSession.GetFolderFromID(FTApplication.RDOSession.Stores.GetStoreFromID(oFolder.StoreID).IPMRootFolder.EntryID, oFolder.StoreID)
+            ' The walk down the path starts at the store's IPM root folder.
+            ipmRoot = FTApplication.RDOSession.GetFolderFromID(FTApplication.RDOSession.Stores.GetStoreFromID(oFolder.StoreID).IPMRootFolder.EntryID, oFolder.StoreID)
 
-            tFolder = inbox
+            tFolder = ipmRoot
 
             ' Each part of the path is resolved below the previous one. Each step reuses the node
             ' that has the folder's EntryID, or adds one under the parent's node. Because the walk
@@ -137,7 +136,7 @@ Partial Public Class frmManagement
             Next
 
             tFolder = Nothing
-            inbox = Nothing
+            ipmRoot = Nothing
 
             ' Returns the node of the deepest folder in the path, which is the folder passed in.
             Return tNode

@@ -229,9 +229,9 @@ Partial Public Class frmManagement
                             Catch
                             End Try
                         End If
-                        Dim sFXMLPath As String
+                        Dim sJobID As String
                         ' A new GUID with "F" appended, handed to the resend calls.
-                        sFXMLPath = FTHelper.CreateGUID() & "F"
+                        sJobID = FTHelper.CreateGUID() & "F"
                         contactsToInsert(0) = folderID
                         contactsToInsert(1) = s_NewRecipients
                         rdoFolder = FTApplication.RDOSession.GetFolderFromID(folderID, StoreID)
@@ -245,14 +245,14 @@ Partial Public Class frmManagement
                                 ' The folder is added to the ignore list before each resend path,
                                 ' but not before Send.
                                 FTApplication.CurrentApplication.AddFolderToIgnoreUpdateLogs(oFolder.EntryID)
-                                oFolder.ResendEx(Join(contactsToInsert, FTApplication.Delimiter), FTApplication.ShareLiteExt, True, sFXMLPath, FTApplication.ManageProgressBar)
+                                oFolder.ResendEx(Join(contactsToInsert, FTApplication.Delimiter), FTApplication.ShareLiteExt, True, sJobID, FTApplication.ManageProgressBar)
                             Else
                                 oFolder.Send(Join(contactsToInsert, FTApplication.Delimiter))
                             End If
 
                         Else
                             FTApplication.CurrentApplication.AddFolderToIgnoreUpdateLogs(oFolder.EntryID)
-                            oFolder.Resend(Join(contactsToInsert, FTApplication.Delimiter), sFXMLPath, True, FTApplication.ManageProgressBar)
+                            oFolder.Resend(Join(contactsToInsert, FTApplication.Delimiter), sJobID, True, FTApplication.ManageProgressBar)
                         End If
                         rdoFolder = Nothing
                     End If
@@ -294,7 +294,7 @@ Partial Public Class frmManagement
     Public Function SaveChangesRoutine(ByRef lvRecipients As ListView, ByRef folderID As String, ByRef StoreID As String, ByRef pcRemoved As Collection, Optional ByRef readonly_Renamed As Int16 = 0, Optional ByRef r_bResent As Boolean = False) As STRUCT_REMOVEDMAIL
         Dim i As Int32
         Dim j As Int16
-        Dim STRUCT_REMOVEDMAIL As STRUCT_REMOVEDMAIL
+        Dim removedMail As STRUCT_REMOVEDMAIL
         r_bResent = False
         ' When the value is 1, every recipient row of the folder gets status 1. This runs outside
         ' Save_Changes' transaction. Save_Changes then rewrites status from the rights column for
@@ -317,7 +317,7 @@ Partial Public Class frmManagement
         Next
         cDisabledRecipients = Nothing
         ' Receives both recipients removed from the list and those just unchecked.
-        STRUCT_REMOVEDMAIL = FTHelper.SendRemoved(pcRemoved, folderID)
+        removedMail = FTHelper.SendRemoved(pcRemoved, folderID)
         Using com As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
             ' The folder stays updateable only while at least one recipient is active. If no row
             ' is read, i stays 0.
@@ -334,7 +334,7 @@ Partial Public Class frmManagement
         FTApplication.Database.SetUpdateable(folderID, StoreID, (i > 0), "")
         ' pcRemoved is ByRef, so this clears the caller's reference as well.
         pcRemoved = Nothing
-        Return STRUCT_REMOVEDMAIL
+        Return removedMail
     End Function
 #End Region
 

@@ -16,13 +16,13 @@ Partial Public Class frmMergeSharedFolder
         If cNewList.Count = 0 Or cOldList.Count = 0 Then Exit Function
         Dim i As Short
         Dim j As Short
-        Dim objFile As Object
+        Dim objRow As Object
         Dim objSharedUser As CRecipient
         For Each objSharedUser In cOldList.Values
-            objFile = lvRecipients.Items.Add(objSharedUser.Name)
-            objFile.SubItems.Add(objSharedUser.Name)
-            objFile.SubItems.Add(objSharedUser.eMail)
-            objFile.SubItems.Add(FTApplication.GetLocalizedText(Me.Name, "Existing"))
+            objRow = lvRecipients.Items.Add(objSharedUser.Name)
+            objRow.SubItems.Add(objSharedUser.Name)
+            objRow.SubItems.Add(objSharedUser.eMail)
+            objRow.SubItems.Add(FTApplication.GetLocalizedText(Me.Name, "Existing"))
         Next
         For Each objSharedUser In cNewList.Values
             ' The match is on e-mail, ignoring case, against every row so far, so an e-mail
@@ -34,10 +34,10 @@ Partial Public Class frmMergeSharedFolder
                 End If
             Next
             If Not bFound Then
-                objFile = lvRecipients.Items.Add(objSharedUser.Name)
-                objFile.SubItems.Add(objSharedUser.Name)
-                objFile.SubItems.Add(objSharedUser.eMail)
-                objFile.SubItems.Add(FTApplication.GetLocalizedText(Me.Name, "Will_be_added"))
+                objRow = lvRecipients.Items.Add(objSharedUser.Name)
+                objRow.SubItems.Add(objSharedUser.Name)
+                objRow.SubItems.Add(objSharedUser.eMail)
+                objRow.SubItems.Add(FTApplication.GetLocalizedText(Me.Name, "Will_be_added"))
             End If
             ' Reset for each recipient, or one match would hide every later one.
             bFound = False

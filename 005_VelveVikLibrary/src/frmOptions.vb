@@ -298,21 +298,21 @@ EH:
 
     Private Sub cmdBrowseAccount_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBrowseAccount.Click
         Dim oForm As frmMyMails
-        Dim Account As String
-        Dim ProfileName As String
-        Dim ProfilePath As String
+        Dim sName As String
+        Dim sEmail As String
+        Dim sAccount As String
 
-        Account = ""
-        ProfileName = ""
-        ProfilePath = ""
+        sName = ""
+        sEmail = ""
+        sAccount = ""
 
         On Error GoTo EH
 
         oForm = New frmMyMails
-        oForm.Init(Account, ProfileName, ProfilePath, True)
+        oForm.Init(sName, sEmail, sAccount, True)
 
-        ' The label shows ProfilePath as it stands after Init. It starts empty.
-        SettxtAccount(Trim(ProfilePath))
+        ' The label shows sAccount as it stands after Init. It starts empty.
+        SettxtAccount(Trim(sAccount))
 
         Exit Sub
 EH:

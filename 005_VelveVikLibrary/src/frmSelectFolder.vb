@@ -710,48 +710,47 @@ LoadIcon_Error:
 	''' Recipients. Paths without a backslash, or that resolve to no folder, give False. Any error
 	''' is passed over, since Resume Next covers the whole function.
 	''' </summary>
-	Private Function IsSharedFolder(ByVal txtPath As Object, ByVal DefaultDir As Boolean) As Boolean
+	Private Function IsSharedFolder(ByVal sPath As Object, ByVal DefaultDir As Boolean) As Boolean
 		Dim lCounter As Short
 		Dim txtTmpArr() As String
 		Dim liCount As Short
-		Dim oDefaultFolder As Redemption.RDOFolder = Nothing
+		Dim oFolder As Redemption.RDOFolder = Nothing
 
 		On Error Resume Next
 
-		liCount = InStr(txtPath, "\")
+		liCount = InStr(sPath, "\")
 
 		If liCount = 0 Then Exit Function
 
-		txtTmpArr = Split(txtPath, "\")
+		txtTmpArr = Split(sPath, "\")
 		liCount = UBound(txtTmpArr)
-		' This assigns the ByVal parameter, which hides the txtPath field, so the field is
-		' untouched.
-		txtPath = ""
+		' Only the ByVal parameter is reassigned; the txtPath field is untouched.
+		sPath = ""
 		If DefaultDir Then
 			For lCounter = 0 To liCount
 
 				If lCounter = liCount Then
-					txtPath = txtPath & txtTmpArr(lCounter) & "$\$" & liFolderType & "$/$"
+					sPath = sPath & txtTmpArr(lCounter) & "$\$" & liFolderType & "$/$"
 				Else
-					txtPath = txtPath & txtTmpArr(lCounter) & "$\$6$/$"
+					sPath = sPath & txtTmpArr(lCounter) & "$\$6$/$"
 				End If
 			Next
 		Else
 			For lCounter = 0 To liCount - 2
-				txtPath = txtPath & txtTmpArr(lCounter) & "$\$6$/$"
+				sPath = sPath & txtTmpArr(lCounter) & "$\$6$/$"
 			Next
 			' After the loop lCounter points at the second-to-last segment. Every earlier segment
 			' gets type 6 and the last two get liFolderType. "Root\Inbox\Shared" becomes
 			' "Root$\$6$/$Inbox$\$t$/$Shared$\$t$/$", where t is liFolderType.
-			txtPath = txtPath & txtTmpArr(lCounter) & "$\$" & liFolderType & "$/$" & txtTmpArr(lCounter + 1) & "$\$" & liFolderType & "$/$"
+			sPath = sPath & txtTmpArr(lCounter) & "$\$" & liFolderType & "$/$" & txtTmpArr(lCounter + 1) & "$\$" & liFolderType & "$/$"
 		End If
 
-		oDefaultFolder = Me.Receive.Set_Folder(txtPath, True)
-		If oDefaultFolder Is Nothing Then Exit Function
+		oFolder = Me.Receive.Set_Folder(sPath, True)
+		If oFolder Is Nothing Then Exit Function
 
 		Using cmd As SQLiteCommand = New SQLiteCommand(FTApplication.Database.Connection)
 			cmd.CommandText = "SELECT * FROM Recipients WHERE folderID = @folderID"
-			cmd.Parameters.Add("@folderID", DbType.String).Value = oDefaultFolder.EntryID
+			cmd.Parameters.Add("@folderID", DbType.String).Value = oFolder.EntryID
 
 			Using rs As SQLiteDataReader = cmd.ExecuteReader()
 				If rs.HasRows Then

@@ -526,7 +526,7 @@ Partial Public Class frmUpdatesLog
 
 	Private Sub LoadList(Optional ByVal itemType As Short = -1, Optional ByVal folderName As String = "", Optional ByVal Action As Short = 0, Optional ByVal modifier As String = "", Optional ByVal updateFilterIndex As Integer = 0, Optional ByVal SearchSQL As String = "", Optional ByVal SortSQL As String = "")
 		Dim progressCounter As Integer
-		Dim IMemMF As ListViewItem
+		Dim lvItem As ListViewItem
 		Dim SubItem As ListViewItem.ListViewSubItem
 
 		Dim objItem As DataRow
@@ -621,37 +621,37 @@ Partial Public Class frmUpdatesLog
 						End Try
 
 						With lstLogs
-							IMemMF = .Items.Add(objItem("subject").ToString)
-							IMemMF.ImageKey = GetImageTag(CShort(objItem("itemType").ToString))
+							lvItem = .Items.Add(objItem("subject").ToString)
+							lvItem.ImageKey = GetImageTag(CShort(objItem("itemType").ToString))
 							' lstLogs_DoubleClick reads itemId from this Tag to open the item.
-							IMemMF.Tag = objItem("itemId").ToString
+							lvItem.Tag = objItem("itemId").ToString
 
 							If Len(infoText) > 0 Then
-								IMemMF.ToolTipText = GetToolTipText(infoText)
-								IMemMF.Text = IMemMF.Text & GetSubjectTipText(infoText)
+								lvItem.ToolTipText = GetToolTipText(infoText)
+								lvItem.Text = lvItem.Text & GetSubjectTipText(infoText)
 							End If
 
 							' Subitems must be added in column order: folder, action, user, sent
 							' date, then modification date in the zero-width sixth column.
-							SubItem = IMemMF.SubItems.Add(objItem("name").ToString)
+							SubItem = lvItem.SubItems.Add(objItem("name").ToString)
 							SubItem.Tag = GetImageTag(CShort(objItem("folderType").ToString))
 							SubItem.Name = objItem("path").ToString
 
 							GetActionImageTag(CInt(objItem("action").ToString), tag_Renamed, tipText, m_textAdd, m_textChange, m_textDelete)
-							SubItem = IMemMF.SubItems.Add(tipText)
+							SubItem = lvItem.SubItems.Add(tipText)
 							SubItem.Tag = tag_Renamed
 
 							If StrComp(objItem("fullName").ToString, "[me]", CompareMethod.Text) <> 0 Then
-								SubItem = IMemMF.SubItems.Add(objItem("fullName").ToString)
+								SubItem = lvItem.SubItems.Add(objItem("fullName").ToString)
 								SubItem.Name = objItem("fullName").ToString
 							Else
-								IMemMF.SubItems.Add(m_sMe)
+								lvItem.SubItems.Add(m_sMe)
 							End If
 
 							' The stored text is parsed and shown in the current culture's date
 							' format.
-							IMemMF.SubItems.Add(Date.Parse(objItem("sentDate")).ToString)
-							IMemMF.SubItems.Add(Date.Parse(objItem("modificationDate")).ToString)
+							lvItem.SubItems.Add(Date.Parse(objItem("sentDate")).ToString)
+							lvItem.SubItems.Add(Date.Parse(objItem("modificationDate")).ToString)
 
 							If totalItems > itemCountForProgressBar Then
 								progressCounter = progressCounter + 1
@@ -772,7 +772,7 @@ Partial Public Class frmUpdatesLog
 
 		Dim rdoFolder As RDOFolder = Nothing
 
-		Dim call_Renamed As Boolean
+		Dim bTypeMatches As Boolean
 
 		Dim str As String
 		Dim counter As Integer
@@ -802,27 +802,27 @@ Partial Public Class frmUpdatesLog
 								' InStr makes each check a case-insensitive substring match, so
 								' derived classes such as IPM.Appointment.X also match.
 								If InStr(1, str, "IPM.Appointment", CompareMethod.Text) <> 0 Then
-									call_Renamed = True
+									bTypeMatches = True
 								End If
 							Case 1
 								If InStr(1, str, "IPM.Contact", CompareMethod.Text) <> 0 Then
-									call_Renamed = True
+									bTypeMatches = True
 								End If
 							Case 2
 								If InStr(1, str, "IPM.Task", CompareMethod.Text) <> 0 Then
-									call_Renamed = True
+									bTypeMatches = True
 								End If
 							Case 3
 								If (InStr(1, str, "IPM.Journal", CompareMethod.Text) <> 0) Or (InStr(1, str, "IPM.Activity", CompareMethod.Text) <> 0) Then
-									call_Renamed = True
+									bTypeMatches = True
 								End If
 							Case 4
 								If InStr(1, str, "IPM.StickyNote", CompareMethod.Text) <> 0 Then
-									call_Renamed = True
+									bTypeMatches = True
 								End If
 							Case 5
 								If (InStr(1, str, "IPM.Mail", CompareMethod.Text) <> 0) Or (InStr(1, str, "IPM.Post", CompareMethod.Text) <> 0) Or (InStr(1, str, "IPM.Note", CompareMethod.Text) <> 0) Then
-									call_Renamed = True
+									bTypeMatches = True
 								End If
 						End Select
 
@@ -831,7 +831,7 @@ Partial Public Class frmUpdatesLog
 				currentFolder = Nothing
 				rdoFolder = Nothing
 
-				If call_Renamed Then
+				If bTypeMatches Then
 					CheckItemAndFolderTypes = True
 					Return Nothing
 				End If
@@ -964,23 +964,23 @@ Partial Public Class frmUpdatesLog
 
 	Private Sub lstLogs_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstLogs.DoubleClick
 
-		Dim IMemMF As System.Windows.Forms.ListViewItem
+		Dim lvItem As System.Windows.Forms.ListViewItem
 		Dim entryId As String
 		Dim objItem As Object = Nothing
 
-		IMemMF = Nothing
+		lvItem = Nothing
 
 
 		Try
 			Try
 				' SelectedItems.Item(0) throws when nothing is selected. That case exits quietly.
-				IMemMF = Me.lstLogs.SelectedItems.Item(0)
+				lvItem = Me.lstLogs.SelectedItems.Item(0)
 			Catch
 			End Try
-			If IMemMF Is Nothing Then Exit Sub
+			If lvItem Is Nothing Then Exit Sub
 
 			Try
-				entryId = CStr(IMemMF.Tag)
+				entryId = CStr(lvItem.Tag)
                 ' A lookup that throws leaves objItem as Nothing, so nothing is opened.
                 objItem = FTApplication.RDOSession.GetMessageFromID(entryId)
 			Catch

@@ -29,11 +29,11 @@ Partial Public Class frmWizard
     ''' False if the user declines, the folder has no recipient rows, or an exception is logged.
     ''' </summary>
     Private Function RemoveAllUsers(ByVal sEntryId As String, ByVal bAskBeforeDelete As Boolean) As Boolean
-        Dim bSharedFolder As Boolean
+        Dim bWithSubFolders As Boolean
         Dim cEmails As Collection
         Dim i As Short
         Dim iFolders As Short
-        Dim iSubFolder As Redemption.RDOFolder = Nothing
+        Dim oFolder As Redemption.RDOFolder = Nothing
         Dim oRecipient As CRecipient
 
         Try
@@ -75,7 +75,7 @@ Partial Public Class frmWizard
 
             ' Read before the rows for this folder are deleted below. Subfolders are only walked
             ' when this flag is set.
-            bSharedFolder = FTApplication.Database.GetFlag(sEntryId, 1)
+            bWithSubFolders = FTApplication.Database.GetFlag(sEntryId, 1)
 
             If cEmails IsNot Nothing Then
                 Call FTHelper.SendRemoved(cEmails, sEntryId)
@@ -102,14 +102,14 @@ Partial Public Class frmWizard
                     FTApplication.CurrentApplication.RefreshSensitiveFoldersList()
                 End If
 
-                If bSharedFolder Then
+                If bWithSubFolders Then
                     Try
-                        iSubFolder = FTApplication.RDOSession.GetFolderFromID(sEntryId)
+                        oFolder = FTApplication.RDOSession.GetFolderFromID(sEntryId)
                     Catch
                     End Try
 
-                    If iSubFolder IsNot Nothing Then
-                        iFolders = iSubFolder.Folders.Count
+                    If oFolder IsNot Nothing Then
+                        iFolders = oFolder.Folders.Count
                     Else
                         Exit Function
                     End If
@@ -120,11 +120,11 @@ Partial Public Class frmWizard
                         ' Each subfolder is handled the same way, with the question suppressed.
                         ' The return value of each child is ignored.
                         For i = 1 To iFolders
-                            RemoveAllUsers(iSubFolder.Folders.Item(i).EntryID, False)
+                            RemoveAllUsers(oFolder.Folders.Item(i).EntryID, False)
                         Next
                     End If
 
-                    iSubFolder = Nothing
+                    oFolder = Nothing
                 End If
             End If
 
@@ -253,7 +253,7 @@ Partial Public Class frmWizard
     ''' bar.
     ''' </summary>
     Private Sub ResendItemsToSelectedUsers()
-        Dim sStep As String()
+        Dim sArguments As String()
         Dim x As Short
         Dim oNewFolder As shareLite3.Folder
         Dim sGUID As String
@@ -267,8 +267,8 @@ Partial Public Class frmWizard
 
             ' Three slots, the last left empty. With users a@x and b@x checked, Join gives the
             ' entry ID, the delimiter, "a@x;b@x;", then a trailing delimiter.
-            ReDim sStep(2)
-            sStep(0) = m_oFolder.EntryID
+            ReDim sArguments(2)
+            sArguments(0) = m_oFolder.EntryID
             m_sNewMails = ""
             For x = 0 To lvResendUsers.Items.Count - 1
                 If lvResendUsers.Items(x).Checked = True Then
@@ -276,7 +276,7 @@ Partial Public Class frmWizard
                 End If
             Next
 
-            sStep(1) = m_sNewMails
+            sArguments(1) = m_sNewMails
             ManageWizardProgressBar = New FTWizardProgressBar
             ManageWizardProgressBar.ProgressBar = Me.ProgressBar
             ManageWizardProgressBar.SetFolderID = m_oFolder.EntryID
@@ -304,11 +304,11 @@ Partial Public Class frmWizard
 
                     ' Some Items to send
                     If m_oFolder.Items.Count > 0 Then
-                        oNewFolder.ResendEx(Join(sStep, FTApplication.Delimiter), FTApplication.ShareLiteExt, True, sGUID, ManageWizardProgressBar)
+                        oNewFolder.ResendEx(Join(sArguments, FTApplication.Delimiter), FTApplication.ShareLiteExt, True, sGUID, ManageWizardProgressBar)
 
                     Else
                         ' No items to send
-                        oNewFolder.Send(Join(sStep, FTApplication.Delimiter))
+                        oNewFolder.Send(Join(sArguments, FTApplication.Delimiter))
                         Call ItemsSent("")
                     End If
 
