@@ -25,7 +25,7 @@ Public Class AppFixture
     End Sub
 
     ''' <summary>A new folder under the Inbox; Type is a default-folder number (6 mail, 10 contacts...).</summary>
-    Public Function NewFolder(Optional Type As Integer = 6) As Redemption.RDOFolder
+    Public Function NewFolder(Optional Type As Integer = Redemption.rdoDefaultFolders.olFolderInbox) As Redemption.RDOFolder
         Return FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderInbox).Folders.Add("F" & Guid.NewGuid().ToString("N"), Type)
     End Function
 

@@ -205,7 +205,8 @@ Public Class ProgramTests
 
     ''' <summary>
     ''' A, this test's own program, shares the folder with the colleague through the wizard: the address
-    ''' book lists the colleagues of the post office, and the test picks the one whose name starts so.
+    ''' book lists the colleagues of the post office, and the test picks each one whose name starts with
+    ''' one of the space-separated names given.
     ''' Settings can be made on the wizard's second page before it saves them.
     ''' </summary>
     Private Shared Sub ShareThroughWizard(ByVal folder As Redemption.RDOFolder, ByVal colleagueName As String, Optional ByVal settings As Action(Of frmWizard) = Nothing)
@@ -293,7 +294,7 @@ Public Class ProgramTests
             SendReceive(b)
             Assert.NotEmpty(b.ItemsWithSubject("Kick-off"))
 
-            ' Later A adds two appointments, and B's next send/receive brings both. B's send/receive after
+            ' Later A adds two appointments, and B's next send/receive brings the second. B's send/receive after
             ' that, while B still shows that receipt, returns and brings A's next change.
             For Each subject In {"Review", "Retro", "Wrap-up"}
                 AddAppointment(folder, subject, Today.AddDays(2).AddHours(9))
@@ -581,7 +582,7 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub RemoveRemindersTurnsOffTheRemindersOfTheFoldersItems()
-        Dim folder As Redemption.RDOFolder = Fixture.NewFolder(9)
+        Dim folder As Redemption.RDOFolder = Fixture.NewFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
         For Each subject In {"Standup", "Lunch"}
             Dim appointment As Object = folder.Items.Add()
             appointment.Subject = subject

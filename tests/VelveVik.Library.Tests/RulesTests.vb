@@ -42,7 +42,7 @@ Public Class RulesTests
 
     <Fact>
     Public Sub FolderPathFindsOrMakesTheFolderOnReceipt()
-        Dim folder = F.NewFolder(10)
+        Dim folder = F.NewFolder(Redemption.rdoDefaultFolders.olFolderContacts)
         FTApplication.Database.SetUpdateable(folder.EntryID, folder.StoreID, True)
         Dim encoded = FTConverter.FolderPathEncode(folder)
         Assert.Equal(folder.EntryID, encoded.Split({vbCrLf}, StringSplitOptions.None)(0))
