@@ -683,7 +683,7 @@ Public NotInheritable Class FTApplication
                     For Each row As DataRow In sharedFoldersTable.Rows
                         ' A row is registered only when its folder still exists in the store and
                         ' flag 16 is not set. Other rows are skipped, not deleted.
-                        If OLFolderExists(row(0).ToString, row(1).ToString) AndAlso Not Database.GetFlag(row(0).ToString, 16) Then
+                        If OLFolderExists(row(0).ToString, row(1).ToString) AndAlso Not Database.GetFlag(row(0).ToString, eFlags.FLT_LocalFolderSharingOff) Then
                             ' Each folder gets a new progress object and the shared
                             ' ManageProgressBar is overwritten, so after the loop it refers to the
                             ' last folder registered.
@@ -695,12 +695,12 @@ Public NotInheritable Class FTApplication
                             actualFolder = ShareLiteSession.Folders.Add(row(0).ToString, row(1).ToString, row(2).ToString, ManageProgressBar)
                             ' Each folder is set to ignore events right after it is added.
                             actualFolder.IgnoreEvents = True
-                            If Database.GetFlag(row(0).ToString, 1) Then
+                            If Database.GetFlag(row(0).ToString, FTApplication.FolderFlag.SubFolders) Then
                                 If SharedFolders Is Nothing Then SharedFolders = New Dictionary(Of String, FTSharedFolder)
                                 actualSharedFolder = New FTSharedFolder
                                 SharedFolders.Add(row(0).ToString, actualSharedFolder.AddFolder(row(0).ToString))
                             End If
-                            If Database.GetFlag(row(0).ToString, 8) Then
+                            If Database.GetFlag(row(0).ToString, FTApplication.FolderFlag.PrivateOnTop) Then
                                 ' Keyed by folder entry ID with the store ID as value; an ID
                                 ' already listed is not added twice.
                                 If Not Me.SensitiveFoldersList.ContainsKey(row(0).ToString) Then Me.SensitiveFoldersList.Add(row(0).ToString, row(1).ToString)
@@ -789,7 +789,7 @@ Public NotInheritable Class FTApplication
                 ' Checks run in this order. Flag 16 stops all updates, and during send/receive the
                 ' folder also needs flag 6. After that the product must be activated and the
                 ' folder shareable. A Nothing folder throws here and the error is logged.
-                If Database.GetFlag(v_objFolder.EntryID, 16) Then Exit Sub
+                If Database.GetFlag(v_objFolder.EntryID, eFlags.FLT_LocalFolderSharingOff) Then Exit Sub
                 If bCalledOnSendReceive And Not Database.GetFlag(v_objFolder.EntryID, 6) Then Exit Sub
 
                 sEntryId = v_objFolder.EntryID
@@ -1262,7 +1262,7 @@ Public NotInheritable Class FTApplication
         Try
             ' sStoreID is ignored and the flag is looked up by entry ID. On error, Return Nothing
             ' gives False.
-            Return Database.GetFlag(sEntryId, Convert.ToInt32(flagNr))
+            Return Database.GetFlag(sEntryId, flagNr)
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
             Return Nothing

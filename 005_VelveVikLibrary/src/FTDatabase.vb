@@ -187,7 +187,7 @@ Public Class FTDatabase
     For iX As Integer = 1 To flagNr - 1
       tmpFlags = tmpFlags \ 2
     Next
-    Return Convert.ToBoolean(tmpFlags Mod 2 = 1)
+    Return tmpFlags Mod 2 = 1
   End Function
   'sets a specific flag into the database based on the flag number
   Public Sub SetFlag(ByVal folderID As String, ByVal StoreID As String, ByVal flagNr As Short, ByVal flag As Boolean)
@@ -206,7 +206,7 @@ Public Class FTDatabase
       Else
         tmpFlags = tmpFlags - (2 ^ (flagNr - 1))
       End If
-      Me.SetFlags(folderID, StoreID, CInt(tmpFlags))
+      Me.SetFlags(folderID, StoreID, tmpFlags)
     End If
   End Sub
   ' Changes the flag for the specified folder
@@ -225,8 +225,7 @@ Public Class FTDatabase
 
             If myDs.Rows.Count > 0 Then
               Dim r As DataRow = myDs.Rows(0)
-              Dim tmp As Integer = Convert.ToInt32(r(0))
-              If tmp > 0 Then
+              If Convert.ToInt32(r(0)) > 0 Then
                 ' @folderID from the COUNT query is reused by the UPDATE or INSERT that follows.
                 command.CommandText = "UPDATE GeneralINFO SET flags = @flags WHERE folderID = @folderID"
                 command.Parameters.Add("@flags", DbType.Int32).Value = flags
@@ -1224,7 +1223,7 @@ Public Class FTDatabase
                 tmpSubject = IIf(Item.Subject Is Nothing, "", Item.Subject)
                 ' An empty subject is stored as a single space, so a completed row never keeps the
                 ' '<{notset}>' marker.
-                .Item("subject") = IIf(tmpSubject.ToString.Length = 0, " ", FTHelper.DoubleApostrophe(tmpSubject.ToString, False))
+                .Item("subject") = IIf(tmpSubject.Length = 0, " ", FTHelper.DoubleApostrophe(tmpSubject, False))
                 .Item("itemType") = iItemType
                 .Item("modificationDate") = Convert.ToDateTime(Item.LastModificationTime).ToString("yyyy-MM-dd HH:mm:ss")
                 Dim myinfoStr As String = GetInfoByItem(Item)

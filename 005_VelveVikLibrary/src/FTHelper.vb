@@ -300,7 +300,7 @@ ErrorHandler:
             Else
                 ' This clears flag 1, the flag that GetIfSharedAsSubfolder reads for parent
                 ' folders.
-                FTApplication.Database.SetFlag(tFolder.EntryID, tFolder.StoreID, 1, False)
+                FTApplication.Database.SetFlag(tFolder.EntryID, tFolder.StoreID, FTApplication.FolderFlag.SubFolders, False)
             End If
         Next i
         tFolder = Nothing
@@ -757,10 +757,10 @@ ErrorHandler:
                 Case "ShareContacts"
                     ' DefaultItemType 2 is the contact item type, and 1 below is the appointment
                     ' type.
-                    Return oFolder.DefaultItemType = 2
+                    Return oFolder.DefaultItemType = Redemption.rdoItemType.olContactItem
 
                 Case "ShareCalendar"
-                    Return oFolder.DefaultItemType = 1
+                    Return oFolder.DefaultItemType = Redemption.rdoItemType.olAppointmentItem
 
                 ' Any other application title never shares a folder.
                 Case Else
@@ -968,19 +968,19 @@ ErrorHandler:
         Try
             Select Case messageClass
                 Case "IPM.Appointment"
-                    Return 1
+                    Return FTDatabase.ItemTypes.Appointment
                 Case "IPM.Contact"
-                    Return 2
+                    Return FTDatabase.ItemTypes.Contact
                 Case "IPM.Task"
-                    Return 3
+                    Return FTDatabase.ItemTypes.Task
                 Case "IPM.Activity", "IPM.Journal"
-                    Return 4
+                    Return FTDatabase.ItemTypes.Journal
                 Case "IPM.StickyNote"
-                    Return 5
+                    Return FTDatabase.ItemTypes.Note
                 Case "IPM.DistList"
-                    Return 7
+                    Return FTDatabase.ItemTypes.DistList
                 Case "IPM.Mail", "IPM.Post"
-                    Return 0
+                    Return FTDatabase.ItemTypes.Mail
                 Case Else
                     Return 0
             End Select
@@ -1077,7 +1077,7 @@ ErrorHandler:
         Dim oFolder As Redemption.RDOFolder = Nothing
         oFolder = FTApplication.RDOSession.GetFolderFromID(folderID).Parent
         While StrComp(oFolder.Parent.ToString(), "Mapi", CompareMethod.Text) <> 0
-            Dim r As Boolean = FTApplication.Database.GetFlag(oFolder.EntryID, 1)
+            Dim r As Boolean = FTApplication.Database.GetFlag(oFolder.EntryID, FTApplication.FolderFlag.SubFolders)
             If r Then
                 Return r
             End If

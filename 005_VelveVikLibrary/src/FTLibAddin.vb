@@ -516,12 +516,12 @@ Err_BlankAppointment:
 
 
                         'if parrent folder is shared with us, list folder as shared-to-me
-                        If (FTApplication.Database.GetFlag(oRDOFolder.Parent.EntryID, 1) = True) Then
+                        If (FTApplication.Database.GetFlag(oRDOFolder.Parent.EntryID, FTApplication.FolderFlag.SubFolders) = True) Then
                             If (FTApplication.SharedFolders Is Nothing) Then _
                                 FTApplication.SharedFolders = New Dictionary(Of String, FTSharedFolder)
                             Dim iSharedFolder As New FTSharedFolder
                             FTApplication.SharedFolders.Add(oRDOFolder.EntryID, iSharedFolder.AddFolder(oRDOFolder.EntryID))
-                            FTApplication.Database.SetFlag(oRDOFolder.EntryID, oRDOFolder.StoreID, 1, True)
+                            FTApplication.Database.SetFlag(oRDOFolder.EntryID, oRDOFolder.StoreID, FTApplication.FolderFlag.SubFolders, True)
                         End If
                     End If
                 Else
@@ -701,19 +701,19 @@ Err_BlankAppointment:
 
                     Select Case Item.Action
                         Case shareLite3.sl_Action.sl_Update
-                            frmReceivedActionC.txtSubject.Text = Item.GetProperty(&H37001E)
+                            frmReceivedActionC.txtSubject.Text = Item.GetProperty(Redemption.CDOPropTags.CdoPR_SUBJECT)
                             frmReceivedActionC.Text = FTApplication.Title & FTApplication.GetLocalizedText("Klausimas", "CaptionUpdate")
                             frmReceivedActionC.Label1.Text = FTApplication.GetLocalizedText("Klausimas", "Label1Update")
                             frmReceivedActionC.Label2.Text = FTApplication.GetLocalizedText("Klausimas", "Label2")
                         Case shareLite3.sl_Action.sl_Insert
-                            frmReceivedActionC.txtSubject.Text = Item.GetProperty(&H37001E)
+                            frmReceivedActionC.txtSubject.Text = Item.GetProperty(Redemption.CDOPropTags.CdoPR_SUBJECT)
                             frmReceivedActionC.Text = FTApplication.Title & FTApplication.GetLocalizedText("Klausimas", "CaptionNew")
                             frmReceivedActionC.Label1.Text = FTApplication.GetLocalizedText("Klausimas", "Label1New")
                             frmReceivedActionC.Label2.Text = FTApplication.GetLocalizedText("Klausimas", "Label2")
                         Case shareLite3.sl_Action.sl_Delete
                             Try
                                 frmReceivedActionC.txtSubject.Text = ""
-                                frmReceivedActionC.txtSubject.Text = Item.GetProperty(&H37001E)
+                                frmReceivedActionC.txtSubject.Text = Item.GetProperty(Redemption.CDOPropTags.CdoPR_SUBJECT)
                             Catch
                             End Try
                             If (frmReceivedActionC.txtSubject.Text.Length = 0) Then
@@ -733,7 +733,7 @@ Err_BlankAppointment:
                             frmReceivedActionC.Label1.Text = FTApplication.GetLocalizedText("Klausimas", "Label1Delete")
                             frmReceivedActionC.Label2.Text = FTApplication.GetLocalizedText("Klausimas", "Label2Delete")
                         Case shareLite3.sl_Action.sl_Monitor
-                            frmReceivedActionC.txtSubject.Text = Item.GetProperty(&H37001E)
+                            frmReceivedActionC.txtSubject.Text = Item.GetProperty(Redemption.CDOPropTags.CdoPR_SUBJECT)
                             frmReceivedActionC.Text = FTApplication.Title & FTApplication.GetLocalizedText("Klausimas", "CaptionUpdate")
                             frmReceivedActionC.Label1.Text = FTApplication.GetLocalizedText("Klausimas", "Label1Update")
                             frmReceivedActionC.Label2.Text = FTApplication.GetLocalizedText("Klausimas", "Label2")
@@ -1431,7 +1431,7 @@ Err_BlankAppointment:
             End If
             Select Case iItemType
                 Case Redemption.rdoItemType.olAppointmentItem
-                    iArraySubj = GetProperty(1, objFolder, 1)
+                    iArraySubj = GetProperty(Redemption.rdoItemType.olAppointmentItem, objFolder, 1)
                     iArrayInAppSubj = GetProperty(99, objFolder, 1)
 
                     restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_OR)
@@ -1482,7 +1482,7 @@ Err_BlankAppointment:
                         oRestrict.Restrict()
                     End If
                 Case Redemption.rdoItemType.olTaskItem
-                    iArraySubj = GetProperty(3, objFolder, 1)
+                    iArraySubj = GetProperty(Redemption.rdoItemType.olTaskItem, objFolder, 1)
                     If (bCompleted = False) Then
                         restr_SentTime = objRestr.add(Redemption.RestrictionKind.RES_PROPERTY)
                         restr_SentTime.relop = Redemption.PropsRelop.RELOP_NE
@@ -1577,7 +1577,7 @@ Err_BlankAppointment:
                     End If
                     'In contact folder the categories of contact are restricted
                     If (bFilterByCategories = True) Then
-                        iArraySubj = GetProperty(2, objFolder, 1)
+                        iArraySubj = GetProperty(Redemption.rdoItemType.olContactItem, objFolder, 1)
                         If (bInclude = True) Then
                             If Not rsCateg Is Nothing Then
                                 For Each rCategory In rsCateg
