@@ -37,18 +37,18 @@ Public Class FTConverter
 
 	Public Shared Function ItemType_To_FolderType(ByVal ItemType As Integer) As Integer
 		Select Case ItemType
-			Case 0 '// olMailItem
-				ItemType_To_FolderType = 6
-			Case 1 '// olAppointmentItem
-				ItemType_To_FolderType = 9
-			Case 2 '// olContactItem
-				ItemType_To_FolderType = 10
-			Case 3 '// olTaskItem
-				ItemType_To_FolderType = 13
-			Case 4 '// olJournalItem
-				ItemType_To_FolderType = 11
-			Case 5 '// olNoteItem
-				ItemType_To_FolderType = 12
+			Case Redemption.rdoItemType.olMailItem '// olMailItem
+				ItemType_To_FolderType = Redemption.rdoDefaultFolders.olFolderInbox
+			Case Redemption.rdoItemType.olAppointmentItem '// olAppointmentItem
+				ItemType_To_FolderType = Redemption.rdoDefaultFolders.olFolderCalendar
+			Case Redemption.rdoItemType.olContactItem '// olContactItem
+				ItemType_To_FolderType = Redemption.rdoDefaultFolders.olFolderContacts
+			Case Redemption.rdoItemType.olTaskItem '// olTaskItem
+				ItemType_To_FolderType = Redemption.rdoDefaultFolders.olFolderTasks
+			Case Redemption.rdoItemType.olJournalItem '// olJournalItem
+				ItemType_To_FolderType = Redemption.rdoDefaultFolders.olFolderJournal
+			Case Redemption.rdoItemType.olNoteItem '// olNoteItem
+				ItemType_To_FolderType = Redemption.rdoDefaultFolders.olFolderNotes
 			Case Else
 				' Unknown item types map to 0.
 				ItemType_To_FolderType = 0

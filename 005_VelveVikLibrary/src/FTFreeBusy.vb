@@ -21,7 +21,7 @@ Public Class FTFreeBusy
                 Using reader As SQLiteDataReader = Sqlcmd.ExecuteReader()
                     If (reader.HasRows) Then
                         reader.Read()
-                        Return DirectCast(reader(0), Object).ToString()
+                        Return reader(0).ToString()
                     End If
                 End Using
             End Using
@@ -74,7 +74,7 @@ Public Class FTFreeBusy
                         objReader.Read()
                         ' A row with an empty fullname counts as absent, so AddNewUser can insert
                         ' a second row for that address.
-                        If DirectCast(objReader(0), Object).ToString().Length <> 0 Then
+                        If objReader(0).ToString().Length <> 0 Then
                             Return True
                         End If
                     End If
@@ -98,7 +98,7 @@ Public Class FTFreeBusy
                     If (objReader.HasRows) Then
                         objReader.Read()
                         ' When full names repeat, the address of the first row read is returned.
-                        Return DirectCast(objReader(0), Object).ToString()
+                        Return objReader(0).ToString()
                     End If
                 End Using
             End Using
@@ -129,7 +129,7 @@ Public Class FTFreeBusy
                         Dim i As Short = 1
                         While objReader.Read()
                             If i > UBound(users) Then ReDim Preserve users(i)
-                            users(i) = DirectCast(objReader(0), Object).ToString()
+                            users(i) = objReader(0).ToString()
                             i += 1
                         End While
 
@@ -157,7 +157,7 @@ Public Class FTFreeBusy
                         objReader.Read()
                         ' Parsed with the current culture. With no row the method returns Nothing,
                         ' which is Date.MinValue.
-                        Return Date.Parse(DirectCast(objReader(0), Object).ToString())
+                        Return Date.Parse(objReader(0).ToString())
                     End If
                 End Using
             End Using
@@ -180,7 +180,7 @@ Public Class FTFreeBusy
                         objReader.Read()
                         ' No matching row, or an error, falls through and returns 0, the Short
                         ' default.
-                        Return Convert.ToInt32(DirectCast(objReader(0), Object))
+                        Return Convert.ToInt32(objReader(0))
                     End If
                 End Using
             End Using
@@ -269,7 +269,7 @@ Public Class FTFreeBusy
                         objReader.Read()
                         ' The count is narrowed to Short. More than 32767 rows throws, which is
                         ' logged, and the method returns 0.
-                        Return Convert.ToInt32(DirectCast(objReader(0), Object))
+                        Return Convert.ToInt32(objReader(0))
                     End If
                 End Using
             End Using
@@ -307,7 +307,7 @@ Public Class FTFreeBusy
                                 ' Column i-1 of SELECT * fills slot i, so the table's column order
                                 ' decides the slot order. Asking for more rows than exist throws,
                                 ' and the method returns Nothing.
-                                Users(j, i) = DirectCast(Reader(i - 1), Object).ToString()
+                                Users(j, i) = Reader(i - 1).ToString()
                             Next
                         Next
                     End If
@@ -559,7 +559,7 @@ Public Class FTFreeBusy
             End Try
             If objFolder Is Nothing Then Exit Sub
             ' Only folders whose DefaultItemType is 1 are handled.
-            If objFolder.DefaultItemType <> 1 Then Exit Sub
+            If objFolder.DefaultItemType <> Redemption.rdoItemType.olAppointmentItem Then Exit Sub
 
             If FTApplication.Registry.GetValue(FTApplication.RegistryPath, "AutoFreeBusy", "0") = "0" Then Exit Sub
             If UserExist(eMail) = False Then Exit Sub
@@ -606,7 +606,7 @@ Public Class FTFreeBusy
                         ' reading past the last row throws and the method returns False.
                         For indx = 1 To iUsers
                             Reader.Read()
-                            candidateEmail = Split(DirectCast(Reader(0), Object).ToString(), "@")
+                            candidateEmail = Split(Reader(0).ToString(), "@")
                             ' Only the part before @ is compared, case-insensitively, so the same
                             ' name under another domain counts as an existing account.
                             If StrComp(userEmail(LBound(userEmail)), candidateEmail(LBound(candidateEmail)), vbTextCompare) = 0 Then
@@ -640,7 +640,7 @@ Public Class FTFreeBusy
                 Using objReader As SQLiteDataReader = sqlCmd.ExecuteReader()
                     If (objReader.HasRows) Then
                         objReader.Read()
-                        iUsers = Convert.ToInt32(DirectCast(objReader(0), Object))
+                        iUsers = Convert.ToInt32(objReader(0))
                     End If
                 End Using
             End Using
@@ -658,9 +658,9 @@ Public Class FTFreeBusy
                         ' unused.
                         For i = 1 To iUsers
                             objReader.Read()
-                            recipients(i, 1) = DirectCast(objReader(0), Object).ToString()
-                            recipients(i, 2) = DirectCast(objReader(1), Object).ToString()
-                            recipients(i, 3) = DirectCast(objReader(2), Object).ToString()
+                            recipients(i, 1) = objReader(0).ToString()
+                            recipients(i, 2) = objReader(1).ToString()
+                            recipients(i, 3) = objReader(2).ToString()
                         Next
                     End If
                 End Using

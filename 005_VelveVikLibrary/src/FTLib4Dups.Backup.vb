@@ -362,9 +362,9 @@ Partial Public Class FTLib4Dups
             stodayDate = Now()
 
             If Len(stodayDate.ToString("AMPM")) Then
-                sCurrentTimeString = CType(stodayDate, Date).ToString("yyyy_MM_dd_h_m_AMPM")
+                sCurrentTimeString = stodayDate.ToString("yyyy_MM_dd_h_m_AMPM")
             Else
-                sCurrentTimeString = CType(stodayDate, Date).ToString("yyyy_MM_dd_HH_mm")
+                sCurrentTimeString = stodayDate.ToString("yyyy_MM_dd_HH_mm")
             End If
 
             sOrigFolderName = oFolder.Name
@@ -405,15 +405,15 @@ Partial Public Class FTLib4Dups
         Try
             If oFolder Is Nothing Then Exit Function
             Select Case oFolder.DefaultItemType
-                Case Redemption.rdoItemType.olAppointmentItem : GetFolderType = 9
-                Case Redemption.rdoItemType.olContactItem : GetFolderType = 10
-                Case Redemption.rdoItemType.olDistributionListItem : GetFolderType = 10
-                Case Redemption.rdoItemType.olJournalItem : GetFolderType = 11
-                Case Redemption.rdoItemType.olMailItem : GetFolderType = 6
-                Case Redemption.rdoItemType.olNoteItem : GetFolderType = 12
-                Case Redemption.rdoItemType.olPostItem : GetFolderType = 6
-                Case Redemption.rdoItemType.olTaskItem : GetFolderType = 13
-                Case Else : GetFolderType = 6
+                Case Redemption.rdoItemType.olAppointmentItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderCalendar
+                Case Redemption.rdoItemType.olContactItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderContacts
+                Case Redemption.rdoItemType.olDistributionListItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderContacts
+                Case Redemption.rdoItemType.olJournalItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderJournal
+                Case Redemption.rdoItemType.olMailItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderInbox
+                Case Redemption.rdoItemType.olNoteItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderNotes
+                Case Redemption.rdoItemType.olPostItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderInbox
+                Case Redemption.rdoItemType.olTaskItem : GetFolderType = Redemption.rdoDefaultFolders.olFolderTasks
+                Case Else : GetFolderType = Redemption.rdoDefaultFolders.olFolderInbox
             End Select
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")

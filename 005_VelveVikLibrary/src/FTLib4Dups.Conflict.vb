@@ -73,7 +73,7 @@ Partial Public Class FTLib4Dups
 
             ' Flags the receiving process that a conflict is waiting to be shown.
             FTApplication.CurrentApplication.ItemsReceivingProcess.ShowConflict = True
-            Return 9
+            Return INF_CONFLICT
         Catch ex As Exception
             FTErrorLogger.Log(, ex.Message, ex.StackTrace)
         End Try

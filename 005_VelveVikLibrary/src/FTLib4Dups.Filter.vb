@@ -64,7 +64,7 @@ Partial Public Class FTLib4Dups
                         ' content test is a whole-string comparison. So "Meeting" does not match
                         ' "Meeting notes".
                         oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE
-                        oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                        oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                         oFilterNode3.lpProp = oItem.Subject
 
                     Else
@@ -534,7 +534,7 @@ Partial Public Class FTLib4Dups
 
                         oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
                         oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE
-                        oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                        oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                         oFilterNode3.lpProp = oItem.Subject
                     Else
                         Filter_Renamed = Nothing
@@ -549,7 +549,7 @@ Partial Public Class FTLib4Dups
                         oFilterNode2 = oFilterNode1.add(Redemption.RestrictionKind.RES_AND)
                         oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
                         oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE
-                        oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                        oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                         oFilterNode3.lpProp = oItem.Subject
                     Else
                         oFilterNode2 = oFilterNode1.add(Redemption.RestrictionKind.RES_AND)
@@ -584,7 +584,7 @@ Partial Public Class FTLib4Dups
                     ' FL_IGNORENONSPACE also ignores non-spacing characters such as accent marks.
                     ' Unlike appointments and notes, the subject is added even when it is empty.
                     oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE Or Redemption.ContentFuzzyLevel.FL_IGNORENONSPACE
-                    oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                    oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                     oFilterNode3.lpProp = oItem.Subject
 
                     ' Items in Sent Items are identified by recipients and delivery time. Items
@@ -664,7 +664,7 @@ Partial Public Class FTLib4Dups
                         oFilterNode2 = oFilterNode1.add(Redemption.RestrictionKind.RES_AND)
                         oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
                         oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE
-                        oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                        oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                         oFilterNode3.lpProp = oItem.Subject
                     Else
                         Filter_Renamed = Nothing
@@ -676,7 +676,7 @@ Partial Public Class FTLib4Dups
 
                     oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
                     oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE Or Redemption.ContentFuzzyLevel.FL_IGNORENONSPACE
-                    oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                    oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                     oFilterNode3.lpProp = oItem.Subject
 
                     oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
@@ -700,7 +700,7 @@ Partial Public Class FTLib4Dups
 
                     oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
                     oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE Or Redemption.ContentFuzzyLevel.FL_IGNORENONSPACE
-                    oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                    oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                     oFilterNode3.lpProp = oItem.Subject
 
                     ' Any failure while reading or adding the task dates is swallowed. The group
@@ -762,7 +762,7 @@ Partial Public Class FTLib4Dups
 
                         oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
                         oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE Or Redemption.ContentFuzzyLevel.FL_IGNORENONSPACE
-                        oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                        oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                         oFilterNode3.lpProp = oItem.Subject
 
                         Try
@@ -803,7 +803,7 @@ Partial Public Class FTLib4Dups
                             oFilterNode2 = oFilterNode1.add(Redemption.RestrictionKind.RES_AND)
                             oFilterNode3 = oFilterNode2.add(Redemption.RestrictionKind.RES_CONTENT)
                             oFilterNode3.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE
-                            oFilterNode3.ulPropTag = &H37001E ' PR_SUBJECT
+                            oFilterNode3.ulPropTag = Redemption.CDOPropTags.CdoPR_SUBJECT ' PR_SUBJECT
                             oFilterNode3.lpProp = oItem.Subject
                         Else
                             Filter_Renamed = Nothing

@@ -118,7 +118,7 @@ ErrHandler:
                             Item.Delete()
                         End If
 
-                        LeaveItemByDate = 7
+                        LeaveItemByDate = eUsrSelection.usrLeaveOlderItem
                     Else
                         If (ReceivedItem.LastModificationTime < Item.LastModificationTime) Then
                             FTApplication.ShareLiteSession.LockItem(ReceivedItem.EntryID, ReceivedItem.Parent.StoreID, False)
@@ -128,7 +128,7 @@ ErrHandler:
                             Item.Delete()
                         End If
 
-                        LeaveItemByDate = 8
+                        LeaveItemByDate = eUsrSelection.usrLeaveNewerItem
                     End If
 
                     Exit Function
@@ -181,7 +181,7 @@ ErrHandler:
                         End If
                         FTApplication.ShareLiteSession.ImportItem(sShareLiteItemID, Item.EntryID, Item.Parent.StoreID)
 
-                        LeaveItem = 3
+                        LeaveItem = eUsrSelection.usrLeaveExistingItem
 
                         Exit Function
                     Catch
@@ -207,7 +207,7 @@ ErrHandler:
 
                     FTApplication.ShareLiteSession.UnlockItem(ReceivedItem.EntryID, ReceivedItem.Parent.StoreID)
 
-                    LeaveItem = 4
+                    LeaveItem = eUsrSelection.usrLeaveReceivedItem
 
                     Exit Function
                 Next Item

@@ -38,7 +38,7 @@ Partial Public Class FTLib4Dups
 
                     ' Items of a different message class are skipped without raising a
                     ' conflict.
-                    If CStr(FoundItem.MessageClass) = CStr(ReceivedItem.MessageClass) Then
+                    If FoundItem.MessageClass = ReceivedItem.MessageClass Then
 
                         ' The comparison is strict, so on equal modification times the found
                         ' copy survives.
@@ -64,8 +64,7 @@ Partial Public Class FTLib4Dups
                         ' This is an exact string match, so a derived class such as
                         ' "IPM.Note.X" falls to Case Else. The found copy's class is equal
                         ' here, because of the check above.
-                        Dim currItemMC = CStr(ReceivedItem.MessageClass)
-                        Select Case currItemMC
+                        Select Case ReceivedItem.MessageClass
 
                             Case "IPM.Appointment"
                                 ' make calendar merge '
@@ -540,7 +539,7 @@ Partial Public Class FTLib4Dups
                             End Try
                         End If
                         ' Found items after this one are left untouched.
-                        Merge = 2
+                        Merge = eUsrSelection.usrMergeItems
                         Exit Function
                     End If
                 Next

@@ -74,7 +74,7 @@ Partial Public Class FTLib4Dups
             If IsIdenticalItems(ReceivedItem, foundItemsList) Then
 
                 Call LeaveItem(ReceivedItem, foundItemsList, True, sIdentificator)
-                Return 1
+                Return INF_IDENTICAL
             End If
 
             Select Case UserSelection

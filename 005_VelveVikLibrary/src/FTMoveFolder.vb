@@ -224,8 +224,7 @@ err_:
             End Using
         End Using
 
-        Dim id As String = FTApplication.Database.GetUniversalIDFromDB(newFolder.EntryID)
-        Return id
+        Return FTApplication.Database.GetUniversalIDFromDB(newFolder.EntryID)
     End Function
     ''' <summary>
     ''' Reverses CopyItems for the listed items: moves each sync record back to the old EntryID,

@@ -201,7 +201,7 @@ Public Class FTReceiveMail
         Dim bIsMother As Boolean
         Dim REM_Info As frmManagement.STRUCT_REMOVEDMAIL : REM_Info = Nothing
 
-        bIsMother = FTApplication.Database.GetFlag(folderID, 1)
+        bIsMother = FTApplication.Database.GetFlag(folderID, FTApplication.FolderFlag.SubFolders)
 
         Using transaction As SQLite.SQLiteTransaction = FTApplication.Database.Connection.BeginTransaction()
             Using command = New SQLite.SQLiteCommand(FTApplication.Database.Connection)
@@ -816,13 +816,13 @@ L0:
 
             FTApplication.Database.FolderID_AddCor(oFolder.EntryID, oFolder.StoreID, ouFolderInfo.CorID, ouFolderInfo.FolderUniversalID)
 
-            If FTApplication.Database.GetFlag(oFolder.Parent.EntryID, 1) = True Then
+            If FTApplication.Database.GetFlag(oFolder.Parent.EntryID, FTApplication.FolderFlag.SubFolders) = True Then
                 If FTApplication.SharedFolders Is Nothing Then
                     FTApplication.SharedFolders = New Dictionary(Of String, FTSharedFolder)
                 End If
                 oSharedFolder = New FTSharedFolder
                 FTApplication.SharedFolders.Add(oFolder.EntryID, oSharedFolder.AddFolder(oFolder.EntryID))
-                FTApplication.Database.SetFlag(oFolder.EntryID, oFolder.StoreID, 1, True)
+                FTApplication.Database.SetFlag(oFolder.EntryID, oFolder.StoreID, FTApplication.FolderFlag.SubFolders, True)
             End If
 
             If InStr(1, ouFolderInfo.FolderInfo, ":StartOfRecipients:", vbBinaryCompare) Then
