@@ -21,7 +21,7 @@ Partial Public Class frmManagement
                 ' If the folder cannot be opened, the error is swallowed and m_iDefaultItemType
                 ' keeps whatever value it already held. That value decides below whether the mail
                 ' or the calendar options are shown.
-                m_iDefaultItemType = DirectCast(CType(FTApplication.RDOSession, RDOSession).GetFolderFromID(folderID, StoreID), RDOFolder).DefaultItemType
+                m_iDefaultItemType = FTApplication.RDOSession.GetFolderFromID(folderID, StoreID).DefaultItemType
             Catch
             End Try
 
@@ -58,7 +58,7 @@ Partial Public Class frmManagement
                 chkNewMsgByDflt.Visible = True
                 ' New-message-by-default can be ticked only when this folder is the default Sent
                 ' Items folder. Other mail folders show the box disabled.
-                If CType(FTApplication.RDOSession, RDOSession).GetDefaultFolder(rdoDefaultFolders.olFolderSentMail).EntryID = folderID Then chkNewMsgByDflt.Enabled = True Else chkNewMsgByDflt.Enabled = False
+                If FTApplication.RDOSession.GetDefaultFolder(rdoDefaultFolders.olFolderSentMail).EntryID = folderID Then chkNewMsgByDflt.Enabled = True Else chkNewMsgByDflt.Enabled = False
             End If
 
             If m_iDefaultItemType = RdoItemType.olAppointmentItem Then
@@ -91,7 +91,7 @@ Partial Public Class frmManagement
             If Not DestFolder Is Nothing Then
                 MPContextMenuStrip.Items(0).Enabled = True
                 MPContextMenuStrip.Items(1).Enabled = True
-                If FTApplication.Database.GetFlag(folderID, 16) Then MPContextMenuStrip.Items(1).Enabled = True 'When folder is disabled you can change rights of all recipients
+                If FTApplication.Database.GetFlag(folderID, eFlags.FLT_LocalFolderSharingOff) Then MPContextMenuStrip.Items(1).Enabled = True 'When folder is disabled you can change rights of all recipients
                 ' Flag 1 is also the condition ApplyChanges uses to copy settings into subfolders.
                 If FTApplication.Database.GetFlag(folderID, 1) Then MPContextMenuStrip.Items(0).Enabled = False
                 ' Outlook version 9 hides item 0 in both branches, whatever the folder state.
@@ -132,7 +132,7 @@ Partial Public Class frmManagement
             ' This must stay the last step that sets Enabled. LoadTempDisabled switches off
             ' controls that the code above has just enabled. If it ran earlier, those enables
             ' would undo it.
-            If FTApplication.Database.GetFlag(folderID, 16) Then LoadTempDisabled()
+            If FTApplication.Database.GetFlag(folderID, eFlags.FLT_LocalFolderSharingOff) Then LoadTempDisabled()
 
             DestFolder = Nothing
 
@@ -414,13 +414,13 @@ Partial Public Class frmManagement
             HideControls()
 
             Try
-                Folder = CType(FTApplication.RDOSession, RDOSession).GetFolderFromID(folderID, StoreID)
+                Folder = FTApplication.RDOSession.GetFolderFromID(folderID, StoreID)
             Catch
             End Try
 
             If Folder Is Nothing Then
                 'Folder was deleted/moved
-                Folder = CType(FTApplication.RDOSession, RDOSession).GetDefaultFolder(rdoDefaultFolders.olFolderInbox).Parent()
+                Folder = FTApplication.RDOSession.GetDefaultFolder(rdoDefaultFolders.olFolderInbox).Parent()
                 folderID = Folder.EntryID
                 StoreID = Folder.StoreID
             Else
@@ -584,7 +584,7 @@ Partial Public Class frmManagement
 
             'Check if there is any item inside as if no it do not make any sense to send shared by default
 
-            nFolderItems = DirectCast(CType(FTApplication.RDOSession, RDOSession).GetFolderFromID(FolderTree.SelectedNode.Name).Items, RDOItems).Count
+            nFolderItems = FTApplication.RDOSession.GetFolderFromID(FolderTree.SelectedNode.Name).Items.Count
 
             If nFolderItems = 0 Then
                 MsgBox(FTApplication.GetLocalizedText(Me.Name, "NoItemsInFolder"), MsgBoxStyle.Information)
@@ -679,7 +679,7 @@ Partial Public Class frmManagement
             ' The result of SaveListChanges is passed on to CopySettingsToSubFolders.
             result = SaveListChanges(OldNode, bResent)
 
-            If FTApplication.Database.GetFlag(OldNode.Name, 1) Then
+            If FTApplication.Database.GetFlag(OldNode.Name, FTApplication.FolderFlag.SubFolders) Then
                 CopySettingsToSubFolders(OldNode, OldNode.NodeFont.Bold, result, bListChanged)
             End If
 

@@ -70,7 +70,7 @@ lPickFolder:
 			Exit Sub
 		End If
 		If oFolder.DefaultItemType = rdoItemType.olMailItem Then
-			txtPath.Text = CStr(CObj(oFolder).FolderPath)
+			txtPath.Text = oFolder.FolderPath
 			cmdAdd.Enabled = True
 			lvFiles.Enabled = True
 			lvFiles.BackColor = SystemColors.Window
@@ -132,7 +132,7 @@ lClearError:
 				For i2 = 0 To intCount - 1
 					' The full path is rebuilt from the location column plus the name, so both
 					' columns must be filled as cmdAdd does.
-					Dim sPath As String = CStr(lvFiles.Items.Item(i2).SubItems.Item(1).Text & "\" & lvFiles.Items.Item(i2).Text)
+					Dim sPath As String = lvFiles.Items.Item(i2).SubItems.Item(1).Text & "\" & lvFiles.Items.Item(i2).Text
 					
 					' Cancel is checked before and after each file. Taking lEXIT leaves oFolder
 					' set.
@@ -250,7 +250,7 @@ lEXIT:
 			On Error Resume Next
 			oFolder = FTApplication.RDOSession.GetDefaultFolder(rdoDefaultFolders.olFolderInbox).Folders.Item(FTApplication.GetLocalizedText("clsFixAdd", "Shared"))
 		End If
-		txtPath.Text = CStr(CObj(oFolder).FolderPath)
+		txtPath.Text = oFolder.FolderPath
 		On Error GoTo lErr
 		' With no usable folder, adding is disabled until Browse supplies one.
 		If oFolder Is Nothing Then

@@ -144,7 +144,6 @@ PROC_ERR2:
     End Sub
 
     Private Sub frmBrokenLink_Closing(ByVal eventSender As Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = eventArgs.Cancel
         On Error Resume Next
         ' Closing without pressing a button leaves br_NoActionTaken, and that is treated as
         ' Ignore, or IgnoreAll when the box is checked.
@@ -159,6 +158,5 @@ PROC_ERR2:
                 BrokeAction = BrokenLinkAction.br_Ignore
             End If
         End If
-        eventArgs.Cancel = Cancel
     End Sub
 End Class

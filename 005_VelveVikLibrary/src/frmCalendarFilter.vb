@@ -13,7 +13,7 @@ Public Class frmCalendarFilter
     Private Sub Check1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check1.CheckStateChanged
         On Error Resume Next
         ' 1 is CheckState.Checked.
-        If Check1.CheckState = 1 Then
+        If Check1.CheckState = CheckState.Checked Then
             cmbPeriod.Enabled = True
         Else
             cmbPeriod.Enabled = False
@@ -70,7 +70,7 @@ ErrHandler:
                 ' Going two hundred years back stands for all past items.
                 dtChangedFrom = DateAdd(DateInterval.Year, -200, Now)
         End Select
-        If Check1.CheckState = 1 Then
+        If Check1.CheckState = CheckState.Checked Then
             bOnlyFuture = True
         Else
             bOnlyFuture = False

@@ -150,10 +150,8 @@ lErrHandler:
     End Sub
 
     Private Sub frmManageDuplicates_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        ' Cancel is passed back unchanged, so this handler never stops the close.
-        Dim Cancel As Short = eventArgs.Cancel
+        ' Cancel is left unchanged, so this handler never stops the close.
         On Error Resume Next
         bShowed = False
-        eventArgs.Cancel = Cancel
     End Sub
 End Class

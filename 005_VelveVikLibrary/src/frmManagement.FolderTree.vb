@@ -89,7 +89,7 @@ Partial Public Class frmManagement
             ' "Top", "Sub". Index +2 is the store name and index +3 is the first folder below the
             ' root. "%2F" is turned back into "/" so each part matches the folder name that
             ' Folders.Item looks up.
-            fldParts = Split(Replace(CObj(oFolder).FolderPath, "%2F", "/"), "\")
+            fldParts = Split(Replace(oFolder.FolderPath, "%2F", "/"), "\")
             path = "\\" & fldParts(LBound(fldParts) + 2) & "\" & fldParts(LBound(fldParts) + 3)
 
             ' The walk down the path starts at the store's IPM root folder.
@@ -307,16 +307,16 @@ Partial Public Class frmManagement
             End If
             ' Option Strict Off lets the Object from IIf be assigned to CheckState. Flag numbers
             ' must match those used in SaveCheckBoxes.
-            chkSubfolders.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 1), CheckState.Checked, CheckState.Unchecked)
+            chkSubfolders.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.SubFolders), CheckState.Checked, CheckState.Unchecked)
             chkSubfolders.Enabled = tEnabled
 
             chkNewMsgByDflt.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 2), CheckState.Checked, CheckState.Unchecked)
-            chkComments.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 3), CheckState.Checked, CheckState.Unchecked)
+            chkComments.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.Notes), CheckState.Checked, CheckState.Unchecked)
             chkComments.Enabled = tEnabled
 
             ' Private-or-personal (flag 4) and private-as-blank (flag 14) exclude each other. With
             ' flag 4 set, private-as-blank is shown unchecked and locked.
-            If FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 4) Then
+            If FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.PrivatePersonal) Then
                 chkPrivateOrPersonal.CheckState = CheckState.Checked
                 chkPrivateOrPersonal.Enabled = tEnabled
 
@@ -326,7 +326,7 @@ Partial Public Class frmManagement
                 chkPrivateOrPersonal.CheckState = CheckState.Unchecked
                 chkPrivateOrPersonal.Enabled = tEnabled
 
-                chkPrivateAsBlank.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 14), CheckState.Checked, CheckState.Unchecked)
+                chkPrivateAsBlank.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.EmbebedApp), CheckState.Checked, CheckState.Unchecked)
                 chkPrivateAsBlank.Enabled = tEnabled
             End If
 
@@ -335,16 +335,16 @@ Partial Public Class frmManagement
             cboUpdateManually.SelectedIndex = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 6), 0, 1)
             cboUpdateManually.Enabled = tEnabled
 
-            chkMarkItemAsPrivate.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 8), CheckState.Checked, CheckState.Unchecked)
+            chkMarkItemAsPrivate.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.PrivateOnTop), CheckState.Checked, CheckState.Unchecked)
             chkMarkItemAsPrivate.Enabled = tEnabled
 
-            chkBirthdaysAnniversaries.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 10), CheckState.Checked, CheckState.Unchecked)
+            chkBirthdaysAnniversaries.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.BirthdaysAndAnniversaries), CheckState.Checked, CheckState.Unchecked)
             chkBirthdaysAnniversaries.Enabled = tEnabled
 
-            chkHolidays.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 12), CheckState.Checked, CheckState.Unchecked)
+            chkHolidays.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.Holidays), CheckState.Checked, CheckState.Unchecked)
             chkHolidays.Enabled = tEnabled
 
-            chkAttachments.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, 13), CheckState.Checked, CheckState.Unchecked)
+            chkAttachments.CheckState = IIf(FTApplication.Database.GetFlag(FolderTree.SelectedNode.Name, FTApplication.FolderFlag.Attachment), CheckState.Checked, CheckState.Unchecked)
             chkAttachments.Enabled = tEnabled
         Catch exc As Exception
             FTErrorLogger.Log(Nothing, exc.Message, exc.StackTrace, "")
@@ -363,7 +363,7 @@ Partial Public Class frmManagement
             tData.WasMail = False
 
             'SUBFOLDERS CHECKBOX
-            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 1, IIf(chkSubfolders.CheckState = CheckState.Checked, True, False))
+            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.SubFolders, IIf(chkSubfolders.CheckState = CheckState.Checked, True, False))
             If chkSubfolders.CheckState = CheckState.Checked Then
                 ' The existing entry is removed first, because Dictionary.Add throws on a
                 ' duplicate key.
@@ -377,10 +377,10 @@ Partial Public Class frmManagement
             FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 2, IIf(chkNewMsgByDflt.CheckState = CheckState.Checked, True, False))
 
             'COMMENTS
-            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 3, IIf(chkComments.CheckState = CheckState.Checked, True, False))
+            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.Notes, IIf(chkComments.CheckState = CheckState.Checked, True, False))
 
             'PRIVATE OR PERSONAL
-            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 4, IIf(chkPrivateOrPersonal.CheckState = CheckState.Checked, True, False))
+            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.PrivatePersonal, IIf(chkPrivateOrPersonal.CheckState = CheckState.Checked, True, False))
 
             'UPDATE FOLDER MANUALLY
             FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 6, Math.Abs(cboUpdateManually.SelectedIndex - 1))
@@ -406,7 +406,7 @@ Partial Public Class frmManagement
 
             'IS A SENSITIVE FOLDER
             If chkMarkItemAsPrivate.CheckState = CheckState.Checked Then
-                FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 8, True)
+                FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.PrivateOnTop, True)
                 ' The in-memory list is refreshed only when its membership changes. Saving the
                 ' same state twice costs nothing.
                 If Not FTApplication.CurrentApplication.SensitiveFoldersList.ContainsKey(tNode.Name) Then
@@ -415,7 +415,7 @@ Partial Public Class frmManagement
                     FTApplication.CurrentApplication.RefreshSensitiveFoldersList()
                 End If
             Else
-                FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 8, False)
+                FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.PrivateOnTop, False)
                 If FTApplication.CurrentApplication.SensitiveFoldersList.ContainsKey(tNode.Name) Then
                     FTApplication.CurrentApplication.SensitiveFoldersList.Remove(tNode.Name)
                     FTApplication.CurrentApplication.RefreshSensitiveFoldersList()
@@ -425,13 +425,13 @@ Partial Public Class frmManagement
 
 
             'IS BIRTHDAYS/ANNIVERSARIES FOLDER
-            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 10, IIf(chkBirthdaysAnniversaries.CheckState = CheckState.Checked, True, False))
+            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.BirthdaysAndAnniversaries, IIf(chkBirthdaysAnniversaries.CheckState = CheckState.Checked, True, False))
             'IS HOLIDAYS FOLDER
-            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 12, IIf(chkHolidays.CheckState = CheckState.Checked, True, False))
+            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.Holidays, IIf(chkHolidays.CheckState = CheckState.Checked, True, False))
             'IS ATTACHMENTS FOLDER
-            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 13, IIf(chkAttachments.CheckState = CheckState.Checked, True, False))
+            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.Attachment, IIf(chkAttachments.CheckState = CheckState.Checked, True, False))
             'PRIVATE AS BLANK
-            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, 14, IIf(chkPrivateAsBlank.CheckState = CheckState.Checked, True, False))
+            FTApplication.Database.SetFlag(tNode.Name, tNode.Tag, FTApplication.FolderFlag.EmbebedApp, IIf(chkPrivateAsBlank.CheckState = CheckState.Checked, True, False))
 
             ' Kept last, so every flag for tNode is already stored before the copy to subfolders
             ' begins.

@@ -36,7 +36,7 @@ Partial Public Class frmManagement
             For i = 1 To lsRecipients.Count
                 ' Entries with DisplayType 5 are expanded through GetContacts rather than added as
                 ' they are.
-                If lsRecipients.Item(i).DisplayType = 5 Then
+                If lsRecipients.Item(i).DisplayType = rdoDisplayType.olPrivateDistList Then
                     GetContacts(FTApplication.RDOSession.GetMessageFromID(Mid(lsRecipients.Item(i).EntryID, 73, 48)))
                 Else
                     If cContacts Is Nothing Then
@@ -237,7 +237,7 @@ L0:
         End If
 
         For i = 1 To s
-            If lsDist.GetMember(i).DisplayType = 5 Or StrComp(lsDist.GetMember(i).Address, "Unknown", CompareMethod.Text) = 0 Then
+            If lsDist.GetMember(i).DisplayType = rdoDisplayType.olPrivateDistList Or StrComp(lsDist.GetMember(i).Address, "Unknown", CompareMethod.Text) = 0 Then
                 GetContacts(FTApplication.RDOSession.GetMessageFromID(Mid(lsDist.GetMember(i).EntryID, 43, 48)))
             Else
                 tContact = New FTContact

@@ -238,9 +238,9 @@ Partial Public Class frmManagement
                         ' For item types 0, 1 and 3, an empty folder gets a plain Send and a
                         ' non-empty one gets ResendEx. Every other type always goes through
                         ' Resend.
-                        If rdoFolder.DefaultItemType = 0 Or _
-                            rdoFolder.DefaultItemType = 1 Or _
-                            rdoFolder.DefaultItemType = 3 Then
+                        If rdoFolder.DefaultItemType = Redemption.rdoItemType.olMailItem Or _
+                            rdoFolder.DefaultItemType = Redemption.rdoItemType.olAppointmentItem Or _
+                            rdoFolder.DefaultItemType = Redemption.rdoItemType.olTaskItem Then
                             If rdoFolder.Items.Count <> 0 Then
                                 ' The folder is added to the ignore list before each resend path,
                                 ' but not before Send.

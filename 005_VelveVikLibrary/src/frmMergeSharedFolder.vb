@@ -102,11 +102,9 @@ erh:
     End Sub
 
     Private Sub frmMergeSharedFolder_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = eventArgs.Cancel
         On Error Resume Next
-        ' This releases the wait loop in Init. Cancel is written back unchanged.
+        ' This releases the wait loop in Init. Cancel is left unchanged.
         bClosed = True
-        eventArgs.Cancel = Cancel
     End Sub
 #End Region
 End Class

@@ -185,15 +185,12 @@ L1:
 
     '##ModelId=51A39A580084
     Private Sub frmMoveFolder_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Short = eventArgs.Cancel
-
         On Error Resume Next
 
         newFolder = Nothing
         oldFolder = Nothing
 
-        ' Cancel is written back unchanged, so closing is never blocked here.
-        eventArgs.Cancel = Cancel
+        ' Cancel is left unchanged, so closing is never blocked here.
 
     End Sub
 

@@ -105,8 +105,8 @@ Public Class frmMyMails
                 ' failing row may be left partly filled.
                 Try
                     ' Type 4 is skipped. For type 3 the account name fills all three columns.
-                    If Not tmpOLAccount.AccountType = CType(4, rdoAccountType) Then
-                        If tmpOLAccount.AccountType = CType(3, rdoAccountType) Then
+                    If Not tmpOLAccount.AccountType = rdoAccountType.atLDAP Then
+                        If tmpOLAccount.AccountType = rdoAccountType.atHTTP Then
                             Dim tmpAssistant As Object = tmpOLAccount
                             lvItem = lvAccounts.Items.Add(tmpOLAccount.Name)
                             lvItem.SubItems.Add(tmpOLAccount.Name)

@@ -279,11 +279,11 @@ EH:
 
         ' Paths over 33 characters show "..." plus the last 30 characters, with the full path in
         ' the tooltip. A 40-character path shows characters 11 to 40, 33 in all.
-        If Len(CObj(vFld).FolderPath) > 33 Then
-            tPath.Text = "..." & CObj(vFld).FolderPath.Substring(CObj(vFld).FolderPath.Length - 30)
-            ToolTip1.SetToolTip(tPath, CObj(vFld).FolderPath)
+        If Len(vFld.FolderPath) > 33 Then
+            tPath.Text = "..." & vFld.FolderPath.Substring(vFld.FolderPath.Length - 30)
+            ToolTip1.SetToolTip(tPath, vFld.FolderPath)
         Else
-            tPath.Text = CObj(vFld).FolderPath
+            tPath.Text = vFld.FolderPath
             ToolTip1.SetToolTip(tPath, "")
         End If
 
@@ -459,7 +459,7 @@ EH:
         Reg.SetValue(FTApplication.RegistryPathDefault, "Debug", Convert.ToInt32(chkDebug.CheckState), RegistryValueKind.String)
 
         ' Update global variable as well
-        If chkDebug.CheckState = 1 Then
+        If chkDebug.CheckState = CheckState.Checked Then
             FTApplication.DebugMode = True
         Else
             FTApplication.DebugMode = False
@@ -524,11 +524,11 @@ EH:
             tPath.Enabled = True
             cmdBrowse.Enabled = True
 
-            If Len(CObj(oFolder).FolderPath) > 33 Then
-                tPath.Text = "..." & CObj(oFolder).FolderPath.Substring(CObj(oFolder).FolderPath.Length - 30)
-                ToolTip1.SetToolTip(tPath, CObj(oFolder).FolderPath)
+            If Len(oFolder.FolderPath) > 33 Then
+                tPath.Text = "..." & oFolder.FolderPath.Substring(oFolder.FolderPath.Length - 30)
+                ToolTip1.SetToolTip(tPath, oFolder.FolderPath)
             Else
-                tPath.Text = CObj(oFolder).FolderPath
+                tPath.Text = oFolder.FolderPath
                 ToolTip1.SetToolTip(tPath, "")
             End If
         Else

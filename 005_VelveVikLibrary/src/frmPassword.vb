@@ -81,10 +81,7 @@ ErrorHandler:
             Label1.Text = FTApplication.GetLocalizedText(Me.Name, "Label1_Master")
 
 
-			Dim sMPwd As String
-			sMPwd = FTApplication.Database.GetMasterPassword
-			
-			If Len(sMPwd) Then
+			If Len(FTApplication.Database.GetMasterPassword) Then
 				' Setting the two texts below fires TextChanged. The first set disables OK while
 				' the re-type box is still empty, and the second set enables it again once both
 				' match.
@@ -107,10 +104,7 @@ ErrorHandler:
             Label1.Text = FTApplication.GetLocalizedText(Me.Name, "Label1_Folder")
 
 
-            Dim sFolderPwd As String
-			sFolderPwd = sPWD
-			
-			If Len(sFolderPwd) Then
+			If Len(sPWD) Then
 				cmdOK.Enabled = True
 				txtPassword.Text = "p@$$w0rd"
 				txtPassword.SelectionStart = 0

@@ -410,8 +410,8 @@ HumanPath_Error:
 		Select Case AcceptedType
 
 			Case ShareType.Default_Renamed
-				liCodePosition = CInt(InStr(gsPath, "$\$6$/$"))
-				liCodePosition2 = CInt(InStr(gsPath, ":"))
+				liCodePosition = InStr(gsPath, "$\$6$/$")
+				liCodePosition2 = InStr(gsPath, ":")
 				' Keeps the text before the first "$\$6$/$" and the text from the first ":" on.
 				' The default folder's name and DefaultItemType replace what lies between.
 				gsPath = gsPath.Substring(0, liCodePosition - 1) & "$\$6$/$" & oDefaultFolder.Name & "$\$" & oDefaultFolder.DefaultItemType & "$/$" & Mid(gsPath, liCodePosition2)
@@ -446,8 +446,8 @@ HumanPath_Error:
 				bFormClosed = True
 
 			Case ShareType.UserStructure
-				liCodePosition = CInt(InStr(gsPath, "$\$6$/$"))
-				liCodePosition2 = CInt(InStr(gsPath, ":EndOfPath:"))
+				liCodePosition = InStr(gsPath, "$\$6$/$")
+				liCodePosition2 = InStr(gsPath, ":EndOfPath:")
 				' Replaces everything between the first "$\$6$/$" and ":EndOfPath:" with
 				' sStructure. sStructure starts with the full name, so the folder lands under a
 				' folder named after the sender.
@@ -491,10 +491,10 @@ cmdCancel_Click_Error:
 
 		Dim liPos As Short
 
-		liPos = CInt(InStr(psStr, " "))
+		liPos = InStr(psStr, " ")
 		While liPos > 0
 			psStr = psStr.Substring(0, liPos - 1) & Mid(psStr, liPos + 1)
-			liPos = CInt(InStr(psStr, " "))
+			liPos = InStr(psStr, " ")
 		End While
 
 		Return psStr
@@ -562,8 +562,6 @@ frmSelectFolder_Load_Error:
 	''' </summary>
 	Private Sub frmSelectFolder_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		Receive = Nothing
-
-		eventArgs.Cancel = eventArgs.Cancel
 	End Sub
 
 	''' <summary>

@@ -50,11 +50,11 @@ err_l:
     ' This is always set on send; dtChangedFrom is never assigned here.
     bFilterByModified = True
     ' Only CheckState 1 (Checked) counts as chosen; an indeterminate box counts as unchecked.
-    bFilterByStatus = (chkFilter.CheckState = 1)
-    bCompleted = (chkCompleted.CheckState = 1)
-    bNotStarted = (chkNotStarted.CheckState = 1)
-    bInProgress = (chkInProgress.CheckState = 1)
-    bDeferred = (chkDeferred.CheckState = 1)
+    bFilterByStatus = (chkFilter.CheckState = CheckState.Checked)
+    bCompleted = (chkCompleted.CheckState = CheckState.Checked)
+    bNotStarted = (chkNotStarted.CheckState = CheckState.Checked)
+    bInProgress = (chkInProgress.CheckState = CheckState.Checked)
+    bDeferred = (chkDeferred.CheckState = CheckState.Checked)
 
     bResend = True
     ' The DialogResult keeps the form and its fields alive for the caller to read.

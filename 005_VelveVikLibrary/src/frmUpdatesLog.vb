@@ -508,13 +508,13 @@ Partial Public Class frmUpdatesLog
 	Private Function GetImageTag(ByVal index As Short) As String
 		Try
 			Select Case index
-				Case 0 : GetImageTag = "olMail"
-				Case 1 : GetImageTag = "olAppointment"
-				Case 2 : GetImageTag = "olContact"
-				Case 3 : GetImageTag = "olTask"
-				Case 4 : GetImageTag = "olJournal"
-				Case 5 : GetImageTag = "olNote"
-				Case 7 : GetImageTag = "olDistribution"
+				Case FTDatabase.ItemTypes.Mail : GetImageTag = "olMail"
+				Case FTDatabase.ItemTypes.Appointment : GetImageTag = "olAppointment"
+				Case FTDatabase.ItemTypes.Contact : GetImageTag = "olContact"
+				Case FTDatabase.ItemTypes.Task : GetImageTag = "olTask"
+				Case FTDatabase.ItemTypes.Journal : GetImageTag = "olJournal"
+				Case FTDatabase.ItemTypes.Note : GetImageTag = "olNote"
+				Case FTDatabase.ItemTypes.DistList : GetImageTag = "olDistribution"
 				Case Else : GetImageTag = "olMail"
 			End Select
 		Catch ex As Exception
@@ -608,7 +608,7 @@ Partial Public Class frmUpdatesLog
 				If totalItems > itemCountForProgressBar Then
 					progressCounter = 0
 					loadProgressBar.Minimum = 0
-					loadProgressBar.Maximum = CInt(totalItems)
+					loadProgressBar.Maximum = totalItems
 				End If
 				For Each objItem In dbTable.Rows
 					If StrComp("<{notset}>", objItem("subject").ToString, CompareMethod.Text) <> 0 Then
@@ -852,12 +852,12 @@ Partial Public Class frmUpdatesLog
 	Private Function GetItemControlIndexByType(ByVal itemType As Short) As Short
 		Try
 			Select Case itemType
-				Case 0 : Return 6
-				Case 1 : Return 1
-				Case 2 : Return 2
-				Case 3 : Return 3
-				Case 4 : Return 4
-				Case 5 : Return 5
+				Case FTDatabase.ItemTypes.Mail : Return 6
+				Case FTDatabase.ItemTypes.Appointment : Return 1
+				Case FTDatabase.ItemTypes.Contact : Return 2
+				Case FTDatabase.ItemTypes.Task : Return 3
+				Case FTDatabase.ItemTypes.Journal : Return 4
+				Case FTDatabase.ItemTypes.Note : Return 5
 				Case Else : Return 0
 			End Select
 		Catch ex As Exception

@@ -21,7 +21,7 @@ Partial Public Class frmUpdatesOptions
     Public Sub Init(ByVal folderID As String, ByVal StoreID As String, Optional ByRef bHideEncryption As Boolean = False)
         On Error Resume Next
         ' A lookup failure leaves oFolder Nothing, and then no dialog is shown.
-        oFolder = CType(VelveVik.Library.FTApplication.RDOSession, Redemption.RDOSession).GetFolderFromID(folderID, StoreID)
+        oFolder = VelveVik.Library.FTApplication.RDOSession.GetFolderFromID(folderID, StoreID)
         On Error GoTo L0
         If Not oFolder Is Nothing Then
             ' The Security group is shown only when encryption is not hidden by the caller.
@@ -260,7 +260,7 @@ L0:
         End If
 
         ' 2 is the contact item type, the only type the File As option applies to.
-        If oFolder.DefaultItemType <> 2 Then Label4.Visible = False
+        If oFolder.DefaultItemType <> Redemption.rdoItemType.olContactItem Then Label4.Visible = False
         chkUpdateFileAs.CheckState = IIf(FTApplication.Database.GetFlag(oFolder.EntryID, shareLite3.sqbFolderFlags.sqbfbUpdateFileAs), CheckState.Checked, CheckState.Unchecked)
         ' Setting CheckState above raises the CheckStateChanged handlers, which set m_bSave, so it
         ' is cleared last to start with no pending changes.

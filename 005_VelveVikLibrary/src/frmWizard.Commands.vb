@@ -75,7 +75,7 @@ Partial Public Class frmWizard
 
             ' Read before the rows for this folder are deleted below. Subfolders are only walked
             ' when this flag is set.
-            bWithSubFolders = FTApplication.Database.GetFlag(sEntryId, 1)
+            bWithSubFolders = FTApplication.Database.GetFlag(sEntryId, FTApplication.FolderFlag.SubFolders)
 
             If cEmails IsNot Nothing Then
                 Call FTHelper.SendRemoved(cEmails, sEntryId)
@@ -341,17 +341,17 @@ Partial Public Class frmWizard
         Try
             Select Case cmbRights.SelectedIndex
                 Case 0
-                    Return 0
+                    Return CRecipient.eRights.FullRights
                 Case 1
-                    Return 2
+                    Return CRecipient.eRights.FullNoDelete
                 Case 2
-                    Return 1
+                    Return CRecipient.eRights.OnlyView
                 Case Else
-                    Return 1
+                    Return CRecipient.eRights.OnlyView
             End Select
         Catch ex As Exception
             Call FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
-            Return 1
+            Return CRecipient.eRights.OnlyView
         End Try
     End Function
 

@@ -184,7 +184,7 @@ Partial Public Class frmWizard
                 End Using
 
                 'SENSITIVE FOLDERS
-                If Database.GetFlag(sEntryId, 8) Then
+                If Database.GetFlag(sEntryId, FTApplication.FolderFlag.PrivateOnTop) Then
                     ' Flag 8 is the same flag shown as chkPrivateByDefault. The list is refreshed
                     ' only when its membership actually changes.
                     If Not CurrentApplication.SensitiveFoldersList.ContainsKey(sEntryId) Then
@@ -242,54 +242,54 @@ Partial Public Class frmWizard
                 Case rdoItemType.olAppointmentItem
                     chkNotesAndComments.Visible = True
                     chkNotesAndComments.Enabled = True
-                    chkNotesAndComments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 3), CheckState.Checked, CheckState.Unchecked)
+                    chkNotesAndComments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.Notes), CheckState.Checked, CheckState.Unchecked)
 
                     chkAttachments.Visible = True
                     chkAttachments.Enabled = True
-                    chkAttachments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 13), CheckState.Checked, CheckState.Unchecked)
+                    chkAttachments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.Attachment), CheckState.Checked, CheckState.Unchecked)
 
                     chkPrivatePersonal.Visible = True
                     chkPrivatePersonal.Enabled = True
-                    chkPrivatePersonal.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 4), CheckState.Checked, CheckState.Unchecked)
+                    chkPrivatePersonal.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.PrivatePersonal), CheckState.Checked, CheckState.Unchecked)
 
                     ' Blank appointments is hidden and disabled while private/personal is checked,
                     ' but its stored state is still loaded.
                     chkBlankApp.Visible = IIf(chkPrivatePersonal.CheckState = CheckState.Checked, False, True)
                     chkBlankApp.Enabled = IIf(chkPrivatePersonal.CheckState = CheckState.Checked, False, True)
-                    chkBlankApp.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 14), CheckState.Checked, CheckState.Unchecked)
+                    chkBlankApp.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.EmbebedApp), CheckState.Checked, CheckState.Unchecked)
 
                     chkBirthdaysAndAnniversaries.Visible = True
                     chkBirthdaysAndAnniversaries.Enabled = True
-                    chkBirthdaysAndAnniversaries.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 10), CheckState.Checked, CheckState.Unchecked)
+                    chkBirthdaysAndAnniversaries.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.BirthdaysAndAnniversaries), CheckState.Checked, CheckState.Unchecked)
 
                     chkHolidays.Visible = True
                     chkHolidays.Enabled = True
-                    chkHolidays.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 12), CheckState.Checked, CheckState.Unchecked)
+                    chkHolidays.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.Holidays), CheckState.Checked, CheckState.Unchecked)
 
                     ' Shown only when flag 1 is already set. Here it can be cleared but not
                     ' switched on.
-                    chkSubFolders.Visible = Database.GetFlag(m_oFolder.EntryID, 1)
+                    chkSubFolders.Visible = Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.SubFolders)
                     chkSubFolders.Enabled = True
-                    chkSubFolders.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 1), CheckState.Checked, CheckState.Unchecked)
+                    chkSubFolders.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.SubFolders), CheckState.Checked, CheckState.Unchecked)
 
                     chkPrivateByDefault.Visible = True
                     chkPrivateByDefault.Enabled = True
-                    chkPrivateByDefault.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 8), CheckState.Checked, CheckState.Unchecked)
+                    chkPrivateByDefault.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.PrivateOnTop), CheckState.Checked, CheckState.Unchecked)
 
                 ' Other item types ignore flags 14, 10 and 12: blank appointments is hidden, and
                 ' birthdays and holidays are shown disabled and unchecked.
                 Case Else
                     chkNotesAndComments.Visible = True
                     chkNotesAndComments.Enabled = True
-                    chkNotesAndComments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 3), CheckState.Checked, CheckState.Unchecked)
+                    chkNotesAndComments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.Notes), CheckState.Checked, CheckState.Unchecked)
 
                     chkAttachments.Visible = True
                     chkAttachments.Enabled = True
-                    chkAttachments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 13), CheckState.Checked, CheckState.Unchecked)
+                    chkAttachments.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.Attachment), CheckState.Checked, CheckState.Unchecked)
 
                     chkPrivatePersonal.Visible = True
                     chkPrivatePersonal.Enabled = True
-                    chkPrivatePersonal.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 4), CheckState.Checked, CheckState.Unchecked)
+                    chkPrivatePersonal.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.PrivatePersonal), CheckState.Checked, CheckState.Unchecked)
 
                     chkBlankApp.Visible = False
                     chkBlankApp.Enabled = False
@@ -303,13 +303,13 @@ Partial Public Class frmWizard
                     chkHolidays.Enabled = False
                     chkHolidays.CheckState = CheckState.Unchecked
 
-                    chkSubFolders.Visible = Database.GetFlag(m_oFolder.EntryID, 1)
+                    chkSubFolders.Visible = Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.SubFolders)
                     chkSubFolders.Enabled = True
-                    chkSubFolders.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 1), CheckState.Checked, CheckState.Unchecked)
+                    chkSubFolders.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.SubFolders), CheckState.Checked, CheckState.Unchecked)
 
                     chkPrivateByDefault.Visible = True
                     chkPrivateByDefault.Enabled = True
-                    chkPrivateByDefault.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, 8), CheckState.Checked, CheckState.Unchecked)
+                    chkPrivateByDefault.CheckState = IIf(Database.GetFlag(m_oFolder.EntryID, FTApplication.FolderFlag.PrivateOnTop), CheckState.Checked, CheckState.Unchecked)
             End Select
 
 
@@ -341,12 +341,10 @@ Partial Public Class frmWizard
     Private Sub CollectUsersList()
         Try
             Dim oItem As ListViewItem = Nothing
-            Dim dSql As String
             lvUsers.Items.Clear()
 
-            dSql = "SELECT fullname, email, status FROM Recipients WHERE bool = 1 AND folderID = @folderID"
             Using command As SQLiteCommand = New SQLiteCommand(Database.Connection)
-                command.CommandText = dSql
+                command.CommandText = "SELECT fullname, email, status FROM Recipients WHERE bool = 1 AND folderID = @folderID"
                 command.Parameters.Add("@folderID", System.Data.DbType.String).Value = m_oFolder.EntryID
 
                 Using reader As SQLiteDataReader = command.ExecuteReader
@@ -460,7 +458,7 @@ Partial Public Class frmWizard
                 End Try
             End Using
 
-            If Database.GetFlag(sEntryId, 1) Then
+            If Database.GetFlag(sEntryId, FTApplication.FolderFlag.SubFolders) Then
                 Try
                     ' A lookup failure leaves folder Nothing and skips the subfolders.
                     folder = FTApplication.RDOSession.GetFolderFromID(sEntryId)

@@ -199,11 +199,9 @@ Partial Public Class frmWizard
             Dim oCurrentFolder As FTFolder
             Dim sGUID As String = ""
             Dim sSessionID As String = ""
-            Dim sID As String
             oFolderSrc = Nothing
             oCurrentFolder = Nothing
             oNewFolder = Nothing
-            sID = ""
             'send it to the users
             sGUID = FTHelper.CreateGUID & "F"
             ' making an array from the folder numder and the default user
@@ -231,9 +229,7 @@ Partial Public Class frmWizard
             End If
             oFolderSrc.IgnoreEvents = True
 
-            sID = oFolderSrc.ID
-
-            AddFolder(sID)
+            AddFolder(oFolderSrc.ID)
             If chkSubFolders.CheckState = CheckState.Checked AndAlso m_oFolder.Folders.Count <> 0 Then
                 cSubFolders = New Collection
 
@@ -410,7 +406,7 @@ Partial Public Class frmWizard
                             Using oCommand As SQLiteCommand = New SQLiteCommand(FTApplication.Database.Connection)
                                 oCommand.CommandText = "INSERT INTO GeneralINFO (folderID, corfoldID, updateable, import, readonly, flags, storeID, universalID) VALUES (@folderID, @folderID, 1, 0 , 0, @DEFAULT_FLAG, @storeID, @universalID)"
                                 oCommand.Parameters.Add("@folderID", DbType.String).Value = m_oFolder.EntryID
-                                oCommand.Parameters.Add("@DEFAULT_FLAG", DbType.Int32).Value = 13428L
+                                oCommand.Parameters.Add("@DEFAULT_FLAG", DbType.Int32).Value = FTDatabase.DefaultFlags
                                 oCommand.Parameters.Add("@storeID", DbType.String).Value = m_oFolder.StoreID
                                 oCommand.Parameters.Add("@universalID", DbType.String).Value = sUniversalID
                                 oCommand.ExecuteNonQuery()

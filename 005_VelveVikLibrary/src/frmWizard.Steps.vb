@@ -82,7 +82,7 @@ Partial Public Class frmWizard
             Try
                 ' Cancelling the address book throws; the empty Catch leaves oRecips as Nothing,
                 ' and the next line exits.
-                oRecips = CType(FTApplication.RDOSession.AddressBook.ShowAddressBook(, FTApplication.GetLocalizedText(Me.Name, "oRecip.Title"), , True, 1, FTApplication.GetLocalizedText(Me.Name, "oRecip.toLabel")), RDORecipients)
+                oRecips = FTApplication.RDOSession.AddressBook.ShowAddressBook(, FTApplication.GetLocalizedText(Me.Name, "oRecip.Title"), , True, 1, FTApplication.GetLocalizedText(Me.Name, "oRecip.toLabel"))
             Catch
             End Try
             If oRecips Is Nothing Then Exit Sub
@@ -96,7 +96,7 @@ Partial Public Class frmWizard
                     ' candidate is escaped the same way before the case-insensitive compare. Users
                     ' added earlier in this loop are in lvUsers too, so a name picked twice in one
                     ' dialog is added once.
-                    If StrComp(FTHelper.DoubleApostrophe(CType(oRecips.Item(i), RDORecipient).AddressEntry.Name, False), lvUsers.Items(j).Text, CompareMethod.Text) = 0 Then
+                    If StrComp(FTHelper.DoubleApostrophe(oRecips.Item(i).AddressEntry.Name, False), lvUsers.Items(j).Text, CompareMethod.Text) = 0 Then
                         bAdd = False
                         Exit For
                     End If
@@ -104,9 +104,9 @@ Partial Public Class frmWizard
                 If bAdd = True Then
                     ' Distribution lists are skipped only after the duplicate check, so a list is
                     ' never added under its own name.
-                    If ((CType(oRecips.Item(i), RDORecipient).DisplayType = rdoDisplayType.olPrivateDistList) Or (CType(oRecips.Item(i), RDORecipient).DisplayType = rdoDisplayType.olDistList)) Then Continue For ' We don't add the group.
-                    lvItem = lvUsers.Items.Add(FTHelper.DoubleApostrophe(CType(oRecips.Item(i), RDORecipient).AddressEntry.Name, False), 1)
-                    lvItem.SubItems.Add(FTHelper.DoubleApostrophe(CType(oRecips.Item(i), RDORecipient).AddressEntry.SMTPAddress, True))
+                    If ((oRecips.Item(i).DisplayType = rdoDisplayType.olPrivateDistList) Or (oRecips.Item(i).DisplayType = rdoDisplayType.olDistList)) Then Continue For ' We don't add the group.
+                    lvItem = lvUsers.Items.Add(FTHelper.DoubleApostrophe(oRecips.Item(i).AddressEntry.Name, False), 1)
+                    lvItem.SubItems.Add(FTHelper.DoubleApostrophe(oRecips.Item(i).AddressEntry.SMTPAddress, True))
                     ' The third column starts at "0" and is copied unchanged into lvResendUsers on
                     ' step 3.
                     lvItem.SubItems.Add("0")
@@ -349,7 +349,7 @@ Partial Public Class frmWizard
         ' Arrange users identically in the two lists on step 4 to make easier finding users statuses
         Try
             Dim myImageList As New System.Windows.Forms.ImageList
-            myImageList.Images.Add(CType(My.Resources.contacts, System.Drawing.Bitmap))
+            myImageList.Images.Add(My.Resources.contacts)
             lvResendUsers.SmallImageList = myImageList
             lvResendUsers.Items.Clear()
             Dim i As Short
@@ -387,23 +387,23 @@ Partial Public Class frmWizard
                 ' Image order matters: index 1 (contacts) is the icon cmdAdd_Click gives to every
                 ' added user.
                 Dim myImageList As New System.Windows.Forms.ImageList
-                myImageList.Images.Add(CType(My.Resources.calendar, System.Drawing.Bitmap))
-                myImageList.Images.Add(CType(My.Resources.contacts, System.Drawing.Bitmap))
-                myImageList.Images.Add(CType(My.Resources.journal, System.Drawing.Bitmap))
-                myImageList.Images.Add(CType(My.Resources.mail, System.Drawing.Bitmap))
-                myImageList.Images.Add(CType(My.Resources.notes, System.Drawing.Bitmap))
-                myImageList.Images.Add(CType(My.Resources.tasks, System.Drawing.Bitmap))
+                myImageList.Images.Add(My.Resources.calendar)
+                myImageList.Images.Add(My.Resources.contacts)
+                myImageList.Images.Add(My.Resources.journal)
+                myImageList.Images.Add(My.Resources.mail)
+                myImageList.Images.Add(My.Resources.notes)
+                myImageList.Images.Add(My.Resources.tasks)
                 lvUsers.SmallImageList = myImageList
                 lvUsers.Items.Clear()
 
                 ' Titles not listed here leave imgLeft with its current image.
                 Select Case FTApplication.Title
                     Case "ShareO"
-                        imgLeft.Image = CType(My.Resources.shareo_wizard, System.Drawing.Bitmap)
+                        imgLeft.Image = My.Resources.shareo_wizard
                     Case "ShareCalendar"
-                        imgLeft.Image = CType(My.Resources.sharecalendar_wizard, System.Drawing.Bitmap)
+                        imgLeft.Image = My.Resources.sharecalendar_wizard
                     Case "ShareContacts"
-                        imgLeft.Image = CType(My.Resources.sharecontacts_wizard, System.Drawing.Bitmap)
+                        imgLeft.Image = My.Resources.sharecontacts_wizard
                 End Select
 
                 LoadAllText()
@@ -411,7 +411,7 @@ Partial Public Class frmWizard
 
                 LoadIcon(m_oFolder.DefaultItemType) ' We load the icon according to folder type
 
-                LoadFolderPath(CObj(m_oFolder).FolderPath) ' We load the path
+                LoadFolderPath(m_oFolder.FolderPath) ' We load the path
 
                 ' A view-only folder gets the read-only layout, and neither m_iStep nor the step
                 ' pages are set up.
@@ -450,20 +450,20 @@ Partial Public Class frmWizard
         Try
             Select Case oDefaultItemType
                 Case rdoItemType.olAppointmentItem
-                    pbIcon.Image = CType(My.Resources.calendar, System.Drawing.Bitmap)
+                    pbIcon.Image = My.Resources.calendar
                 Case rdoItemType.olContactItem
-                    pbIcon.Image = CType(My.Resources.contacts, System.Drawing.Bitmap)
+                    pbIcon.Image = My.Resources.contacts
                 Case rdoItemType.olJournalItem
-                    pbIcon.Image = CType(My.Resources.journal, System.Drawing.Bitmap)
+                    pbIcon.Image = My.Resources.journal
                 Case rdoItemType.olMailItem, rdoItemType.olPostItem
-                    pbIcon.Image = CType(My.Resources.mail, System.Drawing.Bitmap)
+                    pbIcon.Image = My.Resources.mail
                 Case rdoItemType.olTaskItem
-                    pbIcon.Image = CType(My.Resources.tasks, System.Drawing.Bitmap)
+                    pbIcon.Image = My.Resources.tasks
                 Case rdoItemType.olNoteItem
-                    pbIcon.Image = CType(My.Resources.notes, System.Drawing.Bitmap)
+                    pbIcon.Image = My.Resources.notes
                 Case Else
                     ' Not shared
-                    pbIcon.Image = CType(My.Resources.mail, System.Drawing.Bitmap)
+                    pbIcon.Image = My.Resources.mail
             End Select
         Catch exc As Exception
             ' Handle exception
