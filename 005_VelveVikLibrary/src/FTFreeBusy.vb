@@ -558,7 +558,7 @@ Public Class FTFreeBusy
 
             End Try
             If objFolder Is Nothing Then Exit Sub
-            ' Only folders whose DefaultItemType is 1 are handled.
+            ' Only calendar folders are handled.
             If objFolder.DefaultItemType <> Redemption.rdoItemType.olAppointmentItem Then Exit Sub
 
             If FTApplication.Registry.GetValue(FTApplication.RegistryPath, "AutoFreeBusy", "0") = "0" Then Exit Sub

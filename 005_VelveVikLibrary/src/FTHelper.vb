@@ -755,8 +755,6 @@ ErrorHandler:
 
                     Return True
                 Case "ShareContacts"
-                    ' DefaultItemType 2 is the contact item type, and 1 below is the appointment
-                    ' type.
                     Return oFolder.DefaultItemType = Redemption.rdoItemType.olContactItem
 
                 Case "ShareCalendar"

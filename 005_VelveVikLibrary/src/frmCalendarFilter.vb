@@ -12,7 +12,6 @@ Public Class frmCalendarFilter
 
     Private Sub Check1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check1.CheckStateChanged
         On Error Resume Next
-        ' 1 is CheckState.Checked.
         If Check1.CheckState = CheckState.Checked Then
             cmbPeriod.Enabled = True
         Else

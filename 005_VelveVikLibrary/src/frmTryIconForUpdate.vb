@@ -290,7 +290,7 @@ Public Class frmTryIconForUpdate
             If e.ClickedItem.Tag Is Nothing Then Exit Sub
             If e.ClickedItem.Tag.ToString.CompareTo("never") = 0 Then
                 Dim answer As Integer = MsgBox(FTApplication.GetLocalizedText(Me.Name, "noShow"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Me.Text)
-                ' 6 is MsgBoxResult.Yes; any other answer leaves everything unchanged.
+                ' Any answer but Yes leaves everything unchanged.
                 If answer <> MsgBoxResult.Yes Then
                     Exit Sub 'nein
                 End If

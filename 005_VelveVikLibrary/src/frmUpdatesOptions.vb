@@ -259,7 +259,7 @@ L0:
             Label4.Top = CInt(FTHelper.TwipsToPixelsY(3840))
         End If
 
-        ' 2 is the contact item type, the only type the File As option applies to.
+        ' The File As option applies to contact folders only.
         If oFolder.DefaultItemType <> Redemption.rdoItemType.olContactItem Then Label4.Visible = False
         chkUpdateFileAs.CheckState = IIf(FTApplication.Database.GetFlag(oFolder.EntryID, shareLite3.sqbFolderFlags.sqbfbUpdateFileAs), CheckState.Checked, CheckState.Unchecked)
         ' Setting CheckState above raises the CheckStateChanged handlers, which set m_bSave, so it
