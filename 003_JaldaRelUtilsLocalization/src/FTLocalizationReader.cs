@@ -5,14 +5,11 @@ using System.Text.RegularExpressions;
 
 namespace JaldaRel.Utils.Localization
 {
-    /*****
-        *
-            *
-         *     [UI]
-                *     VN_ADMIN_NAME_CLASS_COMBOBOX_TITLE="Lop"
-                 *
-             *
-            *****/
+    /*
+     * Reads a language file of sections and keys, such as:
+     *     [UI]
+     *     VN_ADMIN_NAME_CLASS_COMBOBOX_TITLE="Lop"
+     */
     public class FTLocalizationReader
     {
         readonly Dictionary<string, string> _localTexts = new Dictionary<string, string>();
@@ -44,11 +41,11 @@ namespace JaldaRel.Utils.Localization
                         {
                             // The greedy first group splits at the last '=', so "A=b=c" yields key
                             // "A=b" and value "c". Surrounding quotes are kept in the value.
-                            reSection = new Regex(@"^(.*)=(.*)$");
-                            if (reSection.IsMatch(line))
+                            Regex reKeyValue = new Regex(@"^(.*)=(.*)$");
+                            if (reKeyValue.IsMatch(line))
                             {
-                                var keyName = reSection.Match(line).Groups[1].ToString().Trim();
-                                var keyValue = reSection.Match(line).Groups[2].ToString().Trim();
+                                var keyName = reKeyValue.Match(line).Groups[1].ToString().Trim();
+                                var keyValue = reKeyValue.Match(line).Groups[2].ToString().Trim();
 
                                 try
                                 {
