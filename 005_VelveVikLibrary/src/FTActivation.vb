@@ -54,7 +54,7 @@ Public Class FTActivation
             ' original log files are never passed to the zipper.
             For Each strFile As String In listFilesToZip
                 Dim OriginalFile As New IO.FileInfo(strFile)
-                Dim RenamedFile As String = OriginalFile.CopyTo(OriginalFile.Directory.FullName + "\" + "CopyOf" + OriginalFile.Name).FullName
+                Dim RenamedFile As String = OriginalFile.CopyTo(OriginalFile.Directory.FullName + "\" + "CopyOf" + OriginalFile.Name, True).FullName
                 listFilesToZipRenamed.Add(RenamedFile)
             Next
 
