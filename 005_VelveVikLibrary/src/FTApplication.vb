@@ -1488,6 +1488,7 @@ ErrorHandler:
             frmWarning.ShowDialog()
             bShare = frmWarning.Share
             frmWarning.Close()
+            frmWarning.Dispose()
 
             ' 1 when the user chose to share. An exception returns the Integer default, 0.
             Return IIf(bShare, 1, 0)
