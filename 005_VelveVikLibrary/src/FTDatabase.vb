@@ -107,7 +107,7 @@ Public Class FTDatabase
             command.ExecuteNonQuery()
             command.CommandText = "CREATE TABLE Security (ID TEXT NOT NULL DEFAULT '',pwd TEXT NOT NULL DEFAULT '',PRIMARY KEY (ID, pwd))"
             command.ExecuteNonQuery()
-            command.CommandText = "CREATE TABLE SenderFilters (JobID TEXT NOT NULL DEFAULT '',Sender TEXT NOT NULL DEFAULT '',PRIMARY KEY (JobID))"
+            command.CommandText = "CREATE TABLE SenderFilters (JobID TEXT NOT NULL DEFAULT '',Sender TEXT NOT NULL DEFAULT '',PRIMARY KEY (JobID, Sender))"
             command.ExecuteNonQuery()
             command.CommandText = "CREATE TABLE UserInfo (MyMail TEXT NOT NULL DEFAULT '',MyName TEXT NOT NULL DEFAULT '',Account TEXT NOT NULL DEFAULT '',PRIMARY KEY (MyMail))"
             command.ExecuteNonQuery()
@@ -359,8 +359,8 @@ Public Class FTDatabase
               Catch
               End Try
               aFolder = FTApplication.ShareLiteSession.Folders.Item(folderID)
-              aFolder.IgnoreEvents = True
               If Not aFolder Is Nothing Then
+                aFolder.IgnoreEvents = True
                 UniversalID = aFolder.ID
               End If
             ElseIf tbool Then
@@ -668,7 +668,7 @@ Public Class FTDatabase
   Public Function InsertRecipient(ByVal folderID As String, ByVal StoreID As String, ByVal tRcp As CRecipient) As CRecipient
     Using command As New SQLiteCommand(Connection)
       command.CommandText = "SELECT * FROM Recipients WHERE email = @eMail AND folderID = @folderID"
-      command.Parameters.Add("@eMail", DbType.String).Value = tRcp.eMail
+      command.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(tRcp.eMail, False)
       command.Parameters.Add("@folderID", DbType.String).Value = folderID
       Using da As New SQLiteDataAdapter(command)
         Using myDs As DataTable = New DataTable
@@ -1388,10 +1388,10 @@ Public Class FTDatabase
         End Try
         If Calendar Is Nothing Then Return ""
         If Calendar.AllDayEvent Then
-          minfo = "<StartDate>" + Calendar.Start.ToString("short date") + "</StartDate>"
+          minfo = "<StartDate>" + Calendar.Start.ToString("d") + "</StartDate>"
           minfo = minfo + "<allday>"
         ElseIf Calendar.Duration > 0 Then
-          minfo = "<StartDate>" + Calendar.Start.ToString("short date") + " " + FTHelper.GetShortTimeString(Calendar.Start) + "</StartDate>"
+          minfo = "<StartDate>" + Calendar.Start.ToString("d") + " " + FTHelper.GetShortTimeString(Calendar.Start) + "</StartDate>"
           minfo = minfo + "<duration>" + FTHelper.GetStringFromMinutes(Calendar.Duration) + "</duration>"
         End If
         Calendar = Nothing
@@ -1404,7 +1404,7 @@ Public Class FTDatabase
         If Task Is Nothing Then Return ""
         ' Nothing as a Date is DateTime.MinValue, so any due date other than that counts as set.
         If DateDiff(DateInterval.Second, Task.DueDate, Nothing) Then
-          minfo = "<DueDate>" + Task.DueDate.ToString("short date") + "</DueDate>"
+          minfo = "<DueDate>" + Task.DueDate.ToString("d") + "</DueDate>"
         Else
           minfo = "<DueDate>" + FTApplication.GetLocalizedText("frmUpdatesLog", "constNone") + "</DueDate>"
         End If
@@ -1419,9 +1419,9 @@ Public Class FTDatabase
         ' Mail in the default Sent Items folder shows its sent time; all other mail shows its
         ' received time.
         If Mail.Parent.EntryID = SentItems.EntryID Then
-          minfo = "<SentDate>" + Mail.SentOn.ToString("short date") + " " + FTHelper.GetShortTimeString(Mail.SentOn) + "</SentDate>"
+          minfo = "<SentDate>" + Mail.SentOn.ToString("d") + " " + FTHelper.GetShortTimeString(Mail.SentOn) + "</SentDate>"
         Else
-          minfo = "<receivedDate>" + Mail.ReceivedTime.ToString("short date") + " " + FTHelper.GetShortTimeString(Mail.ReceivedTime) + "</receivedDate>"
+          minfo = "<receivedDate>" + Mail.ReceivedTime.ToString("d") + " " + FTHelper.GetShortTimeString(Mail.ReceivedTime) + "</receivedDate>"
         End If
         SentItems = Nothing
         Mail = Nothing
@@ -1431,7 +1431,7 @@ Public Class FTDatabase
         Catch
         End Try
         If Activity Is Nothing Then Return ""
-        minfo = "<StartDate>" + Activity.Start.ToLocalTime.ToString("short date") + " " + FTHelper.GetShortTimeString(Activity.Start.ToLocalTime) + "</StartDate>"
+        minfo = "<StartDate>" + Activity.Start.ToLocalTime.ToString("d") + " " + FTHelper.GetShortTimeString(Activity.Start.ToLocalTime) + "</StartDate>"
         If Activity.Duration > 0 Then
           minfo = minfo + "<duration>" + FTHelper.GetStringFromMinutes(Activity.Duration) + "</duration>"
         End If
@@ -1476,7 +1476,7 @@ Public Class FTDatabase
       ' datetime() compares the stored "yyyy-MM-dd HH:mm:ss" text as a time value.
       myCommand.CommandText = "DELETE FROM LogEntries WHERE datetime(modificationDate) < datetime(@modificationDate)"
       myCommand.Parameters.Add("@modificationDate", DbType.String).Value = maxModDate.ToString("yyyy-MM-dd HH:mm:ss")
-      myCommand.ExecuteReader()
+      myCommand.ExecuteNonQuery()
     End Using
 
     Using myCommand As New SQLiteCommand(Connection)
@@ -1492,7 +1492,7 @@ Public Class FTDatabase
     Using myCommand As New SQLiteCommand(Connection)
       myCommand.CommandText = "DELETE FROM LogEntries WHERE datetime(modificationDate) < datetime(@modificationDate)"
       myCommand.Parameters.Add("@modificationDate", DbType.String).Value = maxModDate.ToString("yyyy-MM-dd HH:mm:ss")
-      myCommand.ExecuteReader()
+      myCommand.ExecuteNonQuery()
     End Using
 
     Using myCommand As New SQLiteCommand(Connection)

@@ -368,16 +368,16 @@ ErrorHandler:
 
     Public Shared Function GetShortTimeString(ByVal timeNow As Date) As String
         On Error GoTo ErrorHandler
-        Dim sTemp As String = timeNow.ToString("medium time")
+        Dim sTemp As String = timeNow.ToString("hh:mm tt")
         'fix for UI (remove the leading 0 if the AM, PM was given
         If Not (InStr(1, sTemp, "AM", CompareMethod.Text) <> 0 Or InStr(1, sTemp, "PM", CompareMethod.Text) <> 0) Then
-            sTemp = timeNow.ToString("short time")
+            sTemp = timeNow.ToString("t")
         ElseIf Left(sTemp, 1) = "0" And Left(sTemp, 2) <> "0:" Then
             sTemp = Mid(sTemp, 2)
         End If
         Return sTemp
 ErrorHandler:
-        Dim sReturn As String = timeNow.ToString("medium time")
+        Dim sReturn As String = timeNow.ToString("hh:mm tt")
         FTErrorLogger.Log(Err, Err.Description, "mSystem_GetShortTimeString()", "Line = " & Erl())
         Return sReturn
     End Function

@@ -103,17 +103,17 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub ResendFilterIsStoredWithItsSenderAndCategory()
+    Public Sub ResendFilterIsStoredWithItsSendersAndCategory()
         Dim db = FTApplication.Database
         Dim job = FTHelper.CreateGUID()
-        db.CreateFilter(job, 3, True, #3/4/2021 5:06:07 AM#, True, True, False, True, False, False, True, New List(Of CRecipient) From {New CRecipient With {.eMail = "ann@filter.example"}},
+        db.CreateFilter(job, 3, True, #3/4/2021 5:06:07 AM#, True, True, False, True, False, False, True, New List(Of CRecipient) From {New CRecipient With {.eMail = "ann@filter.example"}, New CRecipient With {.eMail = "bob@filter.example"}},
                         True, False, New List(Of FTCategory) From {New FTCategory With {.Category = "Red"}}, True)
         Dim itemType As Integer, changedFrom, inFuture As Date
         Dim byModified, byStatus, completed, notStarted, inProgress, deferred, onlyFuture, bySenders, byCategories, include, noAttachments As Boolean
         Assert.True(db.GetFilter(job, itemType, byModified, changedFrom, byStatus, completed, notStarted, inProgress, deferred, onlyFuture, bySenders, byCategories, include, noAttachments, inFuture))
         Assert.Equal(New Object() {3, True, #3/4/2021 5:06:07 AM#, True, True, False, True, False, False, True, True, False, True},
                      New Object() {itemType, byModified, changedFrom, byStatus, completed, notStarted, inProgress, deferred, onlyFuture, bySenders, byCategories, include, noAttachments})
-        Assert.Equal("ann@filter.example", db.GetSenderFilter(job)(1).eMail)
+        Assert.Equal({"ann@filter.example", "bob@filter.example"}, db.GetSenderFilter(job).Cast(Of CRecipient)().Select(Function(r) r.eMail).OrderBy(Function(a) a))
         Assert.Equal({"Red"}, Column(db, "SELECT Category FROM CategoryFilters WHERE JobID = @p", job))
     End Sub
 End Class
