@@ -335,8 +335,10 @@ Public Class FTFreeBusy
 
             If FreeBusyFolder = "" Then
                 MakeOutlookDoVFB()
-                ' The recursion ends only once MakeOutlookDoVFB leaves a non-empty Write URL in
-                ' the registry.
+                ' The method calls itself again only when MakeOutlookDoVFB has left a usable Write
+                ' URL in the registry, and returns False otherwise.
+                Dim WriteUrl As String = FTApplication.Registry.GetValue("Software\Microsoft\Office\" & FTApplication.OutlookVersion & ".0\Outlook\Options\Calendar\Internet Free/Busy", "Write URL", "")
+                If WriteUrl = "" OrElse StrComp(WriteUrl, "file://", vbTextCompare) = 0 Then Return False
                 Return IsModifiedFile()
             End If
 
