@@ -114,8 +114,8 @@ Public Class FTInfoFile
                         sFile = "INFO_" & oFolder.Name & "_" & Now.ToString("yyyyMMddHHmmss") & ".txt"
                         sSendDir = FTApplication.PersonalDir & "Temp\Sending\"
                         Try
-                            If IO.File.Exists(sFile) Then
-                                Kill(sFile)
+                            If IO.File.Exists(sSendDir & sFile) Then
+                                Kill(sSendDir & sFile)
                             End If
                         Catch
                         End Try
@@ -241,11 +241,10 @@ Public Class FTInfoFile
             m_sCorID = Mid$(sLine, lStart, lEnd - lStart)
         End If
 
-        ' The loop ends before handling the line that holds </folderInfo>. The sender is then read
+        ' The loop ends after handling the line that holds </folderInfo>. The sender is then read
         ' from the line right after it, so the Sender line must follow directly.
-        sLine = LineInput(iFile)
-        While Not (EOF(iFile) Or (InStr(1, sLine, "</folderInfo>", _
-            CompareMethod.Text) <> 0))
+        Do
+            sLine = LineInput(iFile)
             lStart = InStr(1, sLine, "<folderInfo>", CompareMethod.Text)
             lEnd = InStr(1, sLine, "</folderInfo>", CompareMethod.Text)
             If lStart <> 0 Then lStart = lStart + Len("<folderInfo>")
@@ -255,15 +254,15 @@ Public Class FTInfoFile
             ElseIf lStart <> 0 And lEnd = 0 Then
                 m_sFolderInfo = m_sFolderInfo & Mid$(sLine, lStart) & vbNewLine
             ElseIf lStart = 0 And lEnd <> 0 Then
-                m_sFolderInfo = m_sFolderInfo & Left$(sLine, lEnd - lStart)
+                m_sFolderInfo = m_sFolderInfo & Left$(sLine, lEnd - 1)
             Else
                 m_sFolderInfo = m_sFolderInfo & sLine & vbNewLine
             End If
             'LineInput(...) would throw the errror
             'because you are trying to read beyond the end of file
             'such a ".. for reading Error" is defined as (ERR.Num = 62)
-            sLine = LineInput(iFile)
-        End While
+        Loop Until EOF(iFile) Or (InStr(1, sLine, "</folderInfo>", _
+            CompareMethod.Text) <> 0)
 
         'Sender
         sLine = LineInput(iFile)

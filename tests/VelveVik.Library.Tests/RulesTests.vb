@@ -108,4 +108,17 @@ Public Class RulesTests
         Assert.True(ext.IsRejectedFolder("\\Personal Folders\Rejected", "Eve", "eve@reject.example"))
         Assert.False(ext.IsRejectedFolder("\\Personal Folders\Offered later", "Eve", "eve@reject.example"))
     End Sub
+
+    <Fact>
+    Public Sub InfoFileGivesBackTheFolderInfoAndTheSenderItWasWrittenWith()
+        Dim folder = F.NewFolder(Redemption.rdoDefaultFolders.olFolderContacts)
+        FTApplication.Database.SetUpdateable(folder.EntryID, folder.StoreID, True)
+        FTApplication.Database.InsertRecipient(folder.EntryID, folder.StoreID, New CRecipient With {.Name = "Ann", .eMail = "ann@info.example"})
+        Dim info As New FTInfoFile
+        FTHelper.TemporalFolderName(FTHelper.TempType.ch_Sending)
+        info.InitFile(info.GetFile(folder, "path:StartOfRecipients:ann@info.example"))
+        Assert.Equal("path:StartOfRecipients:ann@info.example", info.FolderInfo)
+        Assert.Equal(FTApplication.UserInfo.Email, info.SenderEmail)
+    End Sub
+
 End Class
