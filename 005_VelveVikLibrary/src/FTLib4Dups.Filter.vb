@@ -5,7 +5,7 @@ Partial Public Class FTLib4Dups
     ''' with keys chosen by message class. oItem is used late-bound, so a property the item lacks
     ''' fails at run time and ends in the Catch at the bottom.
     ''' </summary>
-    Private Sub GetFilter(ByVal oItem As Object, ByVal Filter_Renamed As Redemption.TableFilter)
+    Private Sub GetFilter(ByVal oItem As Object, ByRef Filter_Renamed As Redemption.TableFilter)
 
         Dim oFilterNode1 As Object
         Dim oFilterNode2 As Object

@@ -121,4 +121,17 @@ Public Class RulesTests
         Assert.Equal(FTApplication.UserInfo.Email, info.SenderEmail)
     End Sub
 
+    <Fact>
+    Public Sub NoteWithoutASubjectHasNoDuplicates()
+        Dim folder = F.NewFolder(Redemption.rdoDefaultFolders.olFolderNotes)
+        Dim notes = {"Lunch", ""}.Select(Function(subject)
+                                             Dim note = folder.Items.Add("IPM.StickyNote")
+                                             note.Subject = subject
+                                             note.Save()
+                                             Return note
+                                         End Function).ToList()
+        Dim found As New List(Of Redemption.RDOMail)
+        Call New FTLib4Dups().FindDuplicates(notes(1), found)
+        Assert.Empty(found)
+    End Sub
 End Class
