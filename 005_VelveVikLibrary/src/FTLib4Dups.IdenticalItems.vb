@@ -59,6 +59,8 @@ Partial Public Class FTLib4Dups
                                         End If
                                     End If
 
+                                Else
+                                    Return False
                                 End If
 
                                 'Odrzuć wydarzenia cykliczne
@@ -159,6 +161,8 @@ Partial Public Class FTLib4Dups
                                         End If
                                     End If
 
+                                Else
+                                    Return False
                                 End If
 
                                 'Odrzuć wydarzenia cykliczne
