@@ -31,7 +31,7 @@ Partial Public Class FTLib4Dups
             Dim tmpFoundItemsList As New List(Of Redemption.RDOMail)
             ' A fresh list is passed each time because FindDuplicates only appends to it and
             ' never clears it.
-            Dim iFound As Integer = FindDuplicates(ReceivedItem, tmpFoundItemsList, , , UserSelection, sID)
+            Dim iFound As Integer = FindDuplicates(ReceivedItem, tmpFoundItemsList, folderID, StoreID, UserSelection, sID)
             If tmpFoundItemsList.Count > 0 Then
                 Return ProceedDuplicates(ReceivedItem, tmpFoundItemsList, UserSelection, sID)
             Else
