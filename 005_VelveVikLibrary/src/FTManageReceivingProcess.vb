@@ -8,6 +8,7 @@ Public Class FTManageReceivingProcess
     WithEvents _sysTrayIcon As frmSysTrayIcon
     Dim _processing As Boolean
     Dim _showConflict As Boolean
+    Private ReadOnly _stateLock As New Object
     Private Structure StartProgressDialogParams
         Dim FolderName As String
         Dim From As String
@@ -32,27 +33,31 @@ Public Class FTManageReceivingProcess
     ''' </summary>
     Public Sub ShowUpdateSysTrayIcon(ByVal tFolderName As String, ByVal tFrom As String)
         Try
-            If _sysTrayIcon Is Nothing Then 'If formular isnt shown
-                Dim thr As New System.Threading.Thread(AddressOf StartProgressDialog)
-                Dim startParams As StartProgressDialogParams = Nothing
-                startParams.FolderName = tFolderName
-                startParams.From = tFrom
-                ' Set before the thread starts, so the wait loop does not end at once and later
-                ' calls know setup is under way.
-                _processing = True
-                thr.Start(startParams)
-            Else
-                'Wait for initialisation if we are processing
-                If _processing Then
-                    ' _sysTrayIcon is assigned on the other thread. After one 500 ms wait without
-                    ' it, this update is not shown.
-                    System.Threading.Thread.Sleep(500)
-                    If _sysTrayIcon Is Nothing Then
-                        Exit Sub
-                    End If
+            SyncLock _stateLock
+                If _sysTrayIcon Is Nothing AndAlso Not _processing Then 'If formular isnt shown
+                    Dim thr As New System.Threading.Thread(AddressOf StartProgressDialog)
+                    Dim startParams As StartProgressDialogParams = Nothing
+                    startParams.FolderName = tFolderName
+                    startParams.From = tFrom
+                    ' Set before the thread starts, so the wait loop does not end at once and later
+                    ' calls know setup is under way.
+                    _processing = True
+                    thr.Start(startParams)
+                    Exit Sub
+                End If
+            End SyncLock
+            'Wait for initialisation if we are processing
+            If _processing Then
+                ' _sysTrayIcon is assigned on the other thread. After one 500 ms wait without
+                ' it, this update is not shown.
+                System.Threading.Thread.Sleep(500)
+            End If
+            SyncLock _stateLock
+                If _sysTrayIcon Is Nothing Then
+                    Exit Sub
                 End If
                 _sysTrayIcon.InitUpdates(tFolderName, tFrom)
-            End If
+            End SyncLock
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
         End Try
@@ -63,19 +68,20 @@ Public Class FTManageReceivingProcess
             ' that long.
             SyncLock FTApplication.LockUpdateProcess
                 Dim p As StartProgressDialogParams = CType(params, StartProgressDialogParams)
-                _sysTrayIcon = New frmSysTrayIcon
-                _sysTrayIcon.InitUpdates(p.FolderName, p.From)
+                Dim icon As New frmSysTrayIcon
+                _sysTrayIcon = icon
+                icon.InitUpdates(p.FolderName, p.From)
 
                 ' Pumps messages every 50 ms so the form works on this thread. Ends when
-                ' OnFinishReceive clears _processing.
+                ' OnFinishReceive clears _sysTrayIcon.
                 Do While True
                     System.Threading.Thread.Sleep(50)
                     System.Windows.Forms.Application.DoEvents()
-                    If _processing = False Then 'Until receive is finished
+                    If _sysTrayIcon IsNot icon Then 'Until receive is finished
                         Exit Do
                     End If
                 Loop
-                _sysTrayIcon.Dispose()
+                icon.Dispose()
                 _sysTrayIcon = Nothing
                 If FTApplication.ReceivedSharedFolders IsNot Nothing Then
                     For Each currentFolder As FTFolder In FTApplication.ReceivedSharedFolders.Values
@@ -125,6 +131,9 @@ Public Class FTManageReceivingProcess
         End Try
     End Sub
     Private Sub sysTrayIcon_OnFinishReceive() Handles _sysTrayIcon.OnFinishReceive
-        _processing = False
+        SyncLock _stateLock
+            _processing = False
+            _sysTrayIcon = Nothing
+        End SyncLock
     End Sub
 End Class
