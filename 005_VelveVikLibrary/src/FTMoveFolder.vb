@@ -25,6 +25,7 @@ Public Class FTMoveFolder
     ''' conversion and also returns 0.
     ''' </summary>
     Public Function CopyItems(ByVal oldFolder As Redemption.RDOFolder, ByVal newFolder As Redemption.RDOFolder) As Int16
+        Dim frm As frmProgressBar = Nothing
         Try
             Dim item As Redemption.RDOMail
             ' An empty folder needs no copy, only its database rows and sync registration moved.
@@ -32,7 +33,7 @@ Public Class FTMoveFolder
                 LeaveItems(oldFolder, newFolder)
                 Exit Function
             End If
-            Dim frm As New frmProgressBar
+            frm = New frmProgressBar
 
             'get the language strings for the moveformular from the dic
             frm.Text = FTApplication.GetLocalizedText("clsMoveFolder", "frmProgressBar.Caption")
@@ -59,7 +60,7 @@ Public Class FTMoveFolder
                 Dim newItem As Redemption.RDOMail = newFolder.Items.Item(newFolder.Items.Count)
                 Dim oldItem As shareLite3.Item = Nothing
                 Try
-                    ' Items with no sync record are copied but never added to the undo list.
+                    ' Items with no sync record are added to the undo list without a universal ID.
                     oldItem = FTApplication.ShareLiteSession.GetItemFromID(, item.EntryID, oldFolder.StoreID)
                 Catch
 
@@ -90,15 +91,22 @@ Public Class FTMoveFolder
                     Dim newItemInfo As ItemInfo
                     newItemInfo.NewItemID = newItem.EntryID
                     newItemInfo.OldItemID = item.EntryID
-                    newItemInfo.StoreID = item.Parent.StoreID
+                    newItemInfo.StoreID = newFolder.StoreID
 
                     newItemInfo.UniversalID = uniID
                     arrOldMailItems.Add(newItemInfo)
+                Else
+                    Dim copyInfo As ItemInfo
+                    copyInfo.NewItemID = newItem.EntryID
+                    copyInfo.OldItemID = item.EntryID
+                    copyInfo.StoreID = newFolder.StoreID
+                    arrOldMailItems.Add(copyInfo)
                 End If
                 ' Checked after each item, so the current item is fully copied and listed before
                 ' the undo runs.
                 If frm.IsCanceled Then
                     UndoCopy(arrOldMailItems, oldFolder, newFolder)
+                    frm.Close()
                     Exit Function
                 End If
                 frm.ProgressBar.PerformStep()
@@ -119,6 +127,7 @@ Public Class FTMoveFolder
             Return intMailCount
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
+            If frm IsNot Nothing Then frm.Close()
             Return 0
         End Try
     End Function
@@ -248,15 +257,17 @@ err_:
                                           FTApplication.GetLocalizedText("clsMoveFolder", "frmProgressBar.Label1.CaptionC")
                 frm.Refresh()
 
-                ' Read before DeleteItem removes the record whose lock state it reports.
-                locked = FTApplication.ShareLiteSession.IsItemLocked(item.NewItemID, newFolder.StoreID)
+                If item.UniversalID IsNot Nothing Then
+                    ' Read before DeleteItem removes the record whose lock state it reports.
+                    locked = FTApplication.ShareLiteSession.IsItemLocked(item.NewItemID, newFolder.StoreID)
 
-                FTApplication.ShareLiteSession.DeleteItem(item.UniversalID)
+                    FTApplication.ShareLiteSession.DeleteItem(item.UniversalID)
 
-                FTApplication.ShareLiteSession.ImportItem(item.UniversalID, item.OldItemID, oldFolder.StoreID)
+                    FTApplication.ShareLiteSession.ImportItem(item.UniversalID, item.OldItemID, oldFolder.StoreID)
 
-                If locked Then
-                    FTApplication.ShareLiteSession.LockItem(item.OldItemID, oldFolder.StoreID, False)
+                    If locked Then
+                        FTApplication.ShareLiteSession.LockItem(item.OldItemID, oldFolder.StoreID, False)
+                    End If
                 End If
 
                 Dim copiedMsg As Redemption.RDOMail = FTApplication.RDOSession.GetMessageFromID(item.NewItemID, item.StoreID)
