@@ -32,6 +32,9 @@ Imports System.Timers
             ' Only the final progress call, when Count equals Total, arms the one-second resend.
             ' Earlier calls do nothing.
             If Count <> Total Then Exit Sub
+            If resendProcessTimer IsNot Nothing Then
+                resendProcessTimer.Dispose()
+            End If
             resendProcessTimer = New System.Timers.Timer()
             resendProcessTimer.Interval = 1000
             resendProcessTimer.Start()
