@@ -95,6 +95,8 @@ Public Class FTSendReceiveFB
                     Else
                         MyFB.AddNewUser(eMail.Sender.Name, userEmail, Today, 1)
                     End If
+                Else
+                    Exit Function
                 End If
             End If
             ' Only a share type of 0 is overwritten. Any other stored value is kept.
