@@ -32,11 +32,11 @@ Public Class FTTryIconForUpdate
             vRow = "   [" & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label7") & "]"
         ElseIf Now.ToString("dd") = dReceivedDate.ToString("dd") Then
             vRow = "   [" & min \ 60 & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label4") & "]"
-        ElseIf Now().ToString("dd") - dReceivedDate.ToString("dd") <= 1 And Now().ToString("dd") - dReceivedDate.ToString("dd") > 0 Then
+        ElseIf (Now().Date - dReceivedDate.Date).Days <= 1 And (Now().Date - dReceivedDate.Date).Days > 0 Then
             vRow = "   [" & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label5") & "]"
-        ElseIf Now().ToString("dd") - dReceivedDate.ToString("dd") > 1 And Now().ToString("dd") - dReceivedDate.ToString("dd") < 7 Then
-            vRow = "   [" & Now.ToString("dd") - dReceivedDate.ToString("dd") & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label6") & "]"
-        ElseIf Now().ToString("dd") - dReceivedDate.ToString("dd") >= 7 Or Now().ToString("dd") - dReceivedDate.ToString("dd") < 0 Then
+        ElseIf (Now().Date - dReceivedDate.Date).Days > 1 And (Now().Date - dReceivedDate.Date).Days < 7 Then
+            vRow = "   [" & (Now.Date - dReceivedDate.Date).Days & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label6") & "]"
+        ElseIf (Now().Date - dReceivedDate.Date).Days >= 7 Or (Now().Date - dReceivedDate.Date).Days < 0 Then
             vRow = "   [" & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label7") & "]"
         Else
             GetRow = ""
