@@ -152,10 +152,14 @@ Public Class FTUpdateMail
 
         strPassword = FTApplication.Database.GetPassword("", oFolder.EntryID, oFolder.StoreID)
         If Len(strPassword) = 0 Then
-          ' The typed value serves this send only. Cancel yields an empty string, which is still
-          ' passed to EncryptFile.
+          ' The typed value serves this send only. Cancel yields an empty string, which ends the
+          ' send.
           strPassword = InputBox("Password error, please enter password for encryption, for this time only:", "No password found")
           FTApplication.Database.RemoveMasterPassword(False)
+          If Len(strPassword) = 0 Then
+            FTErrorLogger.Log(Err, oFolder.FolderPath & " folder, no password for encryption", "CUpdateMail_CreateUpdateMails()", "")
+            Exit Sub
+          End If
         End If
         errorCode = FTApplication.Zip.EncryptFile(strZipFileName, strEncryptedFilePath, strPassword, True)
         ' From here the encrypted copy is what gets zipped and deleted, and the plain storage file
@@ -165,6 +169,10 @@ Public Class FTUpdateMail
           FTErrorLogger.Log(Err, oFolder.FolderPath & " folder, can't encrypt data, error from encryption component = " & errorCode, "CUpdateMail_CreateUpdateMails()", "")
           Exit Sub
         End If
+        Try
+          Kill(strZipFileName)
+        Catch
+        End Try
 
       Else
         ' The storage file is renamed to the ExtensionSHL extension, replacing any file already
@@ -347,8 +355,8 @@ HandleErrors:
 
             sRec.Name = sqlReader.Item(0).ToString()
             sRec.eMail = sqlReader.Item(1).ToString()
-            sRec.LastUpdate = IIf(IsDBNull(sqlReader.Item(2)), DateSerial(1990, 1, 1), DateTime.Parse(sqlReader.Item(2).ToString()))
-            sRec.LastReceived = IIf(IsDBNull(sqlReader.Item(3)), DateSerial(1990, 1, 1), DateTime.Parse(sqlReader.Item(3).ToString()))
+            sRec.LastUpdate = If(IsDBNull(sqlReader.Item(2)), DateSerial(1990, 1, 1), DateTime.Parse(sqlReader.Item(2).ToString()))
+            sRec.LastReceived = If(IsDBNull(sqlReader.Item(3)), DateSerial(1990, 1, 1), DateTime.Parse(sqlReader.Item(3).ToString()))
 
             'Store the recipients in a string (in format useful for sending mail later)
             m_RecStr = m_RecStr & ":StartOfRec:" & sqlReader.Item(5).ToString() & sRec.eMail & ":MidOfRec:" & sRec.Name & ":EndOfRec:" & vbNewLine
