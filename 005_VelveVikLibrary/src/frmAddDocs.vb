@@ -38,7 +38,9 @@ Public Class frmAddDocs
 				' Names that no longer exist on disk are dropped silently.
 				If fInfo.Exists Then
 					If imageList.Images.ContainsKey(fInfo.Extension) = False Then
-						imageList.Images.Add(fInfo.Extension, Drawing.Icon.ExtractAssociatedIcon(fInfo.FullName).ToBitmap)
+						Using fIcon As Drawing.Icon = Drawing.Icon.ExtractAssociatedIcon(fInfo.FullName)
+							imageList.Images.Add(fInfo.Extension, fIcon.ToBitmap)
+						End Using
 					End If
 					lvFiles.SmallImageList = imageList
 					
@@ -140,7 +142,7 @@ lClearError:
 						GoTo lEXIT
 					End If
 					
-					frmProgress.Label1.Text = FTApplication.GetLocalizedText((Me.Name), "frmProgressBar.Label1a") & " " & i2 & " " & FTApplication.GetLocalizedText((Me.Name), "frmProgressBar.Label1b") & " " & intCount & " " & FTApplication.GetLocalizedText((Me.Name), "frmProgressBar.Label1c")
+					frmProgress.Label1.Text = FTApplication.GetLocalizedText((Me.Name), "frmProgressBar.Label1a") & " " & (i2 + 1) & " " & FTApplication.GetLocalizedText((Me.Name), "frmProgressBar.Label1b") & " " & intCount & " " & FTApplication.GetLocalizedText((Me.Name), "frmProgressBar.Label1c")
 					frmProgress.Label2.Text = lvFiles.Items.Item(i2).Text
 					
 					Dim sSplitPath() As String = Split(sPath, "\")
@@ -192,6 +194,7 @@ lEXIT:
 					frmProgress.Close()
 				End If
 			End If
+			Me.Close()
 		End Try
 		
 	End Sub
