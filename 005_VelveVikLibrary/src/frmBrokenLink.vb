@@ -58,9 +58,9 @@ PROC_ERR:
             fiNewFile = New FileInfo(ofd.FileName)
 
             If Not fiNewFile.Exists Then Exit Sub
-            ' Only a pick whose full path matches the broken link's own path is accepted. Any
-            ' other file shows a message and changes nothing.
-            If fiNewFile.FullName.CompareTo(fiOldFile.FullName) <> 0 Then
+            ' A pick whose full path matches the broken link's own path shows a message and
+            ' changes nothing. Any other file is copied to the original path.
+            If fiNewFile.FullName.CompareTo(fiOldFile.FullName) = 0 Then
                 MsgBox(FTApplication.GetLocalizedText(Me.Name, "msgbox1"))
                 Exit Sub
             End If
