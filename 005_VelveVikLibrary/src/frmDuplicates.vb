@@ -112,10 +112,10 @@ L0:
         NewItem = oNewItem
         ' 1048576 bytes make one MB, so 1572864 bytes shows as "1.5 MB".
         Label4.Text = (oOldItem.Size / 1048576).ToString("0.##") & " MB" & FTApplication.GetLocalizedText(Me.Name, "Label45.Caption") & " " & oOldItem.LastModificationTime
-        imgoldExtention.Image = System.Drawing.Icon.ExtractAssociatedIcon(oOldItem.Subject).ToBitmap()
+        If File.Exists(oOldItem.Subject) Then imgoldExtention.Image = System.Drawing.Icon.ExtractAssociatedIcon(oOldItem.Subject).ToBitmap()
 
         Label5.Text = (oNewItem.Size / 1048576).ToString("0.##") & " MB" & FTApplication.GetLocalizedText(Me.Name, "Label45.Caption") & " " & oNewItem.LastModificationTime
-        imgNewExtention.Image = System.Drawing.Icon.ExtractAssociatedIcon(oNewItem.Subject).ToBitmap()
+        If File.Exists(oNewItem.Subject) Then imgNewExtention.Image = System.Drawing.Icon.ExtractAssociatedIcon(oNewItem.Subject).ToBitmap()
         ' displaying Dialog Box 
         Me.ShowDialog()
 
