@@ -103,6 +103,7 @@ Partial Public Class frmManagement
             ' FillTree.
             For ii = LBound(fldParts) + 3 To UBound(fldParts)
                 tNode = Nothing
+                tSubFld = Nothing
                 Try
                     tSubFld = tFolder.Folders.Item(fldParts(ii))
                 Catch
@@ -235,7 +236,7 @@ Partial Public Class frmManagement
         Dim oNode As TreeNode
         Dim cNode As TreeNode
         Dim rNode As TreeNode
-        Dim oUtils As MAPIUtils
+        Dim oUtils As MAPIUtils = Nothing
         Dim rImg, cImg As Integer
         Dim sFolder As RDOFolder
         Try
@@ -296,6 +297,11 @@ Partial Public Class frmManagement
             tFolder = Nothing
         Catch exc As Exception
             FTErrorLogger.Log(Nothing, exc.Message, exc.StackTrace, "")
+        Finally
+            If Not oUtils Is Nothing Then
+                oUtils.Cleanup()
+                oUtils = Nothing
+            End If
         End Try
     End Sub
 
@@ -436,7 +442,7 @@ Partial Public Class frmManagement
             ' Kept last, so every flag for tNode is already stored before the copy to subfolders
             ' begins.
             If chkSubfolders.CheckState = CheckState.Checked Then
-                CopySettingsToSubFolders(tNode, tNode.NodeFont.Bold, tData, False)
+                CopySettingsToSubFolders(tNode, Not tNode.NodeFont Is Nothing AndAlso tNode.NodeFont.Bold, tData, False)
             End If
 
         Catch exc As Exception
