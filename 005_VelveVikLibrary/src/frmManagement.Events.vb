@@ -479,23 +479,19 @@ Partial Public Class frmManagement
 			aItem = lvRecipients.Items.Item(e.Index)
 			bSharedAsSubfolder = FTHelper.GetIfSharedAsSubfolder(FolderTree.SelectedNode.Name)
 			If bSharedAsSubfolder Then
-				If aItem.Checked Then
-					aItem.Checked = False
-				Else
-					aItem.Checked = True
-				End If
+				e.NewValue = e.CurrentValue
 				Exit Sub
 			End If
 			aItem.Selected = True
-			If aItem.Checked Then
+			If e.NewValue = CheckState.Checked Then
 				cmdResend.Enabled = True
 				' ItemChecked makes the next save step run CheckedItem for the folder.
 				ItemChecked = True
 			Else
-				If aItem.Checked = False Then
+				If e.NewValue = CheckState.Unchecked Then
 					cmdResend.Enabled = False
 					WasChanges = True
-					ItemChecked = False
+					ItemChecked = True
 				End If
 			End If
 		Catch ex As Exception
