@@ -169,11 +169,11 @@ Partial Public Class frmManagement
                                                 Using com As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                                                     com.CommandText = "INSERT INTO Recipients (fullname, email, bool, status, lastupdated, lastreceived, folderID, StatusChanged) " &
                                                                       "VALUES(@fullName, @eMail, 1,  @status, @unifyTime, @unifyTime, @folderID, @timeNow)"
-                                                    com.Parameters.Add("@fullName", DbType.String).Value = FTHelper.DoubleApostrophe(lvItem.SubItems(1).Text, False)
+                                                    com.Parameters.Add("@fullName", DbType.String).Value = lvItem.SubItems(1).Text
                                                     com.Parameters.Add("@status", DbType.Int32).Value = Convert.ToInt32(rightsCommonsAccess)
                                                     com.Parameters.Add("@timeNow", DbType.String).Value = Date.Now.ToString("yyyy-MM-dd HH:mm:ss")
                                                     com.Parameters.Add("@unifyTime", DbType.String).Value = DateSerial(1990, 1, 1).ToString("yyyy-MM-dd HH:mm:ss")
-                                                    com.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(mail, True)
+                                                    com.Parameters.Add("@eMail", DbType.String).Value = mail
                                                     com.Parameters.Add("@folderID", DbType.String).Value = folderID
                                                     com.ExecuteNonQuery()
                                                 End Using
@@ -181,11 +181,11 @@ Partial Public Class frmManagement
                                                 Using com As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                                                     com.CommandText = "INSERT INTO Recipients (fullname, email, bool, status, lastupdated, lastreceived, folderID, StatusChanged) " &
                                                                       "VALUES(@fullName, @eMail, 0, @status, @unifyTime, @unifyTime, @folderID, @timeNow)"
-                                                    com.Parameters.Add("@fullName", DbType.String).Value = FTHelper.DoubleApostrophe(lvItem.SubItems(1).Text, False)
+                                                    com.Parameters.Add("@fullName", DbType.String).Value = lvItem.SubItems(1).Text
                                                     com.Parameters.Add("@status", DbType.Int32).Value = Convert.ToInt32(rightsCommonsAccess)
                                                     com.Parameters.Add("@timeNow", DbType.String).Value = Date.Now.ToString("yyyy-MM-dd HH:mm:ss")
                                                     com.Parameters.Add("@unifyTime", DbType.String).Value = DateSerial(1990, 1, 1).ToString("yyyy-MM-dd HH:mm:ss")
-                                                    com.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(mail, True)
+                                                    com.Parameters.Add("@eMail", DbType.String).Value = mail
                                                     com.Parameters.Add("@folderID", DbType.String).Value = folderID
                                                     com.ExecuteNonQuery()
                                                 End Using
@@ -195,8 +195,8 @@ Partial Public Class frmManagement
                                 End Using
                             End Using
                         Catch ex As Exception
-                            tran.Rollback()
                             FTErrorLogger.Log(Nothing, ex.Message, "frmSubs_SaveChanges", "Stack = " & ex.StackTrace)
+                            Throw
                         End Try
 
                     Next
@@ -279,11 +279,13 @@ Partial Public Class frmManagement
                 Catch ex As Exception
                     tran.Rollback()
                     FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
+                    Throw
                 End Try
             End Using
 
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, "frmSubs_SaveChanges", "Stack = " & ex.StackTrace)
+            Throw
         End Try
     End Sub
 
