@@ -51,6 +51,9 @@ Partial Public Class frmManagement
                 End If
             Next i
 
+            If cContacts Is Nothing Then
+                cContacts = New Collection
+            End If
             For n = 1 To cContacts.Count
                 FTHelper.SaveDebugInfo(7, "", Nothing)
                 tContact = cContacts.Item(n)
@@ -134,6 +137,7 @@ L0:
                 .SubItems.Add(tRcp.Name)
                 FTHelper.RemovedChange(pcRemoved, tRcp.eMail, True)
                 .SubItems.Add(tRcp.eMail)
+                .ToolTipText = tRcp.eMail
                 Select Case tRcp.Status
                     Case CRecipient.eRights.OnlyView
                         .SubItems.Add(FTApplication.GetLocalizedText("mFormSubs", "View"))
@@ -175,7 +179,11 @@ L0:
             cmd.Parameters.Add("@folderID", DbType.String).Value = folderID
             Using reader As SQLiteDataReader = cmd.ExecuteReader
 
-                pcRemoved = New Collection
+                If pcRemoved Is Nothing Then
+                    pcRemoved = New Collection
+                Else
+                    pcRemoved.Clear()
+                End If
                 lv.Items.Clear()
 
                 ' SELECT * is read by position: 0 name, 1 address, 2 last update, 3 last received,
@@ -187,8 +195,8 @@ L0:
                         With rcp
                             .Name = reader(0).ToString
                             .eMail = reader(1).ToString
-                            .LastUpdate = CDate(IIf(IsDBNull(reader(2)), DateSerial(1990, 1, 1), DateTime.Parse(reader(2).ToString)))
-                            .LastReceived = CDate(IIf(IsDBNull(reader(3)), DateSerial(1990, 1, 1), DateTime.Parse(reader(3).ToString)))
+                            .LastUpdate = CDate(If(IsDBNull(reader(2)), DateSerial(1990, 1, 1), DateTime.Parse(reader(2).ToString)))
+                            .LastReceived = CDate(If(IsDBNull(reader(3)), DateSerial(1990, 1, 1), DateTime.Parse(reader(3).ToString)))
                             .isPresent = Convert.ToBoolean(reader(4))
                             .Status = Convert.ToInt32(reader(5))
                         End With
