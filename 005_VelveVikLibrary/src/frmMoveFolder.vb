@@ -84,6 +84,9 @@ Public Class frmMoveFolder
             ' Move stays disabled from design time until a destination passes all checks.
             cmdMove.Enabled = True
 
+        Else
+            txtPath.Text = ""
+            cmdMove.Enabled = False
         End If
 
         Exit Sub
@@ -142,6 +145,7 @@ L0:
 
 L0:
         FTErrorLogger.Log(Err, Err.Description, "frmMoveFolder_cmdMove_Click()", " Line = " & Erl())
+        Me.Enabled = True
     End Sub
 
     '##ModelId=51A39A330233
