@@ -172,7 +172,7 @@ ErrorHandler:
             lblInformation.Text = FTApplication.GetLocalizedText(Me.Name, "lblInformation.Caption2")
             cmdCancel.Enabled = False
         Else
-            lblInformation.Text = FTApplication.GetLocalizedText(Me.Name, "lblInformation.Caption2")
+            lblInformation.Text = FTApplication.GetLocalizedText(Me.Name, "lblInformation.Caption1")
             cmdCancel.Enabled = True
         End If
 
