@@ -354,6 +354,7 @@ EH:
 
         Dim Reg As FTRegistry
         Dim oCmd As SQLiteCommand
+        Dim iSize As Integer
 
         Reg = New FTRegistry
         Reg.Init(FTRegistry.RegistryLocation.CurrentUser)
@@ -443,7 +444,8 @@ EH:
         End If
 
         ' Update size of updating email message option
-        Reg.SetValue(FTApplication.RegistryPath, "SendFileSize", IIf(Convert.ToInt32(txtSize.Text) > 0, Convert.ToInt32(txtSize.Text), 5000), RegistryValueKind.String)
+        If Not Integer.TryParse(txtSize.Text, iSize) OrElse iSize <= 0 Then iSize = 5000
+        Reg.SetValue(FTApplication.RegistryPath, "SendFileSize", iSize, RegistryValueKind.String)
 
         ' Update manage duplicates option
         Reg.SetValue(FTApplication.RegistryPathDefault, "ManageDuplicates", Convert.ToInt32(chkDuplicate.CheckState), RegistryValueKind.String)
@@ -488,6 +490,15 @@ EH:
     End Sub
 
     Private Sub frmOptions_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Dim Reg As FTRegistry
+        Try
+            ' The tray icon global follows the stored value, so a change that was not saved is undone.
+            Reg = New FTRegistry
+            Reg.Init(FTRegistry.RegistryLocation.CurrentUser)
+            FTApplication.UpdatesNotificationIcon = Reg.GetValue(FTApplication.RegistryPath, "TrayIcon", "1")
+            Reg = Nothing
+        Catch
+        End Try
         Try
             ' oFolder may be Nothing here. The resulting exception is swallowed.
             FTHelper.ReleaseComObject(oFolder)
@@ -769,6 +780,8 @@ EH:
         If Len(Account) > 29 Then
             ToolTip1.SetToolTip(txtAccount, Account)
             Account = Account.Substring(0, 26) & "..."
+        Else
+            ToolTip1.SetToolTip(txtAccount, "")
         End If
 
         txtAccount.Text = Account
