@@ -127,10 +127,10 @@ ErrorHandler:
 		End If
 		
         ' Init stays False unless both entries match and are non-empty.
-        If StrComp(txtPassword.Text, txtRePassword.Text, CompareMethod.Text) = 0 And Len(txtPassword.Text) <> 0 Then
+        If StrComp(txtPassword.Text, txtRePassword.Text, CompareMethod.Binary) = 0 And Len(txtPassword.Text) <> 0 Then
             ' If the text is still the marker, the user changed nothing, so no password is
             ' returned.
-            If StrComp(txtPassword.Text, "p@$$w0rd", CompareMethod.Text) <> 0 Then
+            If StrComp(txtPassword.Text, "p@$$w0rd", CompareMethod.Binary) <> 0 Then
                 m_sPassword = txtPassword.Text
                 Init = True
             End If
@@ -153,7 +153,7 @@ ErrorHandler:
 		On Error GoTo ErrorHandler
 		
 		' OK is enabled only while both boxes are non-empty and equal.
-		If Len(txtRePassword.Text) <> 0 And StrComp(txtPassword.Text, txtRePassword.Text, CompareMethod.Text) = 0 Then
+		If Len(txtRePassword.Text) <> 0 And StrComp(txtPassword.Text, txtRePassword.Text, CompareMethod.Binary) = 0 Then
 			cmdOK.Enabled = True
 		Else
 			cmdOK.Enabled = False
@@ -189,7 +189,7 @@ EventExitSub:
 	Private Sub txtRePassword_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtRePassword.TextChanged
 		On Error GoTo ErrorHandler
 		
-		If Len(txtPassword.Text) <> 0 And StrComp(txtPassword.Text, txtRePassword.Text, CompareMethod.Text) = 0 Then
+		If Len(txtPassword.Text) <> 0 And StrComp(txtPassword.Text, txtRePassword.Text, CompareMethod.Binary) = 0 Then
 			cmdOK.Enabled = True
 		Else
 			cmdOK.Enabled = False
