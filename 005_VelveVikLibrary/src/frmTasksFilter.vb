@@ -93,7 +93,7 @@ err_l:
       lblInformation.Text = FTApplication.GetLocalizedText(Me.Name, "lblInformation.Caption2")
       cmdCancel.Enabled = False
     Else
-      lblInformation.Text = FTApplication.GetLocalizedText(Me.Name, "lblInformation.Caption2")
+      lblInformation.Text = FTApplication.GetLocalizedText(Me.Name, "lblInformation.Caption")
       cmdCancel.Enabled = True
     End If
 
