@@ -34,8 +34,8 @@ Public Class frmTryIconForUpdate
             ' A folder that can no longer be opened is removed from both the database and the list
             ' instead of being shown.
             If updatedFolder Is Nothing Then
-                DeleteFolder(folder.FolderID, folder.StoreID)
                 _updatesFolderList.Remove(folder.FolderID)
+                DeleteFolder(folder.FolderID, folder.StoreID)
                 Exit Sub
             End If
 
