@@ -144,7 +144,7 @@ L0:
                         FTApplication.Database.AddFolderPassword(m_sPassword, oFolder2.ID)
                     End If
                 End If
-            Else
+            ElseIf m_bEncryption AndAlso FTApplication.Zip.ActivationState <> FTZip.ZipActivationState.PRODUCT_NOT_ACTIVATED Then
                 On Error Resume Next
                 oFolder2 = FTApplication.ShareLiteSession.Folders.Find(, oFolder.EntryID, oFolder.StoreID)
 
@@ -245,7 +245,7 @@ L0:
                 End If
                 ' Shown checked only when the zip component is activated.
                 chkUsePassword.CheckState = IIf(FTApplication.Zip.ActivationState <> FTZip.ZipActivationState.PRODUCT_NOT_ACTIVATED, CheckState.Checked, CheckState.Unchecked)
-                cmdPassword.Enabled = True
+                cmdPassword.Enabled = (chkUsePassword.CheckState = CheckState.Checked)
                 lblPasswordType.Visible = True
             Else
                 chkUsePassword.CheckState = CheckState.Unchecked
