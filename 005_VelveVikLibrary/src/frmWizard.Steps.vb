@@ -373,10 +373,11 @@ Partial Public Class frmWizard
             If sFolderID.Length = 0 Then Exit Sub
             m_oFolder = FTApplication.RDOSession.GetFolderFromID(sFolderID, sStoreID)
         Catch
+            m_oFolder = Nothing
         End Try
 
-        ' If GetFolderFromID throws, the error is swallowed and m_oFolder keeps its previous
-        ' value. This check only stops the case where it was already Nothing.
+        ' If GetFolderFromID throws, the error is swallowed and m_oFolder is cleared, so this
+        ' check stops the wizard from loading a folder that was not found.
         If m_oFolder Is Nothing Then Exit Sub
         Try
             ' ChangeFolder calls back into Init only with a shareable folder, so this pair does
