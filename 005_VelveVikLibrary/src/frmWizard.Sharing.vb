@@ -356,8 +356,8 @@ Partial Public Class frmWizard
                             End Using
                             Using oCommand As New SQLiteCommand(FTApplication.Database.Connection)
                                 oCommand.CommandText = "INSERT INTO Recipients (fullname, email, bool, status, lastupdated, lastreceived, folderID, StatusChanged) VALUES (@fullname, @eMail, 1, @status, datetime(datetime(@timeNow)), @unifyTime, @folderID, @timeNow)"
-                                oCommand.Parameters.Add("@fullname", DbType.String).Value = FTHelper.DoubleApostrophe(lvUsers.Items.Item(lListCount).SubItems(0).Text, False)
-                                oCommand.Parameters.Add("@eMail", DbType.String).Value = FTHelper.DoubleApostrophe(lvUsers.Items.Item(lListCount).SubItems(1).Text, True)
+                                oCommand.Parameters.Add("@fullname", DbType.String).Value = lvUsers.Items.Item(lListCount).SubItems(0).Text
+                                oCommand.Parameters.Add("@eMail", DbType.String).Value = lvUsers.Items.Item(lListCount).SubItems(1).Text
 
                                 oCommand.Parameters.Add("@status", DbType.Int32).Value = GetRights()
                                 oCommand.Parameters.Add("@timeNow", DbType.String).Value = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") 'Time Now
@@ -378,6 +378,7 @@ Partial Public Class frmWizard
                     oTransaction.Commit()
                 Catch ex As Exception
                     oTransaction.Rollback()
+                    sUsers = ""
                     FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
                 End Try
             End Using
