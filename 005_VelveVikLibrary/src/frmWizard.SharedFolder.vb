@@ -66,12 +66,12 @@ Partial Public Class frmWizard
                                             End If
 
                                             ' A Nothing folder throws here and the handler below
-                                            ' swallows it, so the database write still goes ahead.
+                                            ' passes it on, so the database write is skipped.
                                             Folder.IgnoreEvents = True
                                             If Not Database.GetUpdateable(sEntryId) Then blnAlreadyExist = True
 
                                         Catch ex As Exception
-
+                                            Throw
                                         End Try
                                     Else
                                         Try
