@@ -392,10 +392,10 @@ Partial Public Class frmWizard
 
             ' Step 2 is only shown with Advanced checked, and step 3 only when IsChangedList is
             ' False. With both skipped, Back from 4 goes to 1.
-            If m_iStep = 2 And chkAdvanced.CheckState = CheckState.Unchecked Then
+            If m_iStep = 3 And IsChangedList() = True Then
                 m_iStep = m_iStep - 1
             End If
-            If m_iStep = 3 And IsChangedList() = True Then
+            If m_iStep = 2 And chkAdvanced.CheckState = CheckState.Unchecked Then
                 m_iStep = m_iStep - 1
             End If
 
