@@ -320,7 +320,7 @@ Public Class FTFreeBusy
         End Try
     End Function
 
-    Public Function IsModifiedFile() As Boolean
+    Public Function IsModifiedFile(Optional ByVal bRetried As Boolean = False) As Boolean
 
         Dim currentfiledate As String
         Dim dbfiledate As String
@@ -334,12 +334,11 @@ Public Class FTFreeBusy
             End If
 
             If FreeBusyFolder = "" Then
+                ' MakeOutlookDoVFB sets the Write URL and the method reads it once more. A URL that
+                ' is still empty then returns False.
+                If bRetried Then Return False
                 MakeOutlookDoVFB()
-                ' The method calls itself again only when MakeOutlookDoVFB has left a usable Write
-                ' URL in the registry, and returns False otherwise.
-                Dim WriteUrl As String = FTApplication.Registry.GetValue("Software\Microsoft\Office\" & FTApplication.OutlookVersion & ".0\Outlook\Options\Calendar\Internet Free/Busy", "Write URL", "")
-                If WriteUrl = "" OrElse StrComp(WriteUrl, "file://", vbTextCompare) = 0 Then Return False
-                Return IsModifiedFile()
+                Return IsModifiedFile(True)
             End If
 
             ' Returns False when the path has no % or the user's e-mail has no @, because the file
