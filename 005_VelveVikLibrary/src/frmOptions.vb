@@ -490,13 +490,9 @@ EH:
     End Sub
 
     Private Sub frmOptions_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim Reg As FTRegistry
         Try
             ' The tray icon global follows the stored value, so a change that was not saved is undone.
-            Reg = New FTRegistry
-            Reg.Init(FTRegistry.RegistryLocation.CurrentUser)
-            FTApplication.UpdatesNotificationIcon = Reg.GetValue(FTApplication.RegistryPath, "TrayIcon", "1")
-            Reg = Nothing
+            FTApplication.UpdatesNotificationIcon = FTApplication.Registry.GetValue(FTApplication.RegistryPath, "TrayIcon", "1")
         Catch
         End Try
         Try
