@@ -17,9 +17,12 @@ Public Class FTTryIconForUpdate
         Dim txtPath As String
         Dim lChar As Short
         Dim frPath As String
+        Dim iDays As Integer
         ' The difference is made absolute, so a date in the future is shown like one in the past.
         min = GetMin(Now()) - GetMin(dReceivedDate)
         If min < 0 Then min = min * -1
+        ' Whole calendar days between the dates, so the day before yesterday counts 2 at any hour.
+        iDays = (Now.Date - dReceivedDate.Date).Days
         If min < 60 Then
             vRow = "   [" & min & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label1") & "]"
         ElseIf min > 59 And min < 120 Then
@@ -32,11 +35,11 @@ Public Class FTTryIconForUpdate
             vRow = "   [" & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label7") & "]"
         ElseIf Now.ToString("dd") = dReceivedDate.ToString("dd") Then
             vRow = "   [" & min \ 60 & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label4") & "]"
-        ElseIf (Now().Date - dReceivedDate.Date).Days <= 1 And (Now().Date - dReceivedDate.Date).Days > 0 Then
+        ElseIf iDays = 1 Then
             vRow = "   [" & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label5") & "]"
-        ElseIf (Now().Date - dReceivedDate.Date).Days > 1 And (Now().Date - dReceivedDate.Date).Days < 7 Then
-            vRow = "   [" & (Now.Date - dReceivedDate.Date).Days & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label6") & "]"
-        ElseIf (Now().Date - dReceivedDate.Date).Days >= 7 Or (Now().Date - dReceivedDate.Date).Days < 0 Then
+        ElseIf iDays > 1 And iDays < 7 Then
+            vRow = "   [" & iDays & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label6") & "]"
+        ElseIf iDays >= 7 Or iDays < 0 Then
             vRow = "   [" & FTApplication.GetLocalizedText("clsTryIconForUpdate", "Label7") & "]"
         Else
             GetRow = ""
