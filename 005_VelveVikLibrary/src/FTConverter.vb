@@ -151,8 +151,12 @@ L0:
 			End If
 		Else
 			tPos = InStr(psStr, ",")
-			' Comma input is not padded and must already carry four decimals.
-			If tPos <= 0 Then psStr &= ".0000"
+			' Comma input is padded to four decimals as well.
+			If tPos <= 0 Then
+				psStr &= ".0000"
+			ElseIf Len(psStr) - tPos < 4 Then
+				psStr &= StrDup(4 - (Len(psStr) - tPos), "0"c)
+			End If
 		End If
 
 		' Removes the separator and divides by 10000: "12.5000" becomes 125000, then 12.5.

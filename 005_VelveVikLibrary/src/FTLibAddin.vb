@@ -683,6 +683,8 @@ Err_BlankAppointment:
                         Else
                             _actionTaken = eAction
                         End If
+                    Else
+                        _actionTaken = ActionType.ac_Neuter
                     End If
                 Else
                     _actionTaken = ActionType.ac_Neuter
@@ -1540,8 +1542,8 @@ Err_BlankAppointment:
                     If (bFilterBySenders = True) Then
                         If objFolder.Name = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail).Name Then
                             If rs IsNot Nothing Then
+                                restr_fin4 = objRestr.add(Redemption.RestrictionKind.RES_OR)
                                 For Each objRecipient In rs
-                                    restr_fin4 = objRestr.add(Redemption.RestrictionKind.RES_OR)
                                     restr_attendee = restr_fin4.add(Redemption.RestrictionKind.RES_CONTENT)
                                     restr_attendee.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE
                                     restr_attendee.ulPropTag = 235143198
@@ -1550,8 +1552,8 @@ Err_BlankAppointment:
                                 Next
                             End If
                         ElseIf rs IsNot Nothing Then
+                            restr_fin4 = objRestr.add(Redemption.RestrictionKind.RES_OR)
                             For Each objRecipient In rs
-                                restr_fin4 = objRestr.add(Redemption.RestrictionKind.RES_OR)
                                 restr_attendee = restr_fin4.add(Redemption.RestrictionKind.RES_PROPERTY)
                                 restr_attendee.relop = Redemption.PropsRelop.RELOP_EQ
                                 restr_attendee.ulPropTag = 203358238
@@ -1580,8 +1582,8 @@ Err_BlankAppointment:
                         iArraySubj = GetProperty(Redemption.rdoItemType.olContactItem, objFolder, 1)
                         If (bInclude = True) Then
                             If Not rsCateg Is Nothing Then
+                                restr_fin4 = objRestr.add(Redemption.RestrictionKind.RES_OR)
                                 For Each rCategory In rsCateg
-                                    restr_fin4 = objRestr.add(Redemption.RestrictionKind.RES_OR)
                                     restr_attendee = restr_fin4.add(Redemption.RestrictionKind.RES_CONTENT)
                                     restr_attendee.ulFuzzyLevel = Redemption.ContentFuzzyLevel.FL_IGNORECASE
                                     restr_attendee.ulPropTag = iArraySubj

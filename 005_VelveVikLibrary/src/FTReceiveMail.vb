@@ -57,6 +57,8 @@ Public Class FTReceiveMail
                         AttachExist = False
                         FTHelper.SaveDebugInfo(2, eMail.Attachments.Item(i).FileName & " this attachment ignored, wrong format, no SHL", Nothing)
                     End If
+                Else
+                    AttachExist = True
                 End If
 
                 If AttachExist Then
@@ -444,7 +446,7 @@ Public Class FTReceiveMail
                 sID1 = Replace(Replace(Mid(tBody, InStr(tBody, ":ID1:") + 5, InStr(tBody, ":/ID1:") - InStr(tBody, ":ID1:") - 5), ControlChars.Cr, ""), ControlChars.Lf, "")
                 sID2 = Replace(Replace(Mid(tBody, InStr(tBody, ":ID2:") + 5, InStr(tBody, ":/ID2:") - InStr(tBody, ":ID2:") - 5), ControlChars.Cr, ""), ControlChars.Lf, "")
                 sRecipients = Replace(Replace(Replace(Mid(tBody, InStr(tBody, ":Recipients:") + 12, InStr(tBody, ":/Recipients:") - InStr(tBody, ":Recipients:") - 12), ControlChars.Cr, ""), ControlChars.Lf, ""), "%20", " ")
-                sFolderID = Replace(Replace(Mid(tBody, InStr(tBody, ":folderID:") + 12, InStr(tBody, ":/folderID:") - InStr(tBody, ":folderID:") - 12), ControlChars.Cr, ""), ControlChars.Lf, "")
+                sFolderID = Replace(Replace(Mid(tBody, InStr(tBody, ":folderID:") + 10, InStr(tBody, ":/folderID:") - InStr(tBody, ":folderID:") - 10), ControlChars.Cr, ""), ControlChars.Lf, "")
 
             Catch
             End Try
@@ -842,6 +844,7 @@ L0:
 
             End If
 
+            FolderR = FTApplication.ShareLiteSession.Folders.Find(, oFolder.EntryID, oFolder.StoreID)
             FTApplication.ShareLiteExt.SetUpdatePointForFolder(FolderR)
             FolderR = Nothing
 

@@ -434,18 +434,18 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub CategoryFilterSharesOnlyTheContactsInThatCategory()
+    Public Sub CategoryFilterSharesOnlyTheContactsInThoseCategories()
         Using b As New Colleague(Fixture.Root, "filter@localhost")
             Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderContacts).Folders.Add("Clients", Redemption.rdoDefaultFolders.olFolderContacts)
-            For Each category In {"Blue", "Red"}
+            For Each category In {"Blue", "Red", "Green"}
                 Dim contact As Object = folder.Items.Add()
                 contact.Subject = category & " client"
                 contact.Categories = category
                 contact.Save()
             Next
             ' The wizard's Filters... opens the contacts filter; its Add... lists Outlook's categories
-            ' through the add-in, which picks Blue.
-            Dim categories As FTApplication.OnGetCategoriesDelegate = Sub(itemType As String, ByRef picked As String) picked = "Blue"
+            ' through the add-in, which picks Blue and Green.
+            Dim categories As FTApplication.OnGetCategoriesDelegate = Sub(itemType As String, ByRef picked As String) picked = "Blue;Green"
             AddHandler FTApplication.CurrentApplication.OnGetCategories, categories
             ShareThroughWizard(folder, "filter", Sub(wizard)
                                                      WhenShown(Function(form) TypeOf form Is frmContactsFilter,
@@ -461,6 +461,7 @@ Public Class ProgramTests
             RemoveHandler FTApplication.CurrentApplication.OnGetCategories, categories
             SendReceive(b)
             Assert.NotEmpty(b.ItemsWithSubject("Blue client"))
+            Assert.NotEmpty(b.ItemsWithSubject("Green client"))
             Assert.Empty(b.ItemsWithSubject("Red client"))
         End Using
     End Sub
@@ -515,6 +516,8 @@ Public Class ProgramTests
                         FTApplication.CurrentApplication.SendAndReceiveEnded()
                         Return FTApplication.Database.GetRecipientString(folder.EntryID, False).Contains("third@localhost")
                     End Function)
+            ' The connection mail's folder ID, that of the counterpart of B's calendar, is stored whole.
+            Assert.Equal(1L, b.Count("SELECT COUNT(*) FROM GeneralINFO WHERE corfoldID = '" & FTApplication.Database.GetCorID(folder.EntryID) & "'"))
 
             AddAppointment(folder, "Agenda", Today.AddDays(5).AddHours(9))
             UpdateReaches(b, "Agenda")
@@ -522,7 +525,13 @@ Public Class ProgramTests
             ' which sets the update point of what he received.
             Threading.Thread.Sleep(6000)
             b.InOutlook("dynamic minutes = outlook.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Items.Add(); minutes.Subject = ""Minutes""; minutes.Start = System.DateTime.Today.AddDays(6); minutes.Save();")
-            UpdateComesBack(b, folder, "Minutes")
+            ' A has turned the check of the attachments' names off, and takes the update all the same.
+            FTApplication.Registry.SetValue(FTApplication.RegistryPathDefault, "CheckAttachments", "0")
+            Try
+                UpdateComesBack(b, folder, "Minutes")
+            Finally
+                FTApplication.Registry.SetValue(FTApplication.RegistryPathDefault, "CheckAttachments", "1")
+            End Try
         End Using
     End Sub
 

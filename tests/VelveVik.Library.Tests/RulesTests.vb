@@ -26,6 +26,12 @@ Public Class RulesTests
     End Sub
 
     <Fact>
+    Public Sub AmountsWithADecimalPointOrCommaAreReadAlike()
+        Assert.Equal(12.5D, FTConverter.StrToCurrency("12.5"))
+        Assert.Equal(12.5D, FTConverter.StrToCurrency("12,50"))
+    End Sub
+
+    <Fact>
     Public Sub OnlyOrdinaryFoldersAreShareable()
         Dim session = FTApplication.RDOSession
         Dim shareable = Function(folder As Redemption.RDOFolder) FTHelper.FolderShareable(folder.EntryID, folder.StoreID)
