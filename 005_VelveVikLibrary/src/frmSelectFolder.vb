@@ -187,7 +187,7 @@ GetDefaultFolder_Error:
 		End If
 		FoldersType = gsPath
 		If bDefault = True Then
-			Text1.Text = "   " & temp.Substring(Len(temp) - Len(lsFolderName)) & lsFolderName & "\" & Trim(gsFullName) & " " & lsFolderName
+			Text1.Text = "   " & temp.Substring(0, Len(temp) - Len(lsFolderName)) & lsFolderName & "\" & Trim(gsFullName) & " " & lsFolderName
 
 			'Current row for folder
 			liPosition2 = InStr(Text1.Text, "\")
@@ -346,6 +346,8 @@ Init_Error:
 		If Not oPickedFolder Is Nothing Then
 			Text2.Text = "   " & HumanPath(FTConverter.FolderPathDecode(FTConverter.FolderPathEncode(oPickedFolder, ""), lsFolderName))
 			' "none" tells cmdOK to use the picked folder itself instead of resolving gsPath.
+			' FoldersType keeps the path for the other options.
+			If gsPath <> "none" Then FoldersType = gsPath
 			gsPath = "none"
 			ouMapiFolder = oPickedFolder
 			cmdOK.Enabled = True
@@ -571,6 +573,7 @@ frmSelectFolder_Load_Error:
 	Private Sub lstShare_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstShare.SelectedIndexChanged
 		On Error GoTo lstShare_Click_Error
 
+		If lstShare.SelectedIndex <> 4 And gsPath = "none" Then gsPath = FoldersType
 		Select Case lstShare.SelectedIndex
 
 			Case 0

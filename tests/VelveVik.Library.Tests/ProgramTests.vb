@@ -304,6 +304,31 @@ Public Class ProgramTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub InvitationOfADefaultFolderIsTakenAsASubfolderOfTheOwnAfterBrowsingToo()
+        ' The colleague's Notes, his default folder under his root, come as a sub-folder of one's own Notes.
+        Dim notes As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderNotes)
+        Dim form As New frmSelectFolder With {.gsEMail = "xena@localhost", .gsFullName = "Xena", .gsPath = FTConverter.FolderPathEncode(notes, "")}
+        Dim other As Redemption.RDOFolder = notes.Folders.Add("Picked", Redemption.rdoDefaultFolders.olFolderNotes)
+        Dim picker As FTApplication.OnGetPickedFolderDelegate = Sub(ByRef picked As Object) picked = other
+        Dim shown As String = ""
+        AddHandler FTApplication.CurrentApplication.OnGetPickedFolder, picker
+        ' The user browses on "Select another folder...", then takes "Create a new sub-folder" after all.
+        WhenShown(Function(f) f Is form, Sub(f)
+                                             form.lstShare.SelectedIndex = 4
+                                             form.cmdChange.PerformClick()
+                                             form.lstShare.SelectedIndex = 1
+                                             shown = form.Text1.Text
+                                             form.cmdOK.PerformClick()
+                                             If Not form.bFormClosed Then form.cmdCancel.PerformClick()
+                                         End Sub)
+        form.Init()
+        RemoveHandler FTApplication.CurrentApplication.OnGetPickedFolder, picker
+        Assert.Equal("\Notes\Xena Notes", shown)
+        Assert.Equal(notes.EntryID, form.ouMapiFolder.Parent.EntryID)
+        Assert.Equal("Xena Notes", form.ouMapiFolder.Name)
+    End Sub
+
     ''' <summary>
     ''' The colleague's visible windows: those of the X client that made the main window of his program,
     ''' the only one running (an X client's windows share the bits of the ID above the lowest 21).
