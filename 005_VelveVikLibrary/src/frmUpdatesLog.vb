@@ -177,7 +177,8 @@ Partial Public Class frmUpdatesLog
 			If stopSubFire Or m_bIgnoreAllEvents Then Exit Sub
 			stopSubFire = True
 			' The folder check runs before LoadList so that GetSql reads the updated folder combo.
-			If Not CheckItemAndFolderTypes(cmbItemType.SelectedIndex, cmbFolder.SelectedIndex) Then
+			' Index 0 of the combo is "show all", so the types are counted from 1.
+			If Not CheckItemAndFolderTypes(cmbItemType.SelectedIndex - 1, cmbFolder.SelectedIndex) Then
 				cmbFolder.SelectedIndex = 0
 			End If
 			LoadList()
@@ -766,7 +767,9 @@ Partial Public Class frmUpdatesLog
 	End Sub
 
 	''' <summary>
-	''' Returns Nothing when either index is negative or Init built no folder list.
+	''' Returns True when the selected folder holds the item type ItemIndex (0 appointments to 5
+	''' mail), else Nothing. Returns Nothing when either index is negative or Init built no folder
+	''' list.
 	''' </summary>
 	Private Function CheckItemAndFolderTypes(ByVal ItemIndex As Integer, ByVal folderIndex As Integer)
 
@@ -833,7 +836,7 @@ Partial Public Class frmUpdatesLog
 
 				If bTypeMatches Then
 					CheckItemAndFolderTypes = True
-					Return Nothing
+					Exit Function
 				End If
 			Next i
 			Return Nothing

@@ -682,6 +682,22 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub UpdateReportKeepsTheChosenFolderWhenAnItemTypeItHoldsIsChosen()
+        Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Reported", Redemption.rdoDefaultFolders.olFolderCalendar)
+        FTApplication.Database.SetUpdateable(folder.EntryID, folder.StoreID, True)
+        FTApplication.LogUpdates = True
+        FTApplication.CurrentApplication.UpdateReport(folder.EntryID, folder.StoreID)
+        Dim report As frmUpdatesLog = Application.OpenForms.OfType(Of frmUpdatesLog)().Single()
+        Try
+            report.cmbFolder.SelectedItem = folder.Name
+            report.cmbItemType.SelectedIndex = 1
+            Assert.Equal(folder.Name, report.cmbFolder.Text)
+        Finally
+            report.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FolderSharedWithNewItemsPrivateIsInTheSensitiveFoldersListOfTheAddin()
         RunOutlook(Path.Combine(Fixture.Root, "sensitive@localhost"), "sensitive@localhost", "")
         Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Private plans", Redemption.rdoDefaultFolders.olFolderCalendar)
