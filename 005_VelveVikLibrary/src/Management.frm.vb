@@ -233,8 +233,9 @@ Partial Public Class frmManagement
             'Load sender (from and to)
             Dim name As String = ""
 
-            ' SenderEmail is not cleared here. If neither query finds a row, the value from an
-            ' earlier call is kept.
+            ' Cleared first, so a folder without a sender row does not keep the previous folder's
+            ' sender.
+            SenderEmail = ""
             Using command As New SQLiteCommand(FTApplication.Database.Connection)
                 command.CommandText = "SELECT fullname, email FROM Recipients WHERE FirstShared = 1 AND folderID = @folderID"
                 command.Parameters.Add("@folderID", DbType.String).Value = folderID
@@ -391,8 +392,9 @@ Partial Public Class frmManagement
             m_bNeedToSave = False
         Catch ex As Exception
             FTErrorLogger.Log(Nothing, ex.Message, ex.StackTrace, "")
-            ' On failure, the first root node of the tree is loaded instead.
-            LoadFolderInfo(FolderTree.Nodes(0).Name, FolderTree.Nodes(0).Tag)
+            ' On failure, the first root node of the tree is loaded instead, unless it was the one
+            ' that failed.
+            If folderID <> FolderTree.Nodes(0).Name Then LoadFolderInfo(FolderTree.Nodes(0).Name, FolderTree.Nodes(0).Tag)
         End Try
     End Sub
 #End Region

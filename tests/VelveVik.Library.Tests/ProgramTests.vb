@@ -433,6 +433,30 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub PanelShowsEachSubscribedFolderWithItsOwnSender()
+        Dim calendar As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
+        Dim folders = {"Sam's plans", "Unknown plans"}.Select(Function(name) calendar.Folders.Add(name, Redemption.rdoDefaultFolders.olFolderCalendar)).ToList()
+        For Each folder In folders
+            FTApplication.Database.SetUpdateable(folder.EntryID, folder.StoreID, True)
+            FTApplication.Database.SetFolderRights(folder.EntryID, folder.StoreID, CRecipient.eRights.OnlyView)
+        Next
+        Using command As New SQLiteCommand("INSERT INTO Recipients (fullname, email, bool, folderID, FirstShared) VALUES ('Sam', 'sam@localhost', 1, @folderID, 1)", FTApplication.Database.Connection)
+            command.Parameters.AddWithValue("@folderID", folders(0).EntryID)
+            command.ExecuteNonQuery()
+        End Using
+        Dim panel As New frmManagement
+        panel.Init(folders(0).EntryID, folders(0).StoreID)
+        Try
+            Assert.Equal("Sam (sam@localhost)", panel.lblSender2.Text)
+            ' The second folder has no sender row.
+            panel.FolderTree.SelectedNode = panel.FolderTree.Nodes.Find(folders(1).EntryID, True).Single()
+            Assert.Equal(" (unknown)", panel.lblSender2.Text)
+        Finally
+            panel.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RemoveAllEndsTheShareOnBothSides()
         Using b As New Colleague(Fixture.Root, "leaver@localhost")
             Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Retired", Redemption.rdoDefaultFolders.olFolderCalendar)
