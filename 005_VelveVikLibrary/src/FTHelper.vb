@@ -1384,7 +1384,7 @@ ErrorHandler:
                                                     Catch
                                                     End Try
                                                 End If
-                                                shrFldr.IgnoreEvents = True
+                                                If Not shrFldr Is Nothing Then shrFldr.IgnoreEvents = True
                                                 ' When the existing copy row was not updateable
                                                 ' before, its whole content is resent after the
                                                 ' commit.
@@ -1414,8 +1414,8 @@ ErrorHandler:
                                                 Catch
                                                 End Try
                                                 shrFldr = FTApplication.ShareLiteSession.Folders(copyID)
-                                                shrFldr.IgnoreEvents = True
                                                 If Not shrFldr Is Nothing Then
+                                                    shrFldr.IgnoreEvents = True
                                                     tUniversalID = shrFldr.ID
                                                 End If
                                                 bSend = True

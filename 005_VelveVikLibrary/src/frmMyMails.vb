@@ -144,10 +144,11 @@ Public Class frmMyMails
 
             ' If no OL account found than show Wizard
             If lvAccounts.Items.Count = 0 Then
-                ' Init runs again after the wizard, so the wizard reopens while the list is still
-                ' empty.
+                ' Init runs again only when the wizard added an account, so cancelling the wizard
+                ' leaves the caller's values unchanged.
+                Dim iAccounts As Integer = FTApplication.RDOSession.Accounts.Count
                 FTApplication.RDOSession.Accounts.DisplayNewAccountWizard(Me.Handle.ToInt32)
-                Init(Name_Renamed, eMail, Account, bCancel)
+                If FTApplication.RDOSession.Accounts.Count > iAccounts Then Init(Name_Renamed, eMail, Account, bCancel)
                 Exit Sub
             End If
 
