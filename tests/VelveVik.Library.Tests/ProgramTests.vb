@@ -585,6 +585,44 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub YesToAllForTheUpdatesOfOneFolderLeavesThoseOfAnotherToBeAsked()
+        Using b As New Colleague(Fixture.Root, "asker@localhost")
+            Dim calendar As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
+            Dim folders = {"Early shifts", "Late shifts"}.Select(Function(name) calendar.Folders.Add(name, Redemption.rdoDefaultFolders.olFolderCalendar)).ToList()
+            For Each folder In folders
+                ShareThroughWizard(folder, "asker")
+                ' A is asked before an update of the folder is applied.
+                FTApplication.Database.SetFlag(folder.EntryID, folder.StoreID, 5, False)
+            Next
+            SendReceive(b)
+            Threading.Thread.Sleep(6000)
+            For Each id In CStr(b.Query("SELECT group_concat(folderID) FROM GeneralINFO")).Split(","c)
+                b.InOutlook("dynamic shift = outlook.GetFolderFromID(""" & id & """).Items.Add(); shift.Subject = ""Shift""; shift.Start = System.DateTime.Today.AddDays(8); shift.Save();")
+            Next
+            ' A answers "Yes to All" for the first folder that asks, and "Yes" when the other asks.
+            Dim asked As New List(Of String)
+            Dim answer As Action(Of Form) = Nothing
+            answer = Sub(form)
+                         Dim question = CType(form, frmReceivedAction)
+                         asked.Add(question.txtFolderPath.Text)
+                         If asked.Count = 1 Then WhenShown(Function(other) TypeOf other Is frmReceivedAction AndAlso other IsNot form, answer)
+                         If asked.Count = 1 Then question.cmdYesToAll.PerformClick() Else question.cmdYes.PerformClick()
+                     End Sub
+            WhenShown(Function(form) TypeOf form Is frmReceivedAction, answer)
+            b.Remote(Function(service)
+                         service.UpdateAll()
+                         Return 0
+                     End Function)
+            WaitFor(Function()
+                        Threading.Thread.Sleep(1000)
+                        FTApplication.CurrentApplication.SendAndReceiveEnded()
+                        Return folders.All(Function(folder) folder.Items.Count > 0)
+                    End Function)
+            Assert.Equal(2, asked.Distinct().Count())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UpdatesOptionsLeaveAReceivedItemReadAndWithoutItsReminder()
         Using b As New Colleague(Fixture.Root, "options@localhost")
             Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Rota", Redemption.rdoDefaultFolders.olFolderCalendar)
