@@ -605,8 +605,12 @@ Public Class ProgramTests
             answer = Sub(form)
                          Dim question = CType(form, frmReceivedAction)
                          asked.Add(question.txtFolderPath.Text)
-                         If asked.Count = 1 Then WhenShown(Function(other) TypeOf other Is frmReceivedAction AndAlso other IsNot form, answer)
-                         If asked.Count = 1 Then question.cmdYesToAll.PerformClick() Else question.cmdYes.PerformClick()
+                         If asked.Count = 1 Then
+                             WhenShown(Function(other) TypeOf other Is frmReceivedAction AndAlso other IsNot form, answer)
+                             question.cmdYesToAll.PerformClick()
+                         Else
+                             question.cmdYes.PerformClick()
+                         End If
                      End Sub
             WhenShown(Function(form) TypeOf form Is frmReceivedAction, answer)
             b.Remote(Function(service)
