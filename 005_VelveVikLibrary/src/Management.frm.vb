@@ -491,8 +491,8 @@ Partial Public Class frmManagement
             cmdChangeRights.Enabled = lvRecipients.Items.Count > 0
             FTHelper.SaveDebugInfo(nRetStep, 3, Nothing)
             ' This is set from the list count after the dialog, not from whether anything was
-            ' added. An empty list gives False.
-            WasChanges = IIf(lvRecipients.Items.Count > 0, True, False)
+            ' added. An empty list keeps the pending changes, such as removals, as they were.
+            WasChanges = IIf(lvRecipients.Items.Count > 0, True, WasChanges)
             FTHelper.SaveDebugInfo(nRetStep, 4, Nothing)
             cmdResend.Enabled = False
             FTHelper.SaveDebugInfo(nRetStep, 5, Nothing)

@@ -501,7 +501,7 @@ Partial Public Class frmManagement
 
 	Private Sub lvRecipients_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvRecipients.ItemSelectionChanged
 		Try
-			If e.Item.Checked Then
+			If e.Item.Checked And e.IsSelected Then
 				cmdResend.Enabled = True
 			Else
 				cmdResend.Enabled = False

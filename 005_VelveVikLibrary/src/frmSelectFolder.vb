@@ -24,6 +24,7 @@ Public Class frmSelectFolder
 	Private txtPath As String
 	Private tInfoSet As String
 	Private FoldersType As String
+	Private bSubFolderOfOtherType As Boolean
 	Private Path As String
 	Private bFoundInGeneralInfo As Boolean
 	Private bRecTableWithRecords As Boolean
@@ -113,8 +114,8 @@ GetDefaultFolder_Error:
 	End Sub
 
 	''' <summary>
-	''' The caller must set gsPath, gsFullName and gsEMail first. Init returns only after a button
-	''' sets bFormClosed.
+	''' The caller must set gsPath, gsFullName and gsEMail first. Init returns only once the form
+	''' is closed.
 	''' </summary>
 	Public Sub Init()
 		Dim lsCodePosition As Short
@@ -240,12 +241,13 @@ GetDefaultFolder_Error:
 			End If
 		End If
 
-		' When the target already exists with a different item type, OK starts disabled.
+		' When the sub-folder target already exists with a different item type, OK stays disabled
+		' for list item 1.
 		oMapiFolder = Receive.Set_Folder(FTConverter.FolderPathDecode(gsPath, lsFolderTmp), True)
 
 		If oMapiFolder Is Nothing = False Then
 			If FTConverter.ItemType_To_FolderType(oMapiFolder.DefaultItemType) <> liFolderType Then
-				cmdOK.Enabled = False
+				bSubFolderOfOtherType = True
 			End If
 		End If
 
@@ -303,8 +305,8 @@ GetDefaultFolder_Error:
 
 		Loop Until True = False
 
-		' Keeps Init waiting while the form runs. ControlBox is off, so only cmdOK and cmdCancel
-		' set this flag.
+		' Keeps Init waiting while the form runs. Closing sets this flag, whichever way the form
+		' is closed.
 		bFormClosed = False
 		While bFormClosed = False
 			Threading.Thread.Sleep(50)
@@ -560,10 +562,12 @@ frmSelectFolder_Load_Error:
 	End Sub
 
 	''' <summary>
-	''' After this runs Receive is Nothing, so no path can be resolved once the form is closing.
+	''' After this runs Receive is Nothing, so no path can be resolved once the form is closing, and
+	''' bFormClosed ends the wait in Init.
 	''' </summary>
 	Private Sub frmSelectFolder_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		Receive = Nothing
+		bFormClosed = True
 	End Sub
 
 	''' <summary>
@@ -591,7 +595,7 @@ frmSelectFolder_Load_Error:
 				Label11.Visible = False
 
 			Case 1
-				cmdOK.Enabled = True
+				cmdOK.Enabled = Not bSubFolderOfOtherType
 				Label11.Visible = False
 				cmdChange.Visible = False
 				Label9.Text = FTApplication.GetLocalizedText(Name, "Label9.Caption")

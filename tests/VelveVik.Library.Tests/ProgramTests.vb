@@ -329,6 +329,27 @@ Public Class ProgramTests
         Assert.Equal("Xena Notes", form.ouMapiFolder.Name)
     End Sub
 
+    <Fact>
+    Public Sub InvitationIsNotTakenIntoASubFolderOfAnotherTypeAndClosingTheFormEndsIt()
+        ' The colleague's Notes would come as "Notes\Yann Notes", which one already has as a calendar.
+        Dim notes As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderNotes)
+        notes.Folders.Add("Yann Notes", Redemption.rdoDefaultFolders.olFolderCalendar)
+        Dim form As New frmSelectFolder With {.gsEMail = "yann@localhost", .gsFullName = "Yann", .gsPath = FTConverter.FolderPathEncode(notes, "")}
+        Dim okEnabled As Boolean = True, closed As Boolean
+        ' The user takes "Create a new sub-folder", then closes the form otherwise than by its buttons.
+        WhenShown(Function(f) f Is form, Sub(f)
+                                             form.lstShare.SelectedIndex = 1
+                                             okEnabled = form.cmdOK.Enabled
+                                             form.Close()
+                                             closed = form.bFormClosed
+                                             form.bFormClosed = True
+                                         End Sub)
+        form.Init()
+        Assert.False(okEnabled)
+        Assert.True(closed)
+        Assert.False(form.gbOK)
+    End Sub
+
     ''' <summary>
     ''' The colleague's visible windows: those of the X client that made the main window of his program,
     ''' the only one running (an X client's windows share the bits of the ID above the lowest 21).
@@ -451,6 +472,35 @@ Public Class ProgramTests
             ' The second folder has no sender row.
             panel.FolderTree.SelectedNode = panel.FolderTree.Nodes.Find(folders(1).EntryID, True).Single()
             Assert.Equal(" (unknown)", panel.lblSender2.Text)
+        Finally
+            panel.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PanelOffersResendOnlyForASelectedRecipientAndSavesARemovalAfterACancelledAdd()
+        Dim folder As Redemption.RDOFolder = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar).Folders.Add("Rita's share", Redemption.rdoDefaultFolders.olFolderCalendar)
+        FTApplication.Database.SetUpdateable(folder.EntryID, folder.StoreID, True)
+        ' A second insert makes her present.
+        For i = 1 To 2
+            FTApplication.Database.InsertRecipient(folder.EntryID, folder.StoreID, New CRecipient With {.Name = "Rita", .eMail = "rita@localhost", .isPresent = True})
+        Next
+        Dim panel As New frmManagement
+        panel.Init(folder.EntryID, folder.StoreID)
+        Try
+            Dim rita As ListViewItem = panel.lvRecipients.Items(0)
+            rita.Selected = False
+            Assert.False(panel.cmdResend.Enabled)
+            rita.Selected = True
+            Assert.True(panel.cmdResend.Enabled)
+            ' Rita is removed; then Add... opens the address book, which is cancelled, and the panel is saved.
+            WhenShown(Function(form) form IsNot panel AndAlso Descendants(form).OfType(Of Button)().Any(Function(button) button.Text = "OK"),
+                      Sub(box) Descendants(box).OfType(Of Button)().First(Function(button) button.Text = "OK").PerformClick())
+            panel.cmdRemove.PerformClick()
+            WhenShown(Function(form) form.Controls.OfType(Of ListBox).Any(), Sub(book) book.CancelButton.PerformClick())
+            panel.cmdAdd.PerformClick()
+            panel.cmdSave.PerformClick()
+            Assert.Equal("", FTApplication.Database.GetRecipientString(folder.EntryID, False))
         Finally
             panel.Close()
         End Try
