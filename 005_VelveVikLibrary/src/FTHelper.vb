@@ -282,7 +282,9 @@ ErrorHandler:
                 RemoveItemsFromShareLite(tFolder.EntryID)
                 tData.folderID = tFolder.EntryID
                 ' CreateRemovedMail reads this folder's GeneralINFO row to build the body, so it
-                ' has to run before the DELETE below removes that row.
+                ' has to run before the DELETE below removes that row. It sends only when it sets
+                ' WasMail, so a subfolder without that row sends nothing.
+                tData.WasMail = False
                 CreateRemovedMail(tData)
                 Using sqlCmd As New SQLite.SQLiteCommand(FTApplication.Database.Connection)
                     sqlCmd.Parameters.Add("@folderID", DbType.String).Value = tFolder.EntryID
@@ -803,6 +805,7 @@ ErrorHandler:
                     If Err.Number Then
                         System.Threading.Thread.Sleep(100)
                         System.Windows.Forms.Application.DoEvents()
+                        Err.Clear()
                     Else
                         Exit Do
                     End If
@@ -842,6 +845,7 @@ ErrorHandler:
                     If Err.Number Then
                         System.Threading.Thread.Sleep(100)
                         System.Windows.Forms.Application.DoEvents()
+                        Err.Clear()
                     Else
                         Exit Do
                     End If
@@ -863,6 +867,7 @@ ErrorHandler:
                     If Err.Number Then
                         System.Threading.Thread.Sleep(100)
                         System.Windows.Forms.Application.DoEvents()
+                        Err.Clear()
                     Else
                         Exit Do
                     End If
@@ -900,6 +905,7 @@ ErrorHandler:
                     If Err.Number Then
                         System.Threading.Thread.Sleep(100)
                         System.Windows.Forms.Application.DoEvents()
+                        Err.Clear()
                     Else
                         Exit Do
                     End If
@@ -924,6 +930,7 @@ ErrorHandler:
                     If Err.Number Then
                         System.Threading.Thread.Sleep(100)
                         System.Windows.Forms.Application.DoEvents()
+                        Err.Clear()
                     Else
                         Exit Do
                     End If
@@ -942,6 +949,7 @@ ErrorHandler:
                     If Err.Number Then
                         System.Threading.Thread.Sleep(100)
                         System.Windows.Forms.Application.DoEvents()
+                        Err.Clear()
                     Else
                         Exit Do
                     End If
@@ -1637,6 +1645,7 @@ ErrorHandler:
         End If
         For i = 1 To tItemsCount
             oItem = oFolder.Items.Item(i)
+            shrItem = Nothing
             On Error Resume Next
             shrItem = FTApplication.ShareLiteSession.GetItemFromID(, oItem.EntryID, oFolder.StoreID)
             On Error GoTo ErrorHandler

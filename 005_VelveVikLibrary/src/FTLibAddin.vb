@@ -208,7 +208,7 @@ Public Class FTLibAddin
                     oItem = objNewApp
                     objRecItem = oItem.GetRecurrencePattern()
                     oItem = Nothing
-                    oItem = objRecItem.GetOccurence(CDate(aJoinedCustomInfo(LBound(aJoinedCustomInfo) + 1)).ToLocalTime())
+                    oItem = objRecItem.GetOccurence(CDate(sRecStartTime).ToLocalTime())
                     If (bIsAllDayEvent = False) Then
                         oItem.StartUTC = CDate(sRecStartTime)
                         oItem.EndUTC = CDate(sRecEndTime)
@@ -1004,7 +1004,7 @@ Err_BlankAppointment:
                                         If UCase(Mid(lsFName, 2)) = UCase(row(1).ToString()) Then
                                             row.BeginEdit()
                                             row.Item(4) = 1
-                                            row.Item(5) = Convert.ToInt32(Left(lsFName, 1))
+                                            If bCanChangeRights Then row.Item(5) = Convert.ToInt32(Left(lsFName, 1))
                                             row.EndEdit()
                                             lsIDs.Remove(iRemoved)
                                             Exit For

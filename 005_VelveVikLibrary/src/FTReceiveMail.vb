@@ -555,7 +555,7 @@ Public Class FTReceiveMail
 
             Try
                 FolderR = FTApplication.ShareLiteSession.Folders.Find(sID1)
-                FTApplication.ShareLiteSession.Folders.Remove(FolderR.EntryID)
+                If FolderR IsNot Nothing Then FTApplication.ShareLiteSession.Folders.Remove(FolderR.EntryID)
                 FolderR = Nothing
                 FTApplication.ShareLiteSession.Folders.Remove(sFolderEntryID)
             Catch

@@ -108,6 +108,19 @@ Public Class RulesTests
     End Sub
 
     <Fact>
+    Public Sub RemovalNoticeGoesOnlyForTheSubfoldersThatHaveTheirOwnShare()
+        Dim parent = F.NewFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
+        Dim sharedOne = parent.Folders.Add("Shared", Redemption.rdoDefaultFolders.olFolderCalendar)
+        parent.Folders.Add("Local", Redemption.rdoDefaultFolders.olFolderCalendar)
+        FTApplication.Database.FolderID_AddCor(sharedOne.EntryID, sharedOne.StoreID, "their subfolder", "{subfolder}")
+        ' The notice of the folder itself has been sent.
+        Dim notice As New frmManagement.STRUCT_REMOVEDMAIL With {.tBCC = "sub@removal.example; ", .tText = ":StartOfRemoved:sub@removal.example; :EndOfRemoved::Delete::{me}:", .WasMail = True}
+        FTHelper.ApplyDeletionForAllSubFolders(parent.EntryID, True, notice)
+        Dim sent = FTApplication.RDOSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderSentMail).Items.Cast(Of Object)().Where(Function(m) CStr(m.BCC).Contains("sub@removal.example"))
+        Assert.Equal({"Removed:their subfolder:$$:"}, sent.Select(Function(m) CStr(m.Body).Split(CChar(vbCr))(0)))
+    End Sub
+
+    <Fact>
     Public Sub RejectingOneFolderOfASenderLeavesHisOtherFoldersToBeAsked()
         Dim ext = FTApplication.ShareLiteExt
         ext.AddToRecjectOrAccpetLater("\\Personal Folders\Rejected", "Eve", "eve@reject.example")
